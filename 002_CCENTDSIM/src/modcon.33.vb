@@ -1,24 +1,6 @@
 Imports System.Data.OleDb
 
 Partial Module modcon
-    ''' <summary>
-    ''' Table names and the current device are shared module fields. Every procedure below reads
-    ''' deviceused and returns its text through buffer1.
-    ''' </summary>
-    Public rvblestble As String,
-        rdevtble As String,
-        riptbl As String,
-        tbl_nat_inout As String,
-        frdevtble As String,
-        friptble As String,
-        frmaptble As String,
-        deviceused As String,
-        query_rec As String,
-        ifacetype As String,
-        interface_type As String,
-        subint_num As String,
-        buffer1 As String,
-        prevdevused As String
 
 #Region "router disp procedures"
 

@@ -1,6 +1,5 @@
 Imports System.Data.OleDb
 Imports System.Net.Sockets
-Imports System.String
 Partial Module modcon
     Public Sub vlan_add(ByVal vlancmd As String, ByVal vlancmd1 As String, ByVal vlancmd2 As String)
         Dim vlanname As String = ""

@@ -3,16 +3,10 @@ Imports System.Data.OleDb
 Partial Module modcon
 #Region "Variable declaration"
 #End Region
-    Private des_ip As String,
-        source_dev_int() As String, src_dev As String,
-        ip_prev As String, ip_current As String, path() As String
-    Private rout_tabl As String, src_prot As String, nexthop_ip As String,
-        nexthop_mask As String, next_hop_devid As Integer,
-        source_ip As String
-    Private in_check As Boolean, in_check1 As Boolean, incheckforname As Boolean,
-        out_check As Boolean, out_check1 As Boolean, outcheckforname As Boolean
-    Private nxt_int_area_num As Integer, int_area_num As Integer, int_area_type As String,
-        con_to_backbone As Boolean, nxt_int_area_type As String, nxt_con_to_backbone As Boolean
+    Private des_ip As String
+    Private rout_tabl As String
+    Private in_check As Boolean
+    Private nxt_int_area_num As Integer
     '''''''''''''''''''''''''''''''''''''''''Path Finding Logic Code to select next ip''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub path_find()
         Dim temp_dev As String, j As Integer, d As Integer,
