@@ -582,7 +582,7 @@ Partial Module modcon
         End If
     End Sub
 
-    Private Sub multicmdlevelcheck2()
+    Friend Sub multicmdlevelcheck2()
         'To split and check the retrieved command is individually and get the value of combined command
 
         Dim intpos, splitlen As Integer
