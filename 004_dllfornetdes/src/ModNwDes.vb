@@ -31,7 +31,7 @@ Module ModNwDes
         Try
 
             ' Every query uses this one shared connection.
-            con = New OleDbConnection("provider=microsoft.jet.oledb.4.0;Data Source=" & gstrpath & "\commandsbackup.mdb;Persist Security Info=True;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER")
+            con = New OleDbConnection("provider=microsoft.jet.oledb.4.0;Data Source=" & gstrpath & "/commandsbackup.mdb;Persist Security Info=True;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER")
             con.Open()
         Catch ex As Exception
 

@@ -11,12 +11,12 @@ Public Class frmSubintProp
             cm.Parameters.AddWithValue("?", If(devicenet, ""))
             cm.Parameters.AddWithValue("?", If(rem_int_sel, ""))
             Dim objRdr = cm.ExecuteReader
-            Dim remcon As New frmremcon
+            Dim remcon As frmremcon = Application.OpenForms("frmremcon")
 
             If objRdr.HasRows = False Then
-                remcon.lstRemInt.Items.Remove(remcon.lstRemInt.SelectedIndex)
+                remcon.lstRemInt.Items.RemoveAt(remcon.lstRemInt.SelectedIndex)
             Else
-                remcon.lstRemInt.SelectedItem(remcon.lstRemInt.SelectedIndex) = False
+                remcon.lstRemInt.SetSelected(remcon.lstRemInt.SelectedIndex, False)
             End If
             from_rem_con = False
         End If
@@ -44,7 +44,7 @@ Public Class frmSubintProp
         Dim cn As Integer
 
         tmpto_int = ""
-        Dim frm As New frmdesmain
+        Dim frm As frmdesmain = Application.OpenForms("frmdesmain")
 
         strintname = lstintname.Text
         ' List entries read "interface.subnumber". The part after the first dot must convert to an
@@ -92,7 +92,7 @@ Public Class frmSubintProp
             cm.Parameters.AddWithValue("?", Val(tmpto_sub_int_num))
             cm.ExecuteNonQuery()
 
-            For i1 = tmpfrom_int_num To ln - 1
+            For i1 = tmpfrom_int_num - 1 To ln - 2
                 cn = tmpfrom_int_num + 1
                 Num = tmpfrom_int_num
 
@@ -109,7 +109,7 @@ Public Class frmSubintProp
                 frm.Line1(i1).BorderColor = frm.Line1(i1 + 1).BorderColor
 
             Next
-            frm.Controls.Remove(frm.ShapeCon)
+            frm.Line1(ln - 1).Visible = False
             ln = ln - 1
 
             ' Every stored line number above the removed one drops by one, so the database

@@ -19,14 +19,14 @@ Partial Public Class frmdesmain
             If (seldev = "2501" Or seldev = "2503" Or seldev = "2610" Or seldev = "2620" Or seldev = "805" Or seldev = "806" Or seldev = "1710" _
             Or seldev = "1720" Or seldev = "2621" Or seldev = "3620" Or seldev = "3640" Or seldev = "2610XM" Or seldev = "2620XM" Or seldev = "1905" _
             Or seldev = "1921" Or seldev = "1941" Or seldev = "2611XM" Or seldev = "2621XM") Then
-                strico = gstrpath + "\router.ico"
-                picnetwork.Cursor = New System.Windows.Forms.Cursor(gstrpath + "\router.ico")
+                strico = gstrpath + "/router.ico"
+                picnetwork.Cursor = New System.Windows.Forms.Cursor(gstrpath + "/router.ico")
             ElseIf (seldev = "2950" Or seldev = "1912" Or seldev = "2960-24TT-L" Or seldev = "2960-8TC-L" Or seldev = "2970G-24T") Then
-                picnetwork.Cursor = New System.Windows.Forms.Cursor(gstrpath + "\switch.ico")
-                strico = gstrpath + "\switch.ico"
+                picnetwork.Cursor = New System.Windows.Forms.Cursor(gstrpath + "/switch.ico")
+                strico = gstrpath + "/switch.ico"
             ElseIf seldev = "PC" Then
-                strico = gstrpath + "\Pc04.ico"
-                picnetwork.Cursor = New System.Windows.Forms.Cursor(gstrpath + "\Pc04.ico")
+                strico = gstrpath + "/Pc04.ico"
+                picnetwork.Cursor = New System.Windows.Forms.Cursor(gstrpath + "/Pc04.ico")
             End If
             ' The useddev rows are 0 x, 1 y, 2 model, 3 hostname and 4 icon path, all kept as
             ' strings in column rec.

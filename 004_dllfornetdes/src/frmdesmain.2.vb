@@ -71,7 +71,7 @@ Partial Public Class frmdesmain
 
         ' File.Exists returns False for a missing file, so a close without the file goes on
         ' quietly.
-        Dim strnetdesfile As String = gstrpath & "\labs\" & "netwdes.txt"
+        Dim strnetdesfile As String = gstrpath & "/labs/" & "netwdes.txt"
         If File.Exists(strnetdesfile) Then
             File.Delete(strnetdesfile)
         End If
@@ -89,7 +89,7 @@ Partial Public Class frmdesmain
         Dim strsavenetfilename As String = ""
         mvarftsave.Filter = "netmap(*.dgm)|*.dgm"
         mvarftsave.FilterIndex = 1
-        mvarftsave.InitialDirectory = gstrpath & "\user_conf\"
+        mvarftsave.InitialDirectory = gstrpath & "/user_conf/"
         mvarftsave.Title = "Save Network as"
 
         If mvarftsave.ShowDialog = DialogResult.OK Then
@@ -408,10 +408,10 @@ Partial Public Class frmdesmain
 
     Private Sub adding_imageto_treeview()
         Dim imagelist1 As New ImageList
-        imagelist1.Images.Add(Image.FromFile(gstrpath & "\router.ico"))
-        imagelist1.Images.Add(Image.FromFile(gstrpath & "\switch.ico"))
-        imagelist1.Images.Add(Image.FromFile(gstrpath & "\Pc04.ico"))
-        imagelist1.Images.Add(Image.FromFile(gstrpath & "\serial.ico"))
+        imagelist1.Images.Add(Image.FromFile(gstrpath & "/router.ico"))
+        imagelist1.Images.Add(Image.FromFile(gstrpath & "/switch.ico"))
+        imagelist1.Images.Add(Image.FromFile(gstrpath & "/Pc04.ico"))
+        imagelist1.Images.Add(Image.FromFile(gstrpath & "/serial.ico"))
         treDevices.ImageList = imagelist1
         treDevices.ImageIndex = 0
         treDevices.SelectedImageIndex = 0
@@ -567,18 +567,18 @@ Partial Public Class frmdesmain
                 ' icon.
                 If seldev = "2501" Or seldev = "2503" Or seldev = "2610" Or seldev = "2620" Or seldev = "805" Or seldev = "806" Or seldev = "1710" Or seldev = "1720" Or seldev = "2621" Or seldev = "3620" Or seldev = "3640" Or seldev = "2610XM" Or seldev = "2620XM" Or seldev = "1905" Or seldev = "1921" Or seldev = "1941" Or seldev = "2611XM" Or seldev = "2621XM" Then
 
-                    strico = gstrpath & "\router.ico"
+                    strico = gstrpath & "/router.ico"
 
                 ElseIf seldev = "2950" Or seldev = "1912" Or seldev = "2960-24TT-L" Or seldev = "2960-8TC-L" Or seldev = "2970G-24T" Or seldev = "2960S-24PS-L" Then
 
-                    strico = gstrpath & "\switch.ico"
+                    strico = gstrpath & "/switch.ico"
 
                 ElseIf seldev = "PC" Then
 
-                    strico = gstrpath & "\Pc04.ico"
+                    strico = gstrpath & "/Pc04.ico"
 
                 ElseIf seldev = "Serial" Or seldev = "Ethernet" Or seldev = "IsdnBri" Or seldev = "Frame Relay" Or seldev = "Fast Ethernet" Or seldev = "Gigabit Ethernet" Then
-                    strico = gstrpath & "\serial.ico"
+                    strico = gstrpath & "/serial.ico"
 
                 End If
                 Dim bmp1 As New Bitmap(strico)
@@ -652,7 +652,7 @@ Partial Public Class frmdesmain
             mvarftsave.Title = "Export As"
             mvarftsave.Filter = "export (*.exp)|*.exp"
             mvarftsave.FilterIndex = 1
-            mvarftsave.InitialDirectory = gstrpath & "\user_conf\"
+            mvarftsave.InitialDirectory = gstrpath & "/user_conf/"
             If mvarftsave.ShowDialog = DialogResult.OK Then
                 mystream = mvarftsave.OpenFile()
                 Dim sgfilename As String = mvarftsave.FileName
@@ -705,7 +705,7 @@ Partial Public Class frmdesmain
             mvarftsave.Title = "Export As"
             mvarftsave.Filter = "export (*.exp)|*.exp"
             mvarftsave.FilterIndex = 1
-            mvarftsave.InitialDirectory = gstrpath & "\user_conf\"
+            mvarftsave.InitialDirectory = gstrpath & "/user_conf/"
 
             If mvarftsave.ShowDialog = DialogResult.OK Then
                 Dim sgfilename As String = mvarftsave.FileName

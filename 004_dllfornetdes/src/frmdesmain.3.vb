@@ -13,7 +13,7 @@ Partial Public Class frmdesmain
         Dim fd As New OpenFileDialog
         Dim strfname As String = ""
         fd.Filter = "netmap(*.dgm)|*.dgm"
-        fd.InitialDirectory = gstrpath & "\user_conf\"
+        fd.InitialDirectory = gstrpath & "/user_conf/"
         fd.Title = "Open Network File"
         If fd.ShowDialog() = Windows.Forms.DialogResult.OK Then
             strfname = fd.FileName
@@ -276,12 +276,12 @@ Partial Public Class frmdesmain
                  Or reader(0) = "806" Or reader(0) = "1710" Or reader(0) = "1720" Or reader(0) = "2621" Or reader(0) = "3620" _
                  Or reader(0) = "3640" Or reader(0) = "2610XM" Or reader(0) = "2620XM" Or reader(0) = "1905" Or reader(0) = "1921" _
                  Or reader(0) = "1941" Or reader(0) = "2611XM" Or reader(0) = "2621XM" Then
-                    strico = gstrpath & "\router.ico"
+                    strico = gstrpath & "/router.ico"
                 ElseIf reader(0) = "2950" Or reader(0) = "1912" Or reader(0) = "2960-24TT-L" Or reader(0) = "2960-8TC-L" _
                  Or reader(0) = "2970G-24T" Or reader(0) = "2960S-24PS-L" Then
-                    strico = gstrpath & "\switch.ico"
+                    strico = gstrpath & "/switch.ico"
                 ElseIf reader(0) = "PC" Then
-                    strico = gstrpath & "\Pc04.ico"
+                    strico = gstrpath & "/Pc04.ico"
                 End If
 
                 useddev(4, i) = strico
@@ -387,12 +387,12 @@ Partial Public Class frmdesmain
                     Or reader(0) = "806" Or reader(0) = "1710" Or reader(0) = "1720" Or reader(0) = "2621" Or reader(0) = "3620" _
                     Or reader(0) = "3640" Or reader(0) = "2610XM" Or reader(0) = "2620XM" Or reader(0) = "1905" Or reader(0) = "1921" _
                     Or reader(0) = "1941" Or reader(0) = "2611XM" Or reader(0) = "2621XM" Then
-                strico = gstrpath & "\router.ico"
+                strico = gstrpath & "/router.ico"
             ElseIf reader(0) = "2950" Or reader(0) = "1912" Or reader(0) = "2960-24TT-L" Or reader(0) = "2960-8TC-L" _
                  Or reader(0) = "2970G-24T" Or reader(0) = "2960S-24PS-L" Then
-                strico = gstrpath & "\switch.ico"
+                strico = gstrpath & "/switch.ico"
             ElseIf reader(0) = "PC" Then
-                strico = gstrpath & "\Pc04.ico"
+                strico = gstrpath & "/Pc04.ico"
             End If
             ' Column i must already exist before the first row is read. The ReDim after each row
             ' adds the next column, so one spare column is always left at the end.

@@ -561,7 +561,7 @@ Partial Public Class frmdesmain
         savefiledialog.FilterIndex = 1
 
 
-        savefiledialog.InitialDirectory = gstrpath & "\user_conf\"
+        savefiledialog.InitialDirectory = gstrpath & "/user_conf/"
 
         savefiledialog.Title = "Save Network as"
 
@@ -608,7 +608,7 @@ Partial Public Class frmdesmain
         savefiledialog.FilterIndex = 1
 
 
-        savefiledialog.InitialDirectory = gstrpath & "\user_conf\"
+        savefiledialog.InitialDirectory = gstrpath & "/user_conf/"
 
         savefiledialog.Title = "Save Network as"
 

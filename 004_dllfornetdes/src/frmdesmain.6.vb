@@ -297,7 +297,7 @@ Partial Public Class frmdesmain
                 End If
                 If freeinterfacecount = 0 And bf = False Then
                     If seldev = "Cloud" Then
-                        path1 = gstrpath & "\" & "imgCloud.ico"
+                        path1 = gstrpath & "/" & "imgCloud.ico"
                         Exit Sub
                     Else
                         MsgBox("There are no free interfaces for this device", MsgBoxStyle.Critical)

@@ -14,15 +14,15 @@ Partial Public Class frmdesmain
             ' The counter grows before the prompt, so a cancelled prompt still uses up the number.
             r = r + 1
             devicenet = "R" & r
-            icopath = gstrpath + "\router.ico"
+            icopath = gstrpath + "/router.ico"
         ElseIf seldev = "2950" Or seldev = "1912" Or seldev = "2960-24TT-L" Or seldev = "2960-8TC-L" Or seldev = "2970G-24T" Or seldev = "2960S-24PS-L" Then
             s = s + 1
             devicenet = "SW" & s
-            icopath = gstrpath + "\switch.ico"
+            icopath = gstrpath + "/switch.ico"
         ElseIf seldev = "PC" Then
             p = p + 1
             devicenet = "PC" & p
-            icopath = gstrpath + "\Pc04.ico"
+            icopath = gstrpath + "/Pc04.ico"
         End If
         dragdevice = seldev
         If dv > 0 Then
@@ -230,11 +230,11 @@ Partial Public Class frmdesmain
                 seldev = useddev(2, i)
                 devicenet = useddev(3, i)
                 If seldev = "2501" Or seldev = "2503" Or seldev = "2610" Or seldev = "2620" Or seldev = "805" Or seldev = "806" Or seldev = "1710" Or seldev = "1720" Or seldev = "2621" Or seldev = "3620" Or seldev = "3640" Or seldev = "2610XM" Or seldev = "2620XM" Or seldev = "1905" Or seldev = "1921" Or seldev = "1941" Or seldev = "2611XM" Or seldev = "2621XM" Then
-                    strico = gstrpath + "\router.ico"
+                    strico = gstrpath + "/router.ico"
                 ElseIf seldev = "2950" Or seldev = "1912" Or seldev = "2960-24TT-L" Or seldev = "2960-8TC-L" Or seldev = "2970G-24T" Or seldev = "2960S-24PS-L" Then
-                    strico = gstrpath + "\switch.ico"
+                    strico = gstrpath + "/switch.ico"
                 ElseIf seldev = "PC" Then
-                    strico = gstrpath + "\Pc04.ico"
+                    strico = gstrpath + "/Pc04.ico"
                 End If
                 ' The row is written back with the recomputed icon, so the repaint draws the right
                 ' image.

@@ -378,7 +378,7 @@ Partial Public Class frmdesmain
         strdevmodelimgpath = strdevmodelimgpath1
         ' With no image path, the previous picture stays in picdevmodel.
         If strdevmodelimgpath1 <> "" Then
-            picdevmodel.Image = ScaleImage(Image.FromFile(gstrpath & "\" & strdevmodelimgpath1), picdevmodel.Height, picdevmodel.Width)
+            picdevmodel.Image = ScaleImage(Image.FromFile(gstrpath & "/" & strdevmodelimgpath1), picdevmodel.Height, picdevmodel.Width)
         End If
         If dv > 0 Then
             booldoinvoke = False
@@ -458,7 +458,7 @@ Partial Public Class frmdesmain
         Try
             ' Only bitmap data is accepted. With DragDropEffects.None the drop event does not
             ' fire.
-            If e.Data.GetDataPresent(DataFormats.Bitmap) Then
+            If e.Data.GetDataPresent(DataFormats.Bitmap) Or e.Data.GetDataPresent(GetType(Bitmap)) Then
                 e.Effect = DragDropEffects.Copy
             Else
                 e.Effect = DragDropEffects.None

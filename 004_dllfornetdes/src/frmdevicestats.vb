@@ -7,6 +7,7 @@ Public Class frmdevicestats
         ' Text of the selected interface; it filters the query and prefixes each sub-interface
         ' name.
         Dim lststrint As String = lstInterfaces.Text
+        rem_int_sel = lststrint
         Dim hmany As Boolean = False
         Dim cmd34 As OleDbCommand = New OleDbCommand("SELECT [sub_int_det].[sun_int_num],[sub_int_det].[todevice],[sub_int_det].[tointerface],[sub_int_det].[to_sub_int_num] FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [ip].hostname = ? and [ip].interfacetype = ? order by [sub_int_det].[sun_int_num] ", con)
         cmd34.Parameters.AddWithValue("@hostname", devicenet)

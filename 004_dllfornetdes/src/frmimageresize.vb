@@ -42,7 +42,7 @@ Public Class frmimageresize
     Private Sub frmimageresize_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The file name is relative to the application's folder.
-        imgOriginal = Image.FromFile(My.Application.Info.DirectoryPath & "\" & strtemptext)
+        imgOriginal = Image.FromFile(My.Application.Info.DirectoryPath & "/" & strtemptext)
         picBox.Image = imgOriginal
         mousePB = False
         Me.KeyPreview = True
