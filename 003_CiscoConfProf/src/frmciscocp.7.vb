@@ -779,4 +779,62 @@ processline:
             fsr.Close()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Loads the last section, "nat pool", into nat_pool: one value a line in the table's column
+    ''' order, "EOR" after each record, up to the end of the file (the way save_natpooltblinfotofile
+    ''' writes it).
+    ''' </summary>
+    Private Sub natpool_fromfile(ByVal fname As String)
+
+        Dim fsr As System.IO.StreamReader
+        Dim ocmd As OleDbCommand
+        Dim odr As OleDbDataReader
+        Dim i, j As Integer
+        Dim ft As String = ""
+        Dim fl As String = ""
+        Dim reccnt As Integer
+        Dim fldtype() As String
+        Dim recline As String
+        Dim values As String = ""
+
+        If System.IO.File.Exists(fname) Then
+
+            Dim fst As New System.IO.FileStream(fname, IO.FileMode.Open, IO.FileAccess.Read)
+            fsr = New IO.StreamReader(fst)
+            Do While (fsr.Peek <> -1)
+                recline = Trim(fsr.ReadLine)
+                If recline = "nat pool" Then Exit Do
+            Loop
+
+            ocmd = New OleDbCommand("select * from nat_pool", con)
+            odr = ocmd.ExecuteReader
+            odr.Read()
+            reccnt = odr.FieldCount - 1
+            ReDim fldtype(reccnt)
+            For i = 0 To reccnt
+                ft = ft & odr.GetName(i) & ","
+                fldtype(i) = odr.GetFieldType(i).ToString
+            Next i
+            odr.Close()
+            ft = Microsoft.VisualBasic.Left(ft, Len(ft) - 1)
+            j = 0
+
+            Do While (fsr.Peek <> -1)
+                recline = Trim(fsr.ReadLine)
+                If InStr(recline, "EOR") = 1 Then
+                    values = Microsoft.VisualBasic.Left(values, Len(values) - 1)
+                    fl = "insert into nat_pool(" & ft & ") values(" & values & ")"
+                    ocmd = New OleDbCommand(fl, con)
+                    ocmd.ExecuteNonQuery()
+                    values = ""
+                    j = 0
+                Else
+                    values = values & configstr(recline, fldtype(j)) & ","
+                    j = j + 1
+                End If
+            Loop
+            fsr.Close()
+        End If
+    End Sub
 End Class

@@ -482,4 +482,81 @@ Partial Public Class frmciscocp
         Return res
     End Function
 
+    ''' <summary>
+    ''' Configure: the chosen member becomes the device in use and the task tree opens, unless a task
+    ''' window or the console is open (the rule Activated keeps).
+    ''' </summary>
+    Private Sub butconfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butconfigure.Click
+        If blnisfrunning = False And gblnconsole = False Then
+            fetchhostnameforthe_device()
+            fetchdeviceindexfromtable()
+            navpanel1.Enabled = True
+            trdevconf.Enabled = True
+            trdevconf.ExpandAll()
+        End If
+    End Sub
+
+    Private Sub butexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butexit.Click
+        ' FormClosing refuses while a task window or the console is open.
+        Me.Close()
+    End Sub
+
+    Private Sub cbocomumember_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cbocomumember.KeyPress
+        e.Handled = True
+    End Sub
+
+    Private Sub cbocomumember_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbocomumember.SelectedIndexChanged
+        ' Activated clears the list and sets it back to the device in use, which changes nothing.
+        If cbocomumember.SelectedIndex >= 0 Then
+            fetchhostnameforthe_device()
+            fetchdeviceindexfromtable()
+        End If
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        lbltime.Text = Date.Now.ToString("hh:mm:ss tt")
+    End Sub
+
+    ''' <summary>
+    ''' The member chosen in cbocomumember becomes the device in use: device is its host name and
+    ''' deviceused the name of the column that holds it in the hostname row of rvblestble. A host
+    ''' name that no device holds changes nothing.
+    ''' </summary>
+    Private Sub fetchhostnameforthe_device()
+        Dim strhostname As String = Trim(cbocomumember.Text)
+        Dim dt As New DataTable
+        Dim da As New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = 'hostname' ", con)
+        da.Fill(dt)
+        If strhostname = "" Or dt.Rows.Count = 0 Then Exit Sub
+        For Each col As DataColumn In dt.Columns
+            If col.Ordinal > 0 AndAlso StrComp(CStr(IIf(IsDBNull(dt.Rows(0)(col)), "", dt.Rows(0)(col))), strhostname, CompareMethod.Text) = 0 Then
+                deviceused = col.ColumnName
+                device = strhostname
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The kind of the device in use, from table device (1 router, 2 switch, 3 PC), and the prompt
+    ''' it starts at: ":" for a PC, ">" otherwise.
+    ''' </summary>
+    Private Sub fetchdeviceindexfromtable()
+        Dim cmd As New OleDbCommand("select * from device where Device_Name = ?", con)
+        cmd.Parameters.AddWithValue("?", If(deviceused, ""))
+        Dim dr As OleDbDataReader = cmd.ExecuteReader()
+        If dr.HasRows Then
+            dr.Read()
+            dev_used_ind = dr.Item(0)
+            device_cat = dr.Item(1)
+        End If
+        dr.Close()
+        If dev_used_ind = 3 Then
+            prompt = ":"
+        Else
+            prompt = ">"
+        End If
+        prompt1 = device & prompt
+    End Sub
+
 End Class

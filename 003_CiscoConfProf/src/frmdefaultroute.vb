@@ -76,7 +76,7 @@ Public Class frmdefaultroute
             dipadd = txtipadd1.Text + "." + txtipadd2.Text + "." + txtipadd3.Text + "." + txtipadd4.Text
         End If
         If dipadd <> "" Then
-            If Not modciscocp.CheckValidate(dipadd) Then
+            If Not CheckValidate(dipadd) Then
                 MsgBox("Invalid ip address", vbOKOnly, "CYDEVEX")
                 Exit Sub
             End If

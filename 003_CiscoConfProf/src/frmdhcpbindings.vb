@@ -206,42 +206,6 @@ Public Class frmdhcpbindings
         End If
         rs.Close()
     End Sub
-    Private Function fetch_devname(ByVal intrefid As Integer) As String
-        Dim cmd As OleDbCommand
-        Dim rs As OleDbDataReader
-        Dim devname As String = ""
-        cmd = New OleDbCommand("SELECT * from " & rdevtble & " where dev_no = " & intrefid, con)
-        rs = cmd.ExecuteReader()
-        If rs.HasRows Then
-            rs.Read()
-            devname = rs.Item(1)
-        End If
-        rs.Close()
-        fetch_devname = devname
-    End Function
-    Private Function fetchhostname(ByVal intrefid As Integer) As String
-        Dim dta As OleDbDataAdapter
-        Dim dtb As DataTable
-        Dim hostname As String = ""
-        dtb = New DataTable
-        Dim devname As String = fetch_devname(intrefid)
-        ' Each device's hostname is stored in a column named after the device. The column name is
-        ' matched ignoring case.
-        dta = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = 'hostname' ", con)
-        dta.Fill(dtb)
-        For Each drw As DataRow In dtb.Rows
-            For Each dcl As DataColumn In dtb.Columns
-                If StrComp(dcl.ColumnName, devname, CompareMethod.Text) = 0 Then
-                    hostname = CStr(drw(dcl))
-                    Exit For
-                End If
-            Next
-            ' Only the first row is read. With no rows or no matching column, the hostname is
-            ' empty.
-            Exit For
-        Next
-        fetchhostname = hostname
-    End Function
     Private Sub fill_interfacetypecombo()
         Dim valref As Integer
         Dim cmd As OleDbCommand

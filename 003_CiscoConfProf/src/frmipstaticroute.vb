@@ -56,17 +56,17 @@ Public Class frmipstaticroute
             Exit Sub
         End If
 
-        If modciscocp.CheckValidate(txtprefix.Text) = False Then
+        If CheckValidate(txtprefix.Text) = False Then
             MsgBox("Enter the valid destination prefix", vbOKOnly, "CYDEVEX")
             txtprefix.Text = ""
             txtprefix.Focus()
             Exit Sub
-        ElseIf modciscocp.CheckValidate(txtprefixmask.Text) = False Then
+        ElseIf CheckValidate(txtprefixmask.Text) = False Then
             MsgBox("Enter the valid destination prefix mask", vbOKOnly, "CYDEVEX")
             txtprefixmask.Text = ""
             txtprefixmask.Focus()
             Exit Sub
-        ElseIf modciscocp.CheckValidate(txtipaddress.Text) = False Then
+        ElseIf CheckValidate(txtipaddress.Text) = False Then
             MsgBox("Enter the valid nexthop ip address", vbOKOnly, "CYDEVEX")
             txtipaddress.Text = ""
             txtipaddress.Focus()
@@ -217,7 +217,7 @@ Public Class frmipstaticroute
     Private Sub frmipstaticroute_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Select Case e.CloseReason
             Case CloseReason.UserClosing
-                modciscocp.blnbutendis = False
+                blnbutendis = False
         End Select
     End Sub
 
