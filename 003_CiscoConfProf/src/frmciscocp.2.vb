@@ -10,7 +10,7 @@ Partial Public Class frmciscocp
     Private Function functoret_labpath() As String
         Dim labname As String = ""
         Dim blnretvalue As Boolean = False
-        Dim labfilepath As String = gstrpath & "\load_labs.txt"
+        Dim labfilepath As String = gstrpath & "/load_labs.txt"
         Dim intcnt As Integer = 0
         Dim fname As String = ""
         Dim vartxt As String = ""
@@ -89,7 +89,7 @@ Partial Public Class frmciscocp
     End Sub
 
     Private Sub checkfor_ccpopened()
-        Dim strfname As String = gstrpath & "\labs\netsimgui.txt"
+        Dim strfname As String = gstrpath & "/labs/netsimgui.txt"
         If File.Exists(strfname) = True Then
             File.Delete(strfname)
         End If
@@ -289,8 +289,8 @@ Partial Public Class frmciscocp
 
         proctosetdeftblnametovariable()
         'INITIALISE VARS
-        ndgmpath = gstrpath & "\defaultr.jpg"
-        expfilepath = "\defaultr.exp"
+        ndgmpath = gstrpath & "/defaultr.jpg"
+        expfilepath = "/defaultr.exp"
 
         'LOAD EXPFILE
         loadexpfile()
@@ -323,7 +323,7 @@ Partial Public Class frmciscocp
         openfile(fname)
 
         fetch_netdesfromfile(fname)
-        subint_fromfile(expfilepath)
+        subint_fromfile(fname)
         spanningtreeswmacaddr_fromfile(fname)
 
         devcoordinates_fromfile(fname)

@@ -535,7 +535,7 @@ Partial Public Class frmciscocp
         ofd.Title = "Open Exported File"
         ofd.Filter = "Exported files (*.exp)|*.exp"
         ofd.DefaultExt = ".exp"
-        ofd.InitialDirectory = gstrpath + "\user_conf\"
+        ofd.InitialDirectory = gstrpath + "/user_conf/"
         ' Returns "" when the dialog is cancelled.
         If ofd.ShowDialog() = DialogResult.OK Then
             strexpfilename = ofd.FileName
@@ -552,7 +552,7 @@ Partial Public Class frmciscocp
         sfd.Title = "Save Config As"
         sfd.Filter = "conf files (*.con)|*.con"
         sfd.FilterIndex = 1
-        sfd.InitialDirectory = gstrpath + "\user_guiconf\"
+        sfd.InitialDirectory = gstrpath + "/user_guiconf/"
         ' Nothing is written when the dialog is cancelled.
         If sfd.ShowDialog() = Windows.Forms.DialogResult.OK Then
             fs = sfd.OpenFile()

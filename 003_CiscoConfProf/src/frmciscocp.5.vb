@@ -395,7 +395,7 @@ Partial Public Class frmciscocp
         conf.DefaultExt = ".con"
 
 
-        conf.InitialDirectory = gstrpath & "\user_guiconf\"
+        conf.InitialDirectory = gstrpath & "/user_guiconf/"
 
         If conf.ShowDialog() = Windows.Forms.DialogResult.OK Then
             filename = conf.FileName

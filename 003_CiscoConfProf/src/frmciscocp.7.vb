@@ -695,12 +695,12 @@ processline:
 
             If loc1 > 0 Then
                 expfilepath = Microsoft.VisualBasic.Mid(expfilepath, loc1)
-                expfilepath = "\" & expfilepath
+                expfilepath = "/" & expfilepath
             End If
 
             If loc2 > 0 Then
                 expfilepath = Microsoft.VisualBasic.Mid(expfilepath, loc2)
-                expfilepath = "\" & expfilepath
+                expfilepath = "/" & expfilepath
             End If
 
         End If
