@@ -63,6 +63,7 @@ Partial Public Class frmciscocp
                         Exit Sub
                     End If
                     Me.Cursor = Cursors.WaitCursor
+                    proctosave_formsettings()
                     checkfor_ccpopened()
                     save_labcompleted()
                     blnlabmanual = False
@@ -177,6 +178,7 @@ Partial Public Class frmciscocp
         blnisfrunning = False
         blnbutendis = False
         blnlabmanual = False
+        procto_restoreform_settings()
         lbldate.Text = Date.Now.ToString("dddd, MMMM dd, yyyy")
 
         Timer1.Enabled = True
