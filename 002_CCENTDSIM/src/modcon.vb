@@ -699,7 +699,7 @@ Partial Module modcon
     ''' empty slot takes the typed word at the same position, so "int fa0/0" with scmds(0) =
     ''' "interface" is stored as "interface fa0/0".
     ''' </summary>
-    Private Sub proctostore_usertyped_command()
+    Friend Sub proctostore_usertyped_command()
         Dim finalcmdtst As String
         finalcmdtst = ""
         Dim respplit() As String
