@@ -258,7 +258,7 @@ Partial Module modcon
             For i = 0 To UBound(srtmp)
                 value = Len(srtmp(i))
                 If value = 4 Then
-                    ismatch = srtmp(i) Like "[a-e 0-9][a-e 0-9][a-e 0-9][a-e 0-9]"
+                    ismatch = srtmp(i) Like "[0-9A-Fa-f][0-9A-Fa-f][0-9A-Fa-f][0-9A-Fa-f]"
                     If ismatch = True Then
                         Continue For
                     Else

@@ -119,7 +119,7 @@ Partial Module modcon
                 ambcmd = True
                 Exit Sub
             ElseIf temp >= 2 And (encom = "route" Or encom = "router" And scmds(0) = "ipv6") Then
-                strsql = "SELECT * From tblsublabcmds1 WHERE command = '" & encom & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like " & cmdind & " and tblsublabcmds.ref=" & dev_used_ind & " order by tblsublabcmds1.command)"
+                strsql = "SELECT * From tblsublabcmds1 WHERE command = '" & encom & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like " & cmdind & " and tblsublabcmds.ref=" & dev_used_ind & ") order by tblsublabcmds1.command"
                 con2cmd = New OleDbCommand(strsql, modcon.con)
                 con2rec = con2cmd.ExecuteReader
                 If con2rec.HasRows Then

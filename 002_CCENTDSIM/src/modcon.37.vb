@@ -292,7 +292,7 @@ Partial Module modcon
         Next
 
         t1dtable.Rows.Clear()
-        dbadp = New OleDbDataAdapter("select * from " + rvblestble + " where Config_Variable= 'FastEthernet1_line ' ", con)
+        dbadp = New OleDbDataAdapter("select * from " + rvblestble + " where Config_Variable= 'FastEthernet1_line' ", con)
         dbadp.Fill(t1dtable)
         For Each rowa As DataRow In t1dtable.Rows
             For Each cola As DataColumn In t1dtable.Columns
@@ -304,7 +304,7 @@ Partial Module modcon
             Exit For
         Next
         t1dtable.Rows.Clear()
-        dbadp = New OleDbDataAdapter("select * from " + rvblestble + " where Config_Variable= 'FastEthernet1_prot ' ", con)
+        dbadp = New OleDbDataAdapter("select * from " + rvblestble + " where Config_Variable= 'FastEthernet1_prot' ", con)
         dbadp.Fill(t1dtable)
         For Each rowa As DataRow In t1dtable.Rows
             For Each cola As DataColumn In t1dtable.Columns

@@ -243,7 +243,7 @@ Partial Module modcon
                 Call proc_to_updatebgptbl(query_rec)
             ElseIf (scmds(0) = "route-map") Then
                 Call procto_update_routmaptbl(query_rec)
-            ElseIf (scmds(0) = "match" Or scmds(0) = "set") Then
+            ElseIf (scmds(0) = "match" Or scmds(0) = "set") And prompt <> "(config-crypto-map)#" Then
                 Call proctoupdate_routmap_match(query_rec)
             ElseIf (scmds(0) = "mpls" And scmds(1) = "ip") Then
                 Call procto_update_mplstable()
@@ -306,7 +306,9 @@ Partial Module modcon
                 Call update_syslog_table()
             ElseIf (scmds(0) = "ipv6" And scmds(1) = "route") Then
                 Call update_ipv6_staticroutetable()
-            ElseIf (scmds(0) = "no" And scmds(1) = "ipv6" And scmds(2) = "route") Then
+            ' After "no", ipv6 is matched by the placeholder <ipv6> (a keyword would make "no ip"
+            ' ambiguous), which leaves its word slot empty.
+            ElseIf (scmds(0) = "no" And scmds(1) = "" And scmds(2) = "route") Then
                 Call remove_ipv6_staticroutetable()
             ElseIf (scmds(0) = "ntp" And (scmds(1) = "master" Or scmds(1) = "server")) Then
                 Call update_ntp_details()

@@ -364,10 +364,8 @@ Partial Friend Module modcon
 
         area_id = CInt(area_cmds(1))
         If scmds(2) = "virtual-link" Then
-            ' The fourth token must be an integer for CInt. It is converted back to text for the
-            ' check.
-            dev_area_id = CInt(area_cmds(3))
-            response = virtual_link_check(area_id, CStr(dev_area_id))
+            ' The fourth token is the router id, an address, and is passed on as typed.
+            response = virtual_link_check(area_id, area_cmds(3))
         ElseIf scmds(2) = "stub" Then
             If UBound(area_cmds) = 2 Then
                 response = stub_area_enable(area_id, "S")

@@ -297,11 +297,11 @@ Partial Module modcon
                 cmdfnd = False
             End If
 
-        ElseIf scmds(0) = "encapsulation" And UCase(sp_line(1)) = "PPP" Then
+        ElseIf scmds(0) = "encapsulation" AndAlso UCase(sp_line(1)) = "PPP" Then
             If InStr(interface_type, "serial") = 0 Then
                 cmdfnd = False
             End If
-        ElseIf scmds(0) = "encapsulation" And UCase(sp_line(1)) = "HDLC" Then
+        ElseIf scmds(0) = "encapsulation" AndAlso UCase(sp_line(1)) = "HDLC" Then
             If InStr(interface_type, "serial") = 0 Then
                 cmdfnd = False
             End If
