@@ -13,9 +13,11 @@
 --   tblsublabcmds1..9: 1 word, a <PLACEHOLDER> checked by syntaxtblecheck, or end_cmd (where the
 --     command may stop), 2 stores values, 3 how many, 4-6 and 11 the names, 7 more words follow,
 --     8 reply, 9 help text.
--- A name is a Config_Variable row of routervariables (ConfigureDevice), prefixed with the
--- interface or line in use, or a column of int_det (add_int_details, router and PC interfaces).
--- col8, col10, col15 and col16 hold positions the engine skips.
+-- A name is a Config_Variable row of routervariables (ConfigureDevice), prefixed with the port,
+-- line or PC interface in use, or, on a router interface, a column of int_det (frame_map on a
+-- subinterface) (add_int_details). col8, col10, col15 and col16 hold positions the engine skips.
+-- tblevalsyntax lists the placeholders syntaxtblecheck knows; prevmodecmds the words "do" takes.
+-- The rows are grouped by family of commands, then by first word, prompt and device.
 
 CREATE TABLE tblsublabcmds (
     tbl_index LONG PRIMARY KEY,
