@@ -493,6 +493,7 @@ Partial Public Class frmciscocp
             navpanel1.Enabled = True
             trdevconf.Enabled = True
             trdevconf.ExpandAll()
+            trdevconf.Nodes(0).EnsureVisible()
         End If
     End Sub
 
