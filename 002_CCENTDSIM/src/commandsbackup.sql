@@ -725,6 +725,8 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet1_shutdown', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet1_line', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet1_prot', 'down');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('Ethernet0_ip_address', 'Unassigned');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('Ethernet0_dec_mask', 'Unassigned');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_sec_max', '1');
@@ -735,6 +737,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/1_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_sec_max', '1');
@@ -745,6 +748,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/2_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_sec_max', '1');
@@ -755,6 +759,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/3_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_sec_max', '1');
@@ -765,6 +770,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/4_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_sec_max', '1');
@@ -775,6 +781,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/5_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_sec_max', '1');
@@ -785,6 +792,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/6_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_sec_max', '1');
@@ -795,6 +803,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/7_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_sec_max', '1');
@@ -805,6 +814,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/8_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_sec_max', '1');
@@ -815,6 +825,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/9_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_sec_max', '1');
@@ -825,6 +836,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/10_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_sec_max', '1');
@@ -835,6 +847,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/11_shutdown', 'up');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_vlan', '1');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_security', 'disable');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_sec_max', '1');
@@ -845,6 +858,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_prot', 'down');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_speed', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_dtype', 'auto');
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_shutdown', 'up');
 
 -- The designer's palette (frmdesmain.2.vb). Configurable models offer WAN slots beside the
 -- default slot. image_path: a picture in the program folder.

@@ -229,9 +229,8 @@ Partial Module modcon
                 cmd = New OleDbCommand(
                     "SELECT * From tblsublabcmds WHERE command like ? and commandprompt = ? and ref = " & dev_used_ind &
                     " order by command ", con)
-                ' No wildcard is appended here, so this query matches the first word as typed
-                ' rather than as a prefix.
-                cmd.Parameters.AddWithValue("?", cmds(0))
+                ' The same prefix as the count above, so an abbreviated first word finds its row.
+                cmd.Parameters.AddWithValue("?", cmdlabel)
                 cmd.Parameters.AddWithValue("?", If(prompt, ""))
                 rsds = cmd.ExecuteReader
                 rsds.Read()
