@@ -14,7 +14,7 @@ Public Class CommandSyntaxTests
     ' Writes the lab the way the designer exports it (each device with every config_template
     ' variable at its default, then one record a routing-table row) with the named device first,
     ' and loads it as the main window does (frmciscocp loadexpfile): the console opens on it.
-    Friend Shared Sub Load(first As String)
+    Private Shared Sub Load(first As String)
         Fresh()
         Sql("DROP TABLE routervariables")
         Sql("CREATE TABLE routervariables (Config_Variable TEXT)")

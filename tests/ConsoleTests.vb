@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
-' The console window as a user types into it: each line through the window's own Enter, Tab and
-' "?" handling, on a lab loaded the way the main window loads it.
+' The console window opened from the main window on the default network, as a user types into
+' it: each line through the window's own Enter, Tab and "?" handling.
 Public Class ConsoleTests
     Private Shared Sub Type(frm As frmconsole, text As String)
         frm.txtinput.Text = text
@@ -10,36 +10,43 @@ Public Class ConsoleTests
 
     <Fact>
     Public Sub ConsoleConfiguresARouterAndAnswersEveryFlag()
-        CommandSyntaxTests.Load("R1")
+        Dim main = GuiTests.OpenMain()
+        main.cbocomumember.SelectedIndex = 0
+        main.butconsole.PerformClick()
+        Assert.False(main.butconfigure.Enabled Or main.trdevconf.Enabled)
         strconsoleres1 = ""
-        Using frm As New frmconsole
-            frm.Show()
-            Assert.Equal("R1>", frm.lblprompt.Text)
-            For Each line In {"enable", "configure terminal", "hostname R7", "interface fastethernet 0/0",
-                              "ip address 192.168.5.1 255.255.255.0", "no shutdown", "end"}
-                Type(frm, line)
-            Next
-            Assert.Equal("R7#", frm.lblprompt.Text)
-            Type(frm, "show running-config")
-            Assert.Contains("hostname R7", frm.txtoutput.Text)
-            Assert.Contains("ip address 192.168.5.1 255.255.255.0", frm.txtoutput.Text)
-            Assert.Contains("R1(config)#hostname R7", strconsoleres1)
-            Type(frm, "show history")
-            Assert.Contains("configure terminal" & vbCrLf & "hostname R7", frm.txtoutput.Text)
+        Dim frm = GuiTests.Open(Of frmconsole)()
+        Assert.Equal("R1>", frm.lblprompt.Text)
+        For Each line In {"enable", "configure terminal", "hostname R7", "interface fastethernet 0/0",
+                          "ip address 192.168.5.1 255.255.255.0", "no shutdown", "end"}
+            Type(frm, line)
+        Next
+        Assert.Equal("R7#", frm.lblprompt.Text)
+        Type(frm, "show running-config")
+        Assert.Contains("hostname R7", frm.txtoutput.Text)
+        Assert.Contains("ip address 192.168.5.1 255.255.255.0", frm.txtoutput.Text)
+        Assert.Contains("R1(config)#hostname R7", strconsoleres1)
+        Type(frm, "show history")
+        Assert.Contains("configure terminal" & vbCrLf & "hostname R7", frm.txtoutput.Text)
 
-            Type(frm, "shw run")
-            Assert.EndsWith("% Invalid input detected at '^' marker." & vbCrLf, frm.txtoutput.Text)
-            Type(frm, "ping")
-            Assert.EndsWith("% Incomplete command." & vbCrLf, frm.txtoutput.Text)
-            Type(frm, "c")
-            Assert.Contains("% Ambiguous command:  ""c""", frm.txtoutput.Text)
+        Type(frm, "shw run")
+        Assert.EndsWith("% Invalid input detected at '^' marker." & vbCrLf, frm.txtoutput.Text)
+        Type(frm, "ping")
+        Assert.EndsWith("% Incomplete command." & vbCrLf, frm.txtoutput.Text)
+        Type(frm, "c")
+        Assert.Contains("% Ambiguous command:  ""c""", frm.txtoutput.Text)
 
-            frm.txtinput.Text = "sh"
-            frm.completeline()
-            Assert.Equal("show ", frm.txtinput.Text)
-            frm.txtinput.Text = "sh "
-            frm.listhelp()
-            Assert.Contains("running-config", frm.txtoutput.Text)
-        End Using
+        frm.txtinput.Text = "sh"
+        frm.completeline()
+        Assert.Equal("show ", frm.txtinput.Text)
+        frm.txtinput.Text = "sh "
+        frm.listhelp()
+        Assert.Contains("running-config", frm.txtoutput.Text)
+
+        frm.Close()
+        Assert.False(gblnconsole)
+        GuiTests.Raise(main, "OnActivated", EventArgs.Empty)
+        Assert.True(main.butconfigure.Enabled)
+        main.Close()
     End Sub
 End Class

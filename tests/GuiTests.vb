@@ -186,7 +186,7 @@ Public Class GuiTests
     End Sub
 
     ' A fresh database and the main window as the program shows it, its Load run.
-    Private Shared Function OpenMain() As frmciscocp
+    Friend Shared Function OpenMain() As frmciscocp
         TestDb.Fresh()
         gstrpath = AppDomain.CurrentDomain.BaseDirectory
         Dim main As New frmciscocp
@@ -195,7 +195,7 @@ Public Class GuiTests
         Return main
     End Function
 
-    Private Shared Function Open(Of T As Form)() As T
+    Friend Shared Function Open(Of T As Form)() As T
         Application.DoEvents()
         Return Application.OpenForms.OfType(Of T)().Single()
     End Function
@@ -209,7 +209,7 @@ Public Class GuiTests
 
     ' Raises an event of a control the way Windows Forms does (Activated is not raised without a
     ' window manager).
-    Private Shared Sub Raise(ctl As Control, onevent As String, e As EventArgs)
+    Friend Shared Sub Raise(ctl As Control, onevent As String, e As EventArgs)
         ctl.GetType().GetMethod(onevent, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e})
         Application.DoEvents()
     End Sub

@@ -497,6 +497,24 @@ Partial Public Class frmciscocp
         End If
     End Sub
 
+    ''' <summary>
+    ''' Console: the typed command line of the chosen member. Configure and the tree stay locked while
+    ''' it is open; closing it clears gblnconsole, so that Activated frees them again.
+    ''' </summary>
+    Private Sub butconsole_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butconsole.Click
+        If blnisfrunning = False And gblnconsole = False Then
+            fetchhostnameforthe_device()
+            fetchdeviceindexfromtable()
+            gblnconsole = True
+            butconfigure.Enabled = False
+            trdevconf.Enabled = False
+            navpanel1.Enabled = False
+            Dim frmcon As New frmconsole
+            AddHandler frmcon.FormClosed, Sub() gblnconsole = False
+            frmcon.Show()
+        End If
+    End Sub
+
     Private Sub butexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butexit.Click
         ' FormClosing refuses while a task window or the console is open.
         Me.Close()
