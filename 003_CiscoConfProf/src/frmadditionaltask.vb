@@ -435,8 +435,24 @@ Public Class frmadditionaltask
         dgdeviceprop.Rows.Add()
     End Sub
 
+    ''' <summary>
+    ''' The engine keeps one password for the lines "vty 0 4" ("nill" when none is set), so the grid
+    ''' shows one row.
+    ''' </summary>
     Private Sub populate_grid_forvtylines()
+        Dim strvtypass As String = fetch_vtypass()
+        dgdeviceprop.Rows.Clear()
+        dgdeviceprop.Columns.Clear()
 
+        dgdeviceprop.Columns.Add("col1", "Line")
+        dgdeviceprop.Columns.Item(0).Width = 150
+
+        dgdeviceprop.Columns.Add("col2", "Password")
+        dgdeviceprop.Columns.Item(1).Width = 150
+
+        dgdeviceprop.Rows.Add()
+        dgdeviceprop.Rows.Item(0).Cells(0).Value = "vty 0 4"
+        dgdeviceprop.Rows.Item(0).Cells(1).Value = IIf(strvtypass = "nill", "None", strvtypass)
     End Sub
     Private Function fetch_vtypass() As String
         Dim datatbl As New DataTable
@@ -670,8 +686,7 @@ Public Class frmadditionaltask
     End Function
     Private Sub butedit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butedit.Click
 
-        ' Rows.Count is 0 only when no rows were added for the current mode, for example in "vty"
-        ' mode.
+        ' Rows.Count is 0 only when no rows were added for the current mode.
         If dgdeviceprop.Rows.Count = 0 Then
             MsgBox("Interface lis not found", , "CYDEVEX")
             Exit Sub
@@ -868,6 +883,9 @@ Public Class frmadditionaltask
             butedit.Enabled = True
             butdelete.Enabled = True
             lbldevtext.Text = "User Accounts/View"
+        ElseIf StrComp(strtemptext, "vty") = 0 Then
+            populate_grid_forvtylines()
+            lbldevtext.Text = "VTY"
         ElseIf StrComp(strtemptext, "acl") = 0 Then
             Me.Size = New Size(633, 516)
             populate_grid_for_acl()
