@@ -10,7 +10,7 @@ Partial Public Class frmciscocp
     Private Function functoret_labpath() As String
         Dim labname As String = ""
         Dim blnretvalue As Boolean = False
-        Dim labfilepath As String = gstrpath & "\load_labs.txt"
+        Dim labfilepath As String = gstrpath & "/load_labs.txt"
         Dim intcnt As Integer = 0
         Dim fname As String = ""
         Dim vartxt As String = ""
@@ -63,6 +63,7 @@ Partial Public Class frmciscocp
                         Exit Sub
                     End If
                     Me.Cursor = Cursors.WaitCursor
+                    proctosave_formsettings()
                     checkfor_ccpopened()
                     save_labcompleted()
                     blnlabmanual = False
@@ -89,7 +90,7 @@ Partial Public Class frmciscocp
     End Sub
 
     Private Sub checkfor_ccpopened()
-        Dim strfname As String = gstrpath & "\labs\netsimgui.txt"
+        Dim strfname As String = gstrpath & "/labs/netsimgui.txt"
         If File.Exists(strfname) = True Then
             File.Delete(strfname)
         End If
@@ -177,6 +178,7 @@ Partial Public Class frmciscocp
         blnisfrunning = False
         blnbutendis = False
         blnlabmanual = False
+        procto_restoreform_settings()
         lbldate.Text = Date.Now.ToString("dddd, MMMM dd, yyyy")
 
         Timer1.Enabled = True
@@ -289,8 +291,8 @@ Partial Public Class frmciscocp
 
         proctosetdeftblnametovariable()
         'INITIALISE VARS
-        ndgmpath = gstrpath & "\defaultr.jpg"
-        expfilepath = "\defaultr.exp"
+        ndgmpath = gstrpath & "/defaultr.jpg"
+        expfilepath = "/defaultr.exp"
 
         'LOAD EXPFILE
         loadexpfile()
@@ -323,7 +325,7 @@ Partial Public Class frmciscocp
         openfile(fname)
 
         fetch_netdesfromfile(fname)
-        subint_fromfile(expfilepath)
+        subint_fromfile(fname)
         spanningtreeswmacaddr_fromfile(fname)
 
         devcoordinates_fromfile(fname)

@@ -30,11 +30,13 @@ Partial Public Class frmdesmain
     ''' <summary>
     ''' Inserts the interfaces of a new switch: first the management interface that frmIPassign
     ''' and frmSwdevicestats address (todevice 'NA': it takes an address but no link), then the
-    ''' ports FastEthernet0/1 to 0/12 that the engine configures, free for links. The switch also
-    ''' gets its MAC address in switch_macaddr.
+    ''' ports of the model's default_slot, numbered from 1 (FastEthernet0/1, FastEthernet0/2, ...),
+    ''' free for links. The switch also gets its MAC address in switch_macaddr.
     ''' </summary>
     Private Sub portsadd_ip(ByVal hostname As String)
         Dim cmd As OleDbCommand
+        Dim adp As OleDbDataAdapter
+        Dim dt As New DataTable
         Dim addrec As Integer = fetch_maxindex()
         Dim strmgmtint As String = "FastEthernet1"
         If ipassign_dev = "1912" Then
@@ -42,13 +44,23 @@ Partial Public Class frmdesmain
         ElseIf ipassign_dev = "2970G-24T" Then
             strmgmtint = "GigabitEthernet1"
         End If
-        For j As Integer = 0 To 12
+        Dim ports As New List(Of String)
+        ports.Add(strmgmtint)
+        adp = New OleDbDataAdapter("SELECT [interface_info].[interface_type], [interface_info].[interface_num] FROM (device_models INNER JOIN slot_info ON [device_models].[device_index]=[slot_info].[ref]) INNER JOIN interface_info ON [slot_info].[slot_index]=[interface_info].[ref] where [device_models].[device_model] = ? and [slot_info].[slot_number] = 'default_slot' ", con)
+        adp.SelectCommand.Parameters.AddWithValue("@model", If(ipassign_dev, ""))
+        adp.Fill(dt)
+        For Each portrow As DataRow In dt.Rows
+            For j As Integer = 1 To portrow(1)
+                ports.Add(portrow(0) & "0/" & j)
+            Next
+        Next
+        For Each strport As String In ports
             addrec += 1
             cmd = New OleDbCommand("INSERT into ip (interfacetype,hostname,int_category,ip_index,todevice) values(?, ?, 'Ethernet', ?, ?)", con)
-            cmd.Parameters.AddWithValue("@interfacetype", If(j = 0, strmgmtint, "FastEthernet0/" & j))
+            cmd.Parameters.AddWithValue("@interfacetype", strport)
             cmd.Parameters.AddWithValue("@hostname", If(hostname, ""))
             cmd.Parameters.AddWithValue("@ip_index", addrec)
-            cmd.Parameters.AddWithValue("@todevice", If(j = 0, "NA", "UA"))
+            cmd.Parameters.AddWithValue("@todevice", If(strport = strmgmtint, "NA", "UA"))
             cmd.ExecuteNonQuery()
         Next
         cmd = New OleDbCommand("INSERT into switch_macaddr (dev_name,mac_addr) values(?, ?)", con)
