@@ -41,6 +41,7 @@ Public Class DesignerTests
         Next
         des.ModNwDes.gstrpath = folder
         des.ModNwDes.procto_accdatabase()
+        If Directory.Exists(Path.Combine(folder, "user_conf")) Then Directory.Delete(Path.Combine(folder, "user_conf"), True)
         Directory.CreateDirectory(Path.Combine(folder, "user_conf"))
         Directory.CreateDirectory(Path.Combine(folder, "labs"))
         AddHandler answerer.Tick, AddressOf AnswerModal
@@ -200,14 +201,14 @@ Public Class DesignerTests
                End Sub)
     End Sub
 
-    ''' <summary>A 2501 router R1 at (60,60) and a PC PC1 at (300,200), each with an address.</summary>
+    ''' <summary>A 2501 router R1 at (60,60) and a PC PC1 at (300,150), each with an address.</summary>
     Private Sub RouterAndPc()
         Reply("R1")
         Address("10.0.0.1", "255.0.0.0")
         Drop("2501", 60, 60)
         Reply("PC1")
         Address("10.0.0.2", "255.0.0.0")
-        Drop("PC", 300, 200)
+        Drop("PC", 300, 150)
     End Sub
 
     ''' <summary>Connects R1 Ethernet0 to PC1 Ethernet0 with an Ethernet cable.</summary>
@@ -215,8 +216,24 @@ Public Class DesignerTests
         Choose("Ethernet0", "OK")
         Drop("Ethernet", 70, 70)
         Choose("Ethernet0", "OK")
-        Click(310, 210)
+        Click(310, 160)
     End Sub
+
+    ''' <summary>Right-clicks a device and chooses an item of its popup menu.</summary>
+    Private Sub Popup(ByVal x As Integer, ByVal y As Integer, ByVal item As ToolStripMenuItem)
+        Click(x, y, 3)
+        f.popupmenu.Close()
+        item.PerformClick()
+        Pump()
+    End Sub
+
+    ''' <summary>The colour of the canvas, as drawn, at a point.</summary>
+    Private Function Drawn(ByVal x As Integer, ByVal y As Integer) As Color
+        Using bmp As New Bitmap(f.picnetwork.Width, f.picnetwork.Height)
+            f.picnetwork.DrawToBitmap(bmp, f.picnetwork.ClientRectangle)
+            Return bmp.GetPixel(x, y)
+        End Using
+    End Function
 
     <Fact>
     Public Sub OpenTheDesignerWithAnEmptyCanvas()
@@ -260,5 +277,212 @@ Public Class DesignerTests
         Assert.Equal(13, Rows("select * from ip where hostname='SW1'").Count)
         Assert.Single(Rows("select * from switch_macaddr where dev_name='SW1'"))
         Assert.Equal({"Ethernet0|10.0.0.2"}, Rows("select interfacetype,ipadd from ip where hostname='PC1'"))
+    End Sub
+
+    <Fact>
+    Public Sub ConnectTwoDevicesThenMoveOne()
+        RouterAndPc()
+        Connect()
+
+        Assert.Equal({"R1|Ethernet0|PC1|Ethernet0|1", "PC1|Ethernet0|R1|Ethernet0|1"},
+                     Rows("select hostname,interfacetype,todevice,tointerface,lineno from ip where connected = 1"))
+        Assert.Equal({"PC1|False|True|1|Ethernet0", "R1|True|False|1|Ethernet0"}, Rows("select * from linestart_endx"))
+        Dim line = f.Line1(0)
+        Assert.Equal(New Point(70, 70), New Point(line.X1, line.Y1))
+        Assert.Equal(Color.Black.ToArgb(), Drawn((line.X1 + line.X2) \ 2, (line.Y1 + line.Y2) \ 2).ToArgb())
+
+        Mouse(OnCanvas(310, 160), OnCanvas(420, 100))
+        Assert.Equal({"R1|60|60", "PC1|420|100"}, Rows("select hostname,xpos,ypos from devicenames"))
+        Assert.Equal(New Point(425, 105), New Point(line.X2, line.Y2))
+    End Sub
+
+    <Fact>
+    Public Sub DevicePropertiesOfARouterAndASwitch()
+        RouterAndPc()
+        Connect()
+        Reply("SW1")
+        Address("10.0.0.9", "255.0.0.0")
+        Drop("2950", 200, 60)
+        Dim shown As New List(Of String)
+        Answer(Sub(dlg)
+                   Dim frm = CType(dlg, des.frmdevicestats)
+                   shown.AddRange(frm.lstConnections.Items.Cast(Of String))
+                   frm.cmdclose.PerformClick()
+               End Sub)
+        Popup(310, 160, f.mnudevprop)
+        Answer(Sub(dlg)
+                   Dim frm = CType(dlg, des.frmSwdevicestats)
+                   shown.Add(frm.txtipadd.Text)
+                   shown.Add(frm.lstports.Items.Count & " ports")
+                   frm.cmdclose.PerformClick()
+               End Sub)
+        Popup(210, 70, f.mnudevprop)
+        Assert.Equal({"R1,Ethernet0", "10.0.0.9", "12 ports"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveAFrameRelaySubInterfaceLinkFromTheDeviceProperties()
+        Reply("R1")
+        Address("10.0.0.1", "255.0.0.0")
+        Drop("2501", 60, 60)
+        Reply("R2")
+        Address("10.0.0.2", "255.0.0.0")
+        Drop("2501", 300, 150)
+        Choose("Serial0", "OK")
+        Drop("Frame Relay", 70, 70)
+        Choose("Serial0", "OK")
+        Click(310, 160)
+        Assert.Equal({"1|R2|Serial0|1|1", "1|R1|Serial0|1|1"}, Rows("select sun_int_num,todevice,tointerface,lineno,to_sub_int_num from sub_int_det"))
+        Assert.Equal({"R1|Serial0|", "R2|Serial0|"}, Rows("select hostname,interfacetype,todevice from ip where connected = 1"))
+
+        Answer(Sub(dlg)
+                   Dim frm = CType(dlg, des.frmdevicestats)
+                   Dim item As Rectangle = frm.lstInterfaces.GetItemRectangle(frm.lstInterfaces.Items.IndexOf("Serial0"))
+                   Dim p As Point = frm.lstInterfaces.PointToScreen(item.Location + New Size(5, 5))
+                   Answer(Sub(subint)
+                              Dim frmsub = CType(subint, des.frmSubintProp)
+                              frmsub.lstintname.SelectedIndex = 0
+                              Press("OK")
+                              frmsub.cmdremove.PerformClick()
+                              frmsub.cmdclose.PerformClick()
+                              frm.cmdclose.PerformClick()
+                          End Sub)
+                   Mouse(p, p)
+               End Sub)
+        Popup(70, 70, f.mnudevprop)
+
+        Assert.Empty(Rows("select * from sub_int_det"))
+        Assert.Empty(Rows("select * from ip where connected = 1"))
+        Assert.False(f.Line1(0).Visible)
+        Assert.Equal(0, des.ModNwDes.ln)
+    End Sub
+
+    <Fact>
+    Public Sub DeviceModelInformationAndItsEnlargedImage()
+        Reply("R1")
+        Address("10.0.0.1", "255.0.0.0")
+        Drop("2501", 60, 60)
+        Assert.Equal("Model: 2501(End of Date)" & vbCrLf & "Access router: 1 Ethernet, 2 Serial", f.lblnetworkdes.Text)
+        Assert.NotNull(f.picdevmodel.Image)
+        Dim enlarged As Size
+        Answer(Sub(dlg)
+                   enlarged = CType(dlg, des.frmimageresize).picBox.Image.Size
+                   dlg.Close()
+               End Sub)
+        Dim p As Point = f.picdevmodel.PointToScreen(New Point(20, 20))
+        Dim done As Boolean = False
+        Dim x As New Thread(Sub()
+                                Dim d As IntPtr = XOpenDisplay(IntPtr.Zero)
+                                XTestFakeMotionEvent(d, 0, p.X, p.Y, 0)
+                                For i As Integer = 1 To 2
+                                    XTestFakeButtonEvent(d, 1, 1, 50)
+                                    XTestFakeButtonEvent(d, 1, 0, 50)
+                                Next
+                                XCloseDisplay(d)
+                                done = True
+                            End Sub)
+        x.Start()
+        While Not done
+            Application.DoEvents()
+        End While
+        Pump()
+        Assert.Equal(New Size(240, 120), enlarged)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveAConnection()
+        RouterAndPc()
+        Connect()
+        Choose("Ethernet0", "Remove")
+        Press("OK")
+        Popup(70, 70, f.mnuremcon)
+        Assert.Empty(Rows("select * from ip where connected = 1 or lineno <> 0"))
+        Assert.Empty(Rows("select * from linestart_endx"))
+        Assert.Equal(0, des.ModNwDes.ln)
+        Assert.False(f.Line1(0).Visible)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveADeviceWithItsConnection()
+        RouterAndPc()
+        Connect()
+        Press("Yes")
+        Press("OK")
+        Popup(310, 160, f.mnuremdev)
+        Assert.Equal({"R1"}, Rows("select hostname from devicenames"))
+        Assert.Equal({"R1"}, Rows("select distinct hostname from ip"))
+        Assert.Empty(Rows("select * from ip where connected = 1"))
+        Assert.Equal(0, des.ModNwDes.ln)
+    End Sub
+
+    <Fact>
+    Public Sub SaveADesignStartANewOneAndOpenTheSavedOne()
+        RouterAndPc()
+        Connect()
+        Dim devices = Rows("select * from devicenames")
+        Dim interfaces = Rows("select hostname,interfacetype,connected,todevice,tointerface,lineno,label_x,label_y,ip_index from ip")
+        Dim addresses = Rows("select hostname,ipadd,maskadd from ip where ipadd <> ''")
+        Dim ends = Rows("select * from linestart_endx")
+        FileName("lab1.dgm")
+        Press("OK")
+        f.cmdsaveconf.PerformClick()
+        Pump()
+        f.mnunew.PerformClick()
+        Assert.Empty(Rows("select * from devicenames"))
+        Assert.Equal(0, des.ModNwDes.ln)
+
+        FileName("lab1.dgm")
+        f.cmdopenconffile.PerformClick()
+        Pump()
+        Assert.Equal(devices, Rows("select * from devicenames"))
+        Assert.Equal(interfaces, Rows("select hostname,interfacetype,connected,todevice,tointerface,lineno,label_x,label_y,ip_index from ip"))
+        ' An address left empty comes back from the file as UA (unassigned).
+        Assert.Equal(addresses, Rows("select hostname,ipadd,maskadd from ip where ipadd <> 'UA'"))
+        Assert.Equal(ends, Rows("select * from linestart_endx"))
+        Assert.Equal(1, des.ModNwDes.ln)
+        Assert.Equal(New Point(70, 70), New Point(f.Line1(0).X1, f.Line1(0).Y1))
+    End Sub
+
+    <Fact>
+    Public Sub ExportTheConfigurationAndThePictureOfTheNetwork()
+        RouterAndPc()
+        Connect()
+        f.txtnetlabel.Text = "Lab one"
+        f.txtnetdes.Text = "Two hosts"
+        FileName("lab1.exp")
+        f.cmdexpconf.PerformClick()
+        Pump()
+        Dim exp As String() = File.ReadAllLines(Path.Combine(folder, "user_conf", "lab1.exp"))
+        Assert.Contains("<2501>", exp)
+        Assert.Contains("[PC1]", exp)
+        Assert.Contains("Two hosts#Lab one", exp)
+        Assert.Contains("<dev_coordinates>", exp)
+        Using jpg As New Bitmap(Path.Combine(folder, "user_conf", "lab1.jpg"))
+            Dim line = f.Line1(0)
+            Assert.True(jpg.GetPixel((line.X1 + line.X2) \ 2, (line.Y1 + line.Y2) \ 2).GetBrightness() < 0.5)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitWithoutSavingClearsTheDesign()
+        RouterAndPc()
+        Press("No")
+        f.cmdexit.PerformClick()
+        Pump()
+        Assert.True(f.IsDisposed)
+        Assert.Empty(Rows("select * from devicenames"))
+        Assert.Empty(Directory.GetFiles(Path.Combine(folder, "user_conf"), "*.dgm"))
+    End Sub
+
+    <Fact>
+    Public Sub ExitWithSavingWritesTheDesign()
+        RouterAndPc()
+        Press("Yes")
+        FileName("exit.dgm")
+        f.mnuexit.PerformClick()
+        Pump()
+        Assert.True(f.IsDisposed)
+        Assert.Empty(Rows("select * from devicenames"))
+        Assert.Contains("[PC1]", File.ReadAllLines(Path.Combine(folder, "user_conf", "exit.dgm")))
     End Sub
 End Class
