@@ -201,7 +201,7 @@ Public Class GuiTests
     End Function
 
     ' A click on the task of the tree, as the TreeView reports it.
-    Private Shared Sub ClickNode(main As frmciscocp, text As String)
+    Friend Shared Sub ClickNode(main As frmciscocp, text As String)
         Dim node = main.trdevconf.Nodes.Cast(Of TreeNode)().SelectMany(Function(p) p.Nodes.Cast(Of TreeNode)()).Single(Function(n) n.Text = text)
         Raise(main.trdevconf, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0))
         Application.DoEvents()
@@ -215,7 +215,7 @@ Public Class GuiTests
     End Sub
 
     ''' <summary>Runs act, answering each message box it shows; returns their texts.</summary>
-    Private Shared Function Answering(act As Action) As List(Of String)
+    Friend Shared Function Answering(act As Action) As List(Of String)
         Dim texts As New List(Of String)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()

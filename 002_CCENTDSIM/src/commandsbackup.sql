@@ -1032,3 +1032,16 @@ INSERT INTO Protocols (Prot_name, Prot_num) VALUES ('UUCP', 540);
 INSERT INTO Protocol_match (match_id, trans_prot, app_command) VALUES (1, 'icmp', 'ping');
 INSERT INTO Protocol_match (match_id, trans_prot, app_command) VALUES (2, 'tcp', 'telnet');
 INSERT INTO Protocol_match (match_id, trans_prot, app_command) VALUES (3, 'udp', 'traceroute');
+
+-- The lab BranchLAN on the default network (defaultr.exp): R1 is named Branch1 and gets a LAN on
+-- FastEthernet0/1, static routes join it to R3's LAN, and R2 saves its configuration. corans is
+-- the text a task window compares: the host name (frmdevproperties), interface#address#mask
+-- (frminterfacefeatureedit), prefix#mask#next hop (frmipstaticroute), the command (main window).
+INSERT INTO Lab_GUIExercises (labind, lab_name, lab_description) VALUES (1, 'BranchLAN', 'Branch LAN on R1, routed to the LAN of R3');
+INSERT INTO Lab_GUIAnswers (labind, devname, labsuccess) VALUES (1, 'R1', 0);
+INSERT INTO Lab_GUIAnswers (labind, devname, labsuccess) VALUES (1, 'R2', 0);
+INSERT INTO LabGUI_CorAnswers (labind, devname, question, corans, userans, answer_type) VALUES (1, 'R1', 'hostname', 'Branch1', 0, 'hostname');
+INSERT INTO LabGUI_CorAnswers (labind, devname, question, corans, userans, answer_type) VALUES (1, 'R1', 'FastEthernet0/1', 'FastEthernet0/1#192.168.10.1#255.255.255.0', 0, 'staticipadd');
+INSERT INTO LabGUI_CorAnswers (labind, devname, question, corans, userans, answer_type) VALUES (1, 'R1', 'ip route', '192.168.3.0#255.255.255.0#10.0.0.2', 0, 'staticroute');
+INSERT INTO LabGUI_CorAnswers (labind, devname, question, corans, userans, answer_type) VALUES (1, 'R2', 'ip route', '192.168.10.0#255.255.255.0#10.0.0.1', 0, 'staticroute');
+INSERT INTO LabGUI_CorAnswers (labind, devname, question, corans, userans, answer_type) VALUES (1, 'R2', 'copy running-config startup-config', 'copy running-config startup-config', 0, 'command');

@@ -398,7 +398,7 @@ Partial Class frmciscocp
         'lbllabsteps
         '
         Me.lbllabsteps.AutoSize = True
-        Me.lbllabsteps.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lbllabsteps.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lbllabsteps.Location = New System.Drawing.Point(8, 16)
         Me.lbllabsteps.Name = "lbllabsteps"
         Me.lbllabsteps.TabIndex = 0

@@ -404,6 +404,7 @@ Partial Public Class frmciscocp
                 txtincsteps(j).Left = txtlabsteps(j).Left
             End If
             txtlabsteps(i).Visible = True
+            txtincsteps(j).Visible = True
             i = i + 1
             j = j + 1
             tot = cnt
@@ -481,6 +482,27 @@ Partial Public Class frmciscocp
         End If
         Return res
     End Function
+
+    ''' <summary>
+    ''' Lab manual: the document that load_labs.txt names for the lab, opened in the desktop's viewer
+    ''' for its type. For a lab the file does not name, or no lab, functoret_labpath gives "" and
+    ''' has said that this version doesn't support the lab.
+    ''' </summary>
+    Private Sub butlabmanual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butlabmanual.Click
+        Dim strlabpath As String = functoret_labpath()
+        If strlabpath = "" Then Exit Sub
+        strlabpath = gstrpath & "/" & strlabpath
+        Try
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & strlabpath & """")
+            Else
+                Process.Start(strlabpath)
+            End If
+            blnlabmanual = True
+        Catch ex As Exception
+            MsgBox("No viewer opened the lab manual " & strlabpath & " (" & ex.Message & ")", MsgBoxStyle.Information, "CYDEVEX")
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Configure: the chosen member becomes the device in use and the task tree opens, unless a task

@@ -29,7 +29,26 @@ Module modgui
     Sub Main()
         gstrpath = App_path()
         procto_accdatabase()
+        ' A lab named on the command line is the lab of this session; without one there is none.
+        If Environment.GetCommandLineArgs().Length > 1 Then procto_loadlab(Environment.GetCommandLineArgs()(1))
         Application.Run(New frmciscocp)
+    End Sub
+
+    ''' <summary>
+    ''' Makes the lab that Lab_GUIExercises holds under strlabname the current one: its index into
+    ''' gintlabind and its name into lab_name. A name that no lab has leaves no lab.
+    ''' </summary>
+    Public Sub procto_loadlab(ByVal strlabname As String)
+        Dim cmd As New OleDbCommand("select labind, lab_name from Lab_GUIExercises where lab_name=?", con)
+        cmd.Parameters.AddWithValue("lab_name", strlabname)
+        Dim dr As OleDbDataReader = cmd.ExecuteReader()
+        If dr.Read() Then
+            gintlabind = dr(0)
+            lab_name = dr(1)
+        Else
+            MsgBox("This version doesn't support this lab", MsgBoxStyle.Information)
+        End If
+        dr.Close()
     End Sub
 
     ''' <summary>
