@@ -321,7 +321,7 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
-    Public Sub RemoveAFrameRelaySubInterfaceLinkFromTheDeviceProperties()
+    Public Sub FrameRelayLinkFollowsItsDeviceAndIsRemovedFromTheDeviceProperties()
         Reply("R1")
         Address("10.0.0.1", "255.0.0.0")
         Drop("2501", 60, 60)
@@ -334,6 +334,8 @@ Public Class DesignerTests
         Click(310, 160)
         Assert.Equal({"1|R2|Serial0|1|1", "1|R1|Serial0|1|1"}, Rows("select sun_int_num,todevice,tointerface,lineno,to_sub_int_num from sub_int_det"))
         Assert.Equal({"R1|Serial0|", "R2|Serial0|"}, Rows("select hostname,interfacetype,todevice from ip where connected = 1"))
+        Mouse(OnCanvas(310, 160), OnCanvas(420, 100))
+        Assert.Equal(New Point(425, 105), New Point(f.Line1(0).X2, f.Line1(0).Y2))
 
         Answer(Sub(dlg)
                    Dim frm = CType(dlg, des.frmdevicestats)

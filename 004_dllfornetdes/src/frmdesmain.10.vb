@@ -150,9 +150,9 @@ Partial Public Class frmdesmain
         cmdread.Parameters.AddWithValue("@todevice", If(devicenet, ""))
         readerobj = cmdread.ExecuteReader()
         Do While readerobj.Read
-            linestart = readerobj(4)
-            lineno = readerobj(5)
-            endpos = readerobj(6)
+            linestart = readerobj(3)
+            lineno = readerobj(4)
+            endpos = readerobj(5)
 
             Dim lne As String = fetch_linestartx_endx(linestart)
             If lne = "s" Then
@@ -210,8 +210,8 @@ Partial Public Class frmdesmain
                 readerobj.Read()
                 frame_connection = True
                 ipindex = readerobj(0)
-                ipfromdb = readerobj(15)
-                subnetfromdb = readerobj(16)
+                ipfromdb = readerobj(14)
+                subnetfromdb = readerobj(15)
             End If
             readerobj.Close()
         End If
@@ -250,8 +250,8 @@ Partial Public Class frmdesmain
             If readerobj.HasRows Then
                 readerobj.Read()
                 ipindex = readerobj(0)
-                ipfromdb = readerobj(15)
-                subnetfromdb = readerobj(16)
+                ipfromdb = readerobj(14)
+                subnetfromdb = readerobj(15)
                 readerobj.Close()
             End If
         End If
