@@ -119,7 +119,7 @@ Public Class frmIPassign
         If validate_data() = False Then
             Return
         End If
-        If ipassign_dev <> "2950" And ipassign_dev <> "1912" And ipassign_dev <> "2960-24TT-L" And ipassign_dev <> "2960-8TC-L" And ipassign_dev <> "2960S-24PS-L" Then
+        If ipassign_dev <> "2950" And ipassign_dev <> "1912" And ipassign_dev <> "2960-24TT-L" And ipassign_dev <> "2960-8TC-L" And ipassign_dev <> "2970G-24T" And ipassign_dev <> "2960S-24PS-L" Then
             strintname = lblintname.Text
             Dim com As OleDb.OleDbCommand
             Dim ds As OleDb.OleDbDataReader
@@ -146,6 +146,8 @@ Public Class frmIPassign
             strintname = "FastEthernet1"
         ElseIf ipassign_dev = "2960S-24PS-L" Then
             strintname = "FastEthernet1"
+        ElseIf ipassign_dev = "2970G-24T" Then
+            strintname = "GigabitEthernet1"
         End If
 
         stripadd = txtipaddress.Text
@@ -183,7 +185,7 @@ Public Class frmIPassign
         update_ip_table(stripadd, strmaskadd, strintname)
         txtipaddress.Text = ""
         txtmaskaddress.Text = ""
-        If ipassign_dev <> "2950" And ipassign_dev <> "1912" And ipassign_dev <> "2960-24TT-L" And ipassign_dev <> "2960-8TC-L" And ipassign_dev <> "2960S-24PS-L" Then
+        If ipassign_dev <> "2950" And ipassign_dev <> "1912" And ipassign_dev <> "2960-24TT-L" And ipassign_dev <> "2960-8TC-L" And ipassign_dev <> "2970G-24T" And ipassign_dev <> "2960S-24PS-L" Then
             If lstipaddress.Items(list_sel_index) <> "" Then
                 lstipaddress.Items.Remove(list_sel_index)
             End If
