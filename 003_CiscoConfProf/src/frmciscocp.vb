@@ -537,6 +537,17 @@ Partial Public Class frmciscocp
         End If
     End Sub
 
+    ''' <summary>
+    ''' Network Diagram: the network designer, on the program folder and its database. The network
+    ''' it exports to user_conf/ is what Open Exported File loads.
+    ''' </summary>
+    Private Sub cmdnetwdgm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdnetwdgm.Click
+        dllfornetdes.ModNwDes.gstrpath = gstrpath
+        dllfornetdes.ModNwDes.procto_accdatabase()
+        Dim frmdes As New dllfornetdes.frmdesmain
+        frmdes.Show()
+    End Sub
+
     Private Sub butexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butexit.Click
         ' FormClosing refuses while a task window or the console is open.
         Me.Close()
