@@ -458,6 +458,9 @@ Partial Public Class frmciscocp
             ' gblnopenexp is set only after every step above has completed.
             gblnopenexp = True
             ProgressBar1.Visible = False
+            ' Windows activates this window again when the file dialog closes, and Activated lists
+            ' the loaded network's members; Mono does not, so it runs here.
+            frmciscocp_Activated(Me, EventArgs.Empty)
         End If
 
     End Sub

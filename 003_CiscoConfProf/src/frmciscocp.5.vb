@@ -374,6 +374,8 @@ Partial Public Class frmciscocp
             End If
 
             MsgBox("Configuration loaded successfully")
+            ' As after Open Exported File: Activated lists the loaded network's members.
+            frmciscocp_Activated(Me, EventArgs.Empty)
 
         End If
 

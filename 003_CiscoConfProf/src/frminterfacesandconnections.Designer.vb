@@ -159,6 +159,7 @@ Partial Class frminterfacesandconnections
         '
         'picrouterdgm
         '
+        Me.picrouterdgm.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.picrouterdgm.Location = New System.Drawing.Point(19, 52)
         Me.picrouterdgm.Name = "picrouterdgm"
         Me.picrouterdgm.Size = New System.Drawing.Size(135, 83)
