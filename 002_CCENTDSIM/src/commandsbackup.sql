@@ -166,7 +166,7 @@ CREATE TABLE ospf_dev (
   virtual_link YESNO DEFAULT 0,
   transit_area LONG DEFAULT 0,
   vlink_to_router TEXT COLLATE NOCASE DEFAULT 'UA',
-  spare TEXT COLLATE NOCASE
+  spare TEXT COLLATE NOCASE DEFAULT ''
 );
 CREATE TABLE ospf_ip (
   nw_protocol TEXT COLLATE NOCASE DEFAULT 'd',
