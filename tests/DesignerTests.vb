@@ -466,6 +466,50 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub NetworkDiagramOfTheMainWindowExportsANetworkThatLoadsBack()
+        ' The main window on the program folder, and the designer its Network Diagram opens.
+        For Each file1 As String In {"defaultr.exp", "defaultr.jpg"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file1), Path.Combine(folder, file1), True)
+        Next
+        gstrpath = folder
+        Dim main As New frmciscocp
+        answered.Add(main)
+        main.Show()
+        Pump()
+        f.Dispose()
+        main.cmdnetwdgm.PerformClick()
+        f = Application.OpenForms.OfType(Of des.frmdesmain)().Single()
+        f.Location = New Point(0, 0)
+        f.treDevices.ExpandAll()
+        Pump()
+        RouterAndPc()
+        Connect()
+        f.txtnetlabel.Text = "Lab one"
+        f.txtnetdes.Text = "Two hosts"
+        FileName("net.exp")
+        f.cmdexpconf.PerformClick()
+        Press("No")
+        f.cmdexit.PerformClick()
+        Pump()
+
+        main.butconfigure.PerformClick()
+        FileName("net.exp")
+        GuiTests.ClickNode(main, "Open Exported File")
+        Pump()
+        Assert.Equal({"R1", "PC1"}, main.cbocomumember.Items.Cast(Of String)())
+        prompt = "#"
+        query_rec = "show ip interface brief"
+        buffer1 = ""
+        commandcheck1()
+        Assert.Contains("10.0.0.1", buffer1)
+        answerer.Stop()
+        GuiTests.ClickNode(main, "Interface and Connections")
+        Assert.Equal(Path.Combine(folder, "user_conf", "net.jpg"), GuiTests.Open(Of frminterfacesandconnections)().picrouterdgm.ImageLocation)
+        blnisfrunning = False
+        main.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ExitWithoutSavingClearsTheDesign()
         RouterAndPc()
         Press("No")
