@@ -34,7 +34,8 @@ Public Class frmaclassociateinterface
         End If
         rs.Close()
         cbointerface.Items.Clear()
-        cmd = New OleDbCommand("select * from " & riptbl & " where ref=" & valref, con)
+        cmd = New OleDbCommand("select * from " & riptbl & " where ref=?", con)
+        cmd.Parameters.AddWithValue("@ref", valref)
         rs = cmd.ExecuteReader()
         While rs.Read()
             cbointerface.Items.Add(functocheck_waninterfaces(rs.Item(2)))

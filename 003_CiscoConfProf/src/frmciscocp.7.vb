@@ -797,6 +797,7 @@ processline:
         Dim fldtype() As String
         Dim recline As String
         Dim values As String = ""
+        Dim fldvalues As New List(Of Object)
 
         If System.IO.File.Exists(fname) Then
 
@@ -826,11 +827,24 @@ processline:
                     values = Microsoft.VisualBasic.Left(values, Len(values) - 1)
                     fl = "insert into nat_pool(" & ft & ") values(" & values & ")"
                     ocmd = New OleDbCommand(fl, con)
+                    For Each fldvalue As Object In fldvalues
+                        ocmd.Parameters.AddWithValue("?", fldvalue)
+                    Next
                     ocmd.ExecuteNonQuery()
                     values = ""
+                    fldvalues.Clear()
                     j = 0
                 Else
-                    values = values & configstr(recline, fldtype(j)) & ","
+                    ' One ? a value, read as configstr reads it for its column's type.
+                    values = values & "?,"
+                    Select Case fldtype(j)
+                        Case "System.Int32"
+                            fldvalues.Add(CInt(Val(recline)))
+                        Case "System.Boolean"
+                            fldvalues.Add(CBool(recline))
+                        Case Else
+                            fldvalues.Add(recline)
+                    End Select
                     j = j + 1
                 End If
             Loop
