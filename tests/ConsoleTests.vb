@@ -42,6 +42,10 @@ Public Class ConsoleTests
         frm.txtinput.Text = "sh "
         frm.listhelp()
         Assert.Contains("running-config", frm.txtoutput.Text)
+        Type(frm, "configure terminal")
+        frm.txtinput.Text = "interface fastethernet "
+        frm.listhelp()
+        Assert.Contains("<SLOT_NUMBER1>/<PORT_NUMBER1>.<SUBINT_NUM1> ", frm.txtoutput.Text)
 
         frm.Close()
         Assert.False(gblnconsole)

@@ -279,9 +279,8 @@ Partial Module modcon
                 qry = "carriage return"
             End If
             ' Pads the name to 40 characters so descriptions line up; an 8-character name gets 32
-            ' spaces. Space raises an error on a negative count, so names longer than 40
-            ' characters cannot be listed.
-            label = label & vbNewLine & qry & Space(40 - Len(qry)) & ignoreword
+            ' spaces, and a name of 40 characters or more one space.
+            label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
         ' With no matching rows wfs1 stays False and the help shows only the heading.
@@ -324,7 +323,7 @@ Partial Module modcon
             If qry = "end_cmd" Then
                 qry = "carriage return"
             End If
-            label = label & vbNewLine & qry & Space(40 - Len(qry)) & ignoreword
+            label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
         ' cmdlevel >= 2 guarantees cmds(3) exists before checkinlevel4 reads it.
@@ -361,7 +360,7 @@ Partial Module modcon
             wfs11 = ss(7)
             tblind(3) = ss(0)
             If qry = "end_cmd" Then qry = "carriage return"
-            label = label & vbNewLine & qry & Space(40 - Len(qry)) & ignoreword
+            label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
         If wfs11 = True And cmdlevel >= 3 Then
@@ -399,7 +398,7 @@ Partial Module modcon
             If qry = "end_cmd" Then
                 qry = "carriage return"
             End If
-            label = label & vbNewLine & qry & Space(40 - Len(qry)) & ignoreword
+            label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
 
@@ -439,7 +438,7 @@ Partial Module modcon
             If qry = "end_cmd" Then
                 qry = "carriage return"
             End If
-            label = label & vbNewLine & qry & Space(40 - Len(qry)) & ignoreword
+            label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
         If wfs11 = True And cmdlevel >= 5 Then
@@ -480,7 +479,7 @@ Partial Module modcon
             If qry = "end_cmd" Then
                 qry = "carriage return"
             End If
-            label = label & vbNewLine & qry & Space(40 - Len(qry)) & ignoreword
+            label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
         If wfs11 = True And cmdlevel >= 6 Then

@@ -34,7 +34,7 @@ Partial Module modcon
             If command = "end_cmd" Then
                 command = "carriage return"
             End If
-            helptext = helptext & vbCrLf & command & Space(40 - Len(command)) & cmddesc
+            helptext = helptext & vbCrLf & command & Space(Math.Max(1, 40 - Len(command))) & cmddesc
         End While
         dbrd.Close()
         If nextlevel And cmdlevel >= 7 Then
@@ -75,7 +75,7 @@ Partial Module modcon
             If command = "end_cmd" Then
                 command = "carriage return"
             End If
-            helptext = helptext & vbCrLf & command & Space(40 - Len(command)) & cmddesc
+            helptext = helptext & vbCrLf & command & Space(Math.Max(1, 40 - Len(command))) & cmddesc
         End While
         dbrd.Close()
         If nextlevel And cmdlevel >= 8 Then
@@ -117,7 +117,7 @@ Partial Module modcon
             If command = "end_cmd" Then
                 command = "carriage return"
             End If
-            helptext = helptext & vbCrLf & command & Space(40 - Len(command)) & cmddesc
+            helptext = helptext & vbCrLf & command & Space(Math.Max(1, 40 - Len(command))) & cmddesc
         End While
         dbrd.Close()
         outputdisp = True
