@@ -504,7 +504,9 @@ Public Class DesignerTests
         Assert.Contains("10.0.0.1", buffer1)
         answerer.Stop()
         GuiTests.ClickNode(main, "Interface and Connections")
-        Assert.Equal(Path.Combine(folder, "user_conf", "net.jpg"), GuiTests.Open(Of frminterfacesandconnections)().picrouterdgm.ImageLocation)
+        Dim connections As frminterfacesandconnections = GuiTests.Open(Of frminterfacesandconnections)()
+        Assert.Equal(Path.Combine(folder, "user_conf", "net.jpg"), connections.picrouterdgm.ImageLocation)
+        connections.Dispose()
         blnisfrunning = False
         main.Dispose()
     End Sub
