@@ -53,4 +53,27 @@ Public Class ConsoleTests
         Assert.True(main.butconfigure.Enabled)
         main.Close()
     End Sub
+
+    <Fact>
+    Public Sub TelnetAsksForTheVtyPasswordOfTheFarRouter()
+        Dim main = GuiTests.OpenMain()
+        For Each member In {1, 0}
+            main.cbocomumember.SelectedIndex = member
+            main.butconsole.PerformClick()
+            Dim frm = GuiTests.Open(Of frmconsole)()
+            For Each line In {"enable", "configure terminal", "interface serial 0/0", "no shutdown", "exit", "line vty 0 4", "password cisco", "end"}
+                Type(frm, line)
+            Next
+            If member = 0 Then
+                Type(frm, "telnet 10.0.0.2")
+                Assert.Equal("password:", frm.lblprompt.Text)
+                Type(frm, "wrong")
+                Assert.EndsWith("% Bad passwords" & vbCrLf, frm.txtoutput.Text)
+                Type(frm, "cisco")
+                Assert.Equal("R2#", frm.lblprompt.Text)
+            End If
+            frm.Close()
+        Next
+        main.Close()
+    End Sub
 End Class

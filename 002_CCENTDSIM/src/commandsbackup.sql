@@ -689,6 +689,9 @@ CREATE TABLE linestart_endx (
 );
 
 -- Per-device settings and their initial values ('nill' = not set).
+-- linevty_pass comes before hostname, and hostname before telnetsession_id: the telnet login
+-- (modcon.44.vb condtocheckfor_vtypassword) and resume (modcon.40.vb) read these rows in this order.
+INSERT INTO config_template (Config_Variable, default_value) VALUES ('linevty_pass', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('hostname', 'Router');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('startup-config', 'fncopy');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('banner', 'Unassigned');
@@ -697,7 +700,6 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('enable_pas
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('secret_password', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('lineconsole_pass', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('lineaux_pass', 'nill');
-INSERT INTO config_template (Config_Variable, default_value) VALUES ('linevty_pass', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('user_name', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('user_pass', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('telnetsession_id', 'nill');
