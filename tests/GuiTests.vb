@@ -171,9 +171,9 @@ Public Class GuiTests
         rule.butassociate.PerformClick()
         Assert.False(rule.butadd.Enabled)
         Dim assoc = Open(Of frmaclassociateinterface)()
-        Assert.Equal({"FastEthernet0/0", "FastEthernet0/1", "Serial0/0", "Serial0/1"}, assoc.cbointerface.Items.Cast(Of String)())
-        assoc.cbointerface.SelectedItem = "Serial0/0"
-        assoc.rboutbound.Checked = True
+        Assert.Equal({"FastEthernet0/0", "FastEthernet0/1", "Serial0/0", "Serial0/1"}, assoc.cbointerfacetype.Items.Cast(Of String)())
+        assoc.cbointerfacetype.SelectedItem = "Serial0/0"
+        assoc.rdooutbound.Checked = True
         Dim msgs = Answering(Sub() assoc.butok.PerformClick())
         Assert.Equal("ip access-group 10 out", query_rec)
         Assert.Equal("(config-if)#", prompt)

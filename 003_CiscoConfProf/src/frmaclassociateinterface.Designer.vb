@@ -26,10 +26,10 @@ Partial Class frmaclassociateinterface
         Me.Label1 = New System.Windows.Forms.Label()
         Me.lblacl = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.cbointerface = New System.Windows.Forms.ComboBox()
+        Me.cbointerfacetype = New System.Windows.Forms.ComboBox()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-        Me.rbinbound = New System.Windows.Forms.RadioButton()
-        Me.rboutbound = New System.Windows.Forms.RadioButton()
+        Me.rdoinbound = New System.Windows.Forms.RadioButton()
+        Me.rdooutbound = New System.Windows.Forms.RadioButton()
         Me.butok = New System.Windows.Forms.Button()
         Me.butcancel = New System.Windows.Forms.Button()
         Me.GroupBox1.SuspendLayout()
@@ -65,19 +65,19 @@ Partial Class frmaclassociateinterface
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "Interface:"
         '
-        'cbointerface
+        'cbointerfacetype
         '
-        Me.cbointerface.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.cbointerface.FormattingEnabled = True
-        Me.cbointerface.Location = New System.Drawing.Point(130, 51)
-        Me.cbointerface.Name = "cbointerface"
-        Me.cbointerface.Size = New System.Drawing.Size(180, 24)
-        Me.cbointerface.TabIndex = 3
+        Me.cbointerfacetype.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cbointerfacetype.FormattingEnabled = True
+        Me.cbointerfacetype.Location = New System.Drawing.Point(130, 51)
+        Me.cbointerfacetype.Name = "cbointerfacetype"
+        Me.cbointerfacetype.Size = New System.Drawing.Size(180, 24)
+        Me.cbointerfacetype.TabIndex = 3
         '
         'GroupBox1
         '
-        Me.GroupBox1.Controls.Add(Me.rbinbound)
-        Me.GroupBox1.Controls.Add(Me.rboutbound)
+        Me.GroupBox1.Controls.Add(Me.rdoinbound)
+        Me.GroupBox1.Controls.Add(Me.rdooutbound)
         Me.GroupBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.GroupBox1.Location = New System.Drawing.Point(25, 88)
         Me.GroupBox1.Name = "GroupBox1"
@@ -86,27 +86,27 @@ Partial Class frmaclassociateinterface
         Me.GroupBox1.TabStop = False
         Me.GroupBox1.Text = "Direction"
         '
-        'rbinbound
+        'rdoinbound
         '
-        Me.rbinbound.AutoSize = True
-        Me.rbinbound.Checked = True
-        Me.rbinbound.Location = New System.Drawing.Point(20, 22)
-        Me.rbinbound.Name = "rbinbound"
-        Me.rbinbound.Size = New System.Drawing.Size(73, 20)
-        Me.rbinbound.TabIndex = 0
-        Me.rbinbound.TabStop = True
-        Me.rbinbound.Text = "Inbound"
-        Me.rbinbound.UseVisualStyleBackColor = True
+        Me.rdoinbound.AutoSize = True
+        Me.rdoinbound.Checked = True
+        Me.rdoinbound.Location = New System.Drawing.Point(20, 22)
+        Me.rdoinbound.Name = "rdoinbound"
+        Me.rdoinbound.Size = New System.Drawing.Size(73, 20)
+        Me.rdoinbound.TabIndex = 0
+        Me.rdoinbound.TabStop = True
+        Me.rdoinbound.Text = "Inbound"
+        Me.rdoinbound.UseVisualStyleBackColor = True
         '
-        'rboutbound
+        'rdooutbound
         '
-        Me.rboutbound.AutoSize = True
-        Me.rboutbound.Location = New System.Drawing.Point(150, 22)
-        Me.rboutbound.Name = "rboutbound"
-        Me.rboutbound.Size = New System.Drawing.Size(84, 20)
-        Me.rboutbound.TabIndex = 1
-        Me.rboutbound.Text = "Outbound"
-        Me.rboutbound.UseVisualStyleBackColor = True
+        Me.rdooutbound.AutoSize = True
+        Me.rdooutbound.Location = New System.Drawing.Point(150, 22)
+        Me.rdooutbound.Name = "rdooutbound"
+        Me.rdooutbound.Size = New System.Drawing.Size(84, 20)
+        Me.rdooutbound.TabIndex = 1
+        Me.rdooutbound.Text = "Outbound"
+        Me.rdooutbound.UseVisualStyleBackColor = True
         '
         'butok
         '
@@ -137,7 +137,7 @@ Partial Class frmaclassociateinterface
         Me.Controls.Add(Me.butcancel)
         Me.Controls.Add(Me.butok)
         Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.cbointerface)
+        Me.Controls.Add(Me.cbointerfacetype)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.lblacl)
         Me.Controls.Add(Me.Label1)
@@ -157,10 +157,10 @@ Partial Class frmaclassociateinterface
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents lblacl As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents cbointerface As System.Windows.Forms.ComboBox
+    Friend WithEvents cbointerfacetype As System.Windows.Forms.ComboBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents rbinbound As System.Windows.Forms.RadioButton
-    Friend WithEvents rboutbound As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoinbound As System.Windows.Forms.RadioButton
+    Friend WithEvents rdooutbound As System.Windows.Forms.RadioButton
     Friend WithEvents butok As System.Windows.Forms.Button
     Friend WithEvents butcancel As System.Windows.Forms.Button
 End Class

@@ -14,14 +14,14 @@ Public Class frmaclassociateinterface
 
     Private Sub frmaclassociateinterface_Load(sender As Object, e As EventArgs) Handles Me.Load
         lblacl.Text = straclnumname
-        fill_interfacecombo()
+        fill_interfacetypecombo()
     End Sub
 
     ''' <summary>
     ''' The interfaces of the device in use, as IOS names ("WAN Slot 0/serial1" shows as
     ''' "serial0/1").
     ''' </summary>
-    Private Sub fill_interfacecombo()
+    Private Sub fill_interfacetypecombo()
         Dim valref As Integer
         Dim cmd As OleDbCommand
         Dim rs As OleDbDataReader
@@ -33,26 +33,26 @@ Public Class frmaclassociateinterface
             valref = rs.Item(0)
         End If
         rs.Close()
-        cbointerface.Items.Clear()
+        cbointerfacetype.Items.Clear()
         cmd = New OleDbCommand("select * from " & riptbl & " where ref=?", con)
         cmd.Parameters.AddWithValue("@ref", valref)
         rs = cmd.ExecuteReader()
         While rs.Read()
-            cbointerface.Items.Add(functocheck_waninterfaces(rs.Item(2)))
+            cbointerfacetype.Items.Add(functocheck_waninterfaces(rs.Item(2)))
         End While
         rs.Close()
     End Sub
 
     Private Sub butok_Click(sender As Object, e As EventArgs) Handles butok.Click
-        If cbointerface.Text = "" Then
+        If cbointerfacetype.Text = "" Then
             MsgBox("Select the interface to which the access list is applied", MsgBoxStyle.OkOnly, "CYDEVEX")
-            cbointerface.Focus()
+            cbointerfacetype.Focus()
             Exit Sub
         End If
         Dim strdirection As String = "in"
-        If rboutbound.Checked = True Then strdirection = "out"
+        If rdooutbound.Checked = True Then strdirection = "out"
         prompt = "(config)#"
-        query_rec = "interface " & cbointerface.Text
+        query_rec = "interface " & cbointerfacetype.Text
         multicmdlevelcheck2()
         prompt = "(config-if)#"
         query_rec = "ip access-group " & straclnumname & " " & strdirection
@@ -70,7 +70,7 @@ Public Class frmaclassociateinterface
         Me.Close()
     End Sub
 
-    Private Sub cbointerface_KeyPress(sender As Object, e As KeyPressEventArgs) Handles cbointerface.KeyPress
+    Private Sub cbointerfacetype_KeyPress(sender As Object, e As KeyPressEventArgs) Handles cbointerfacetype.KeyPress
         e.Handled = True
     End Sub
 
