@@ -233,4 +233,53 @@ Public Class GuiTests
         End Try
         Return texts
     End Function
+
+    <Fact>
+    Public Sub TransparentSwitchAddsVlansThatAPortAndARangeTakeApart()
+        Dim main = OpenMain()
+        main.cbocomumember.SelectedItem = "SW1"
+        main.butconfigure.PerformClick()
+        ClickNode(main, "VLAN Database")
+        Dim vlans = Open(Of frmvlanconfiguration)()
+        vlans.cbovtpmode.SelectedItem = "transparent"
+        For Each num In {"10", "20"}
+            vlans.txtvlannumber.Text = num
+            Assert.Empty(Answering(Sub() vlans.butadd.PerformClick()))
+        Next
+        vlans.butok.PerformClick()
+        Assert.Equal({"transparent", "2"}, {Sql("select SW1 from routervariables where Config_Variable='vtp_mode'"), CStr(Sql("select count(*) from vlan_info where ref_dev=4"))})
+        Raise(main, "OnActivated", EventArgs.Empty)
+
+        ' FastEthernet0/3 to VLAN 10 and the range 0/5 - 6 to VLAN 20, in one OK.
+        main.butconfigure.PerformClick()
+        ClickNode(main, "Switch Fundamentals")
+        Dim sw = Open(Of frmswitchfundamentals)()
+        sw.cboselinterface.SelectedItem = "FastEthernet0/3"
+        sw.cboswportvlan.SelectedIndex = 0
+        sw.cbointrange1.SelectedItem = "FastEthernet0/5"
+        sw.cbointrange2.SelectedItem = "FastEthernet0/6"
+        sw.cboswportvlanrange.SelectedIndex = 1
+        sw.butadd.PerformClick()
+        sw.butok.PerformClick()
+        Dim ports = {"3", "4", "5", "6"}.Select(Function(n) CStr(Sql("select SW1 from routervariables where Config_Variable=?", "FastEthernet0/" & n & "_vlan")))
+        Assert.Equal({"10", "1", "20", "20"}, ports)
+        Assert.Empty(errors)
+    End Sub
+
+    <Fact>
+    Public Sub Ipv6OspfWindowSetsTheRouterProcess()
+        Dim main = OpenMain()
+        main.butconfigure.PerformClick()
+        ClickNode(main, "OSPF")
+        With Open(Of frmipv6ospfconfiguration)()
+            .cbointerface.SelectedItem = "Serial0/0"
+            .chkipv6enable.Checked = True
+            .txtospfprocid.Text = "1"
+            .txtareaid.Text = "0"
+            .txtospfrouterprocid.Text = "7"
+            .butok.PerformClick()
+        End With
+        Assert.Equal({"WAN Slot 0/serial0", "0", "7"}, {Sql("select int_name from IPV6_OSPF_Info where ref=1"), CStr(Sql("select int_area_num from IPV6_OSPF_Info where ref=1")), CStr(Sql("select proc_id from IPV6_OSPF_Info where ref=1"))})
+        Assert.Empty(errors)
+    End Sub
 End Class

@@ -72,7 +72,7 @@ Public Class frmipv6ospfconfiguration
                 txtospfrouterprocid.Focus()
                 Exit Sub
             End If
-            prompt = "config)#"
+            prompt = "(config)#"
             query_rec = "ipv6 router ospf " & txtospfrouterprocid.Text & ""
             multicmdlevelcheck2()
             tmpvalue = "ipv6 router ospf" & "#" & txtospfrouterprocid.Text

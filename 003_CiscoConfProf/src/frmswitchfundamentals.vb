@@ -490,6 +490,7 @@ Public Class frmswitchfundamentals
                     Dim strtmpvariable() As String
                     For i As Integer = 0 To UBound(strvlanrange) - 1
                         strtmpvariable = Split(strvlanrange(i), "#")
+                        ifacetype = "nill"
                         prompt = "(config)#"
                         query_rec = strtmpvariable(0)
                         multicmdlevelcheck2()

@@ -76,9 +76,8 @@ Public Class frmvlanconfiguration
         Dim row_index As New Integer
 
         ' Both conditions must hold: the stored mode is not client, and the combo currently reads
-        ' "server". A device saved as server still cannot add rows while the combo shows another
-        ' mode.
-        If vtpmode_check() = True And cbovtpmode.Text = "server" Then
+        ' "server" or "transparent".
+        If vtpmode_check() = True And (cbovtpmode.Text = "server" Or cbovtpmode.Text = "transparent") Then
             row_index = 0
             If txtvlanname.Text = "" Then
                 vlannumber = txtvlannumber.Text
