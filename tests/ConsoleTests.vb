@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 ' The console window opened from the main window on the default network, as a user types into
 ' it: each line through the window's own Enter, Tab and "?" handling.
 Public Class ConsoleTests
-    Private Shared Sub Type(frm As frmconsole, text As String)
+    Friend Shared Sub Type(frm As frmconsole, text As String)
         frm.txtinput.Text = text
         frm.runline(frm.txtinput.Text)
     End Sub

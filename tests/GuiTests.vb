@@ -235,6 +235,56 @@ Public Class GuiTests
     End Function
 
     <Fact>
+    Public Sub ClosedConsoleFreesTheTreeWhoseWindowsShowWhatWasTyped()
+        Dim main = OpenMain()
+        main.cbocomumember.SelectedIndex = 0
+        main.butconsole.PerformClick()
+        Dim console = Open(Of frmconsole)()
+        For Each line In {"enable", "configure terminal", "access-list 1 permit 192.168.1.0 0.0.0.255", "ip access-list extended web",
+                          "permit ip any any", "exit", "interface serial 0/0", "encapsulation ppp", "ip access-group web out", "end"}
+            ConsoleTests.Type(console, line)
+        Next
+        console.Close()
+        Assert.True(main.navpanel1.Enabled)
+        Raise(main, "OnActivated", EventArgs.Empty)
+        Assert.True(main.trdevconf.Enabled)
+
+        ' The named list as applied (outbound) and its permit entry.
+        ClickNode(main, "ACL Editor")
+        Dim acl = Open(Of frmadditionaltask)()
+        Dim named = acl.dgdeviceprop.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "web")
+        Assert.Equal(" WAN Slot 0/serial0 outbound", named.Cells(1).Value)
+        Assert.Equal({"permit", "any", "any"}, {acl.dgaclprop.Rows(1).Cells(0).Value, acl.dgaclprop.Rows(1).Cells(1).Value, acl.dgaclprop.Rows(1).Cells(2).Value})
+        acl.butclose.PerformClick()
+        Raise(main, "OnActivated", EventArgs.Empty)
+
+        ' The summary of Serial0/0 shows the encapsulation its stored name holds.
+        ClickNode(main, "Interface and Connections")
+        Dim ifaces = Open(Of frminterfacesandconnections)()
+        ifaces.TabControl1.SelectedTab = ifaces.tabpageeditinterface
+        Raise(ifaces, "OnActivated", EventArgs.Empty)
+        ifaces.dginterfacecon.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "Serial0/0").Selected = True
+        ifaces.butsummary.PerformClick()
+        Assert.Equal({"Serial0/0", "ppp"}, {ifaces.lblinterfacename.Text, ifaces.lblencapvalue.Text})
+        ifaces.Close()
+        Raise(main, "OnActivated", EventArgs.Empty)
+
+        ' Basic NAT: list 1 overloaded on Serial0/0 translates to that interface's address.
+        ClickNode(main, "Basic NAT")
+        Dim nat = Open(Of frmNATConfiguration)()
+        nat.butedit.PerformClick()
+        Dim rule = Open(Of frmeditaddresstranslationrule)()
+        rule.cbotype.SelectedItem = "Interface"
+        rule.cboaclnumber.SelectedIndex = 0
+        rule.cbointerface.SelectedItem = "Serial0/0"
+        rule.butok.PerformClick()
+        Assert.Equal("", response)
+        Raise(nat, "OnActivated", EventArgs.Empty)
+        Assert.Equal({"192.168.1.0", "10.0.0.1"}, {nat.dgnatdet.Rows(0).Cells(0).Value, nat.dgnatdet.Rows(0).Cells(1).Value})
+        Assert.Empty(errors)
+    End Sub
+
+    <Fact>
     Public Sub TransparentSwitchAddsVlansThatAPortAndARangeTakeApart()
         Dim main = OpenMain()
         main.cbocomumember.SelectedItem = "SW1"

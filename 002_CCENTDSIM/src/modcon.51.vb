@@ -377,10 +377,9 @@ Partial Module modcon
             ElseIf scmds(4) = "list" And scmds(9) = "overload" Then
 
                 access_list_num = scmds(5)
-                ' modcon.scmds is the module array, not the local split. The interface type
-                ' and number are joined, so "FastEthernet" & "0/0" becomes "FastEthernet0/0",
-                ' which matches int_name.
-                int_num = modcon.scmds(7) & scmds(8)
+                ' int_type is the interface's int_name as the syntax check matched it, e.g.
+                ' "WAN Slot 0/Serial0" for "Serial 0/0".
+                int_num = int_type
 
                 ' The list number is concatenated into the SQL as an Integer. A list with no
                 ' rows leaves the local address as "UA".

@@ -317,9 +317,9 @@ Public Class frmadditionaltask
             If stroutboundinterface <> "UA" And strinboundinterface <> "UA" Then
                 strusedby = strusedby & " " & reader(0) & " both inbound and outbound"
             ElseIf stroutboundinterface <> "UA" And strinboundinterface = "UA" Then
-                strusedby = strusedby & " " & reader(4) & " inbound"
-            ElseIf stroutboundinterface = "UA" And strinboundinterface <> "UA" Then
                 strusedby = strusedby & " " & reader(4) & " outbound"
+            ElseIf stroutboundinterface = "UA" And strinboundinterface <> "UA" Then
+                strusedby = strusedby & " " & reader(4) & " inbound"
             ElseIf stroutboundinterface = "UA" And strinboundinterface = "UA" Then
                 strusedby = strusedby & " " & "-"
             End If
@@ -336,6 +336,7 @@ Public Class frmadditionaltask
         comm = New OleDbCommand("select * from Namd_Aclist_Det where ref_dev = " & dev_id, con)
         reader = comm.ExecuteReader()
         While (reader.Read() = True)
+            blnpermit = reader(0)
             blndeny = reader(1)
             lngaclnumber = reader(0)
             strcmmnt = reader(2)

@@ -27,6 +27,7 @@ Partial Public Class frmciscocp
     Friend WithEvents Panel4 As System.Windows.Forms.Panel
     Friend WithEvents lbllabsteps As System.Windows.Forms.Label
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Private WithEvents frmcon As frmconsole
 
     Private Sub frmciscocp_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         fetchdevice_detailsincommunity()
@@ -521,7 +522,8 @@ Partial Public Class frmciscocp
 
     ''' <summary>
     ''' Console: the typed command line of the chosen member. Configure and the tree stay locked while
-    ''' it is open; closing it clears gblnconsole, so that Activated frees them again.
+    ''' it is open; closing it clears gblnconsole and frees the tree's panel, so that Activated frees
+    ''' them again.
     ''' </summary>
     Private Sub butconsole_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butconsole.Click
         If blnisfrunning = False And gblnconsole = False Then
@@ -531,10 +533,14 @@ Partial Public Class frmciscocp
             butconfigure.Enabled = False
             trdevconf.Enabled = False
             navpanel1.Enabled = False
-            Dim frmcon As New frmconsole
-            AddHandler frmcon.FormClosed, Sub() gblnconsole = False
+            frmcon = New frmconsole
             frmcon.Show()
         End If
+    End Sub
+
+    Private Sub frmcon_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles frmcon.FormClosed
+        gblnconsole = False
+        navpanel1.Enabled = True
     End Sub
 
     ''' <summary>

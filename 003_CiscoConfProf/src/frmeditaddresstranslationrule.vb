@@ -174,7 +174,8 @@ Public Class frmeditaddresstranslationrule
                 If cbointerface.Text <> "" Then intavlble = cbointerface.Text
                 If cboaclnumber.Text <> "" Then myacl = cboaclnumber.Text
                 If intavlble <> "" And myacl <> 0 Then
-                    query_rec = "ip nat inside source list " & myacl & " interface " & intavlble & " overload"
+                    ' The engine takes "Serial0/0" as "Serial 0/0".
+                    query_rec = "ip nat inside source list " & myacl & " interface " & Strings.Left(intavlble, InStr(intavlble, "/") - 2) & " " & Mid(intavlble, InStr(intavlble, "/") - 1) & " overload"
                     multicmdlevelcheck2()
                     tmpuserans = myacl & "#" & intavlble & "#overload"
                     checkfor_userans(tmpuserans)

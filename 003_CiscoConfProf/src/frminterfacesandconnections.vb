@@ -97,8 +97,7 @@ Public Class frminterfacesandconnections
             dginterfacecon.Rows.Add()
             Dim stintname As String = drshow(2)
             stintname = functocheck_waninterfaces(stintname)
-            ' Tag keeps the stored name and Value shows the converted one; later lookups read
-            ' Value.
+            ' Tag keeps the stored name and Value shows the converted one.
             dginterfacecon.Rows(intdescount).Cells(0).Tag = drshow(2)
             dginterfacecon.Rows(intdescount).Cells(0).Value = stintname
             dginterfacecon.Rows(intdescount).Cells(1).Value = drshow(3)
@@ -334,8 +333,7 @@ Public Class frminterfacesandconnections
         End If
         Dim strdevsubnetmask As String = fetchmaskaddfor_givenip(strdevfipadd)
         lblipaddsubnetmaskvalue.Text = strdevfipadd & "/" & strdevsubnetmask
-        ' Looked up by the displayed name, not the stored name kept in the cell Tag.
-        lblencapvalue.Text = fetchencapfor_interface(strdevfindinterface)
+        lblencapvalue.Text = fetchencapfor_interface(dginterfacecon.Rows(introwselect).Cells(0).Tag)
         lblinterfacename.Text = strdevfindinterface
     End Sub
 End Class
