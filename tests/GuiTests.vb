@@ -105,7 +105,6 @@ Public Class GuiTests
     Public Sub DefaultRoutingEndsInTheDeliveryWindowWhichReleasesTheMainWindow()
         Dim main = OpenMain()
         main.butconfigure.PerformClick()
-        strcmddeldet = ""
         ClickNode(main, "Default Routing")
         Dim route = Open(Of frmdefaultroute)()
         route.txtipadd1.Text = "10" : route.txtipadd2.Text = "0" : route.txtipadd3.Text = "0" : route.txtipadd4.Text = "2"
@@ -233,6 +232,40 @@ Public Class GuiTests
         End Try
         Return texts
     End Function
+
+    <Fact>
+    Public Sub DefaultRoutingAfterAnotherTaskSummarizesOnlyItsRouteAndCancelCloses()
+        Dim main = OpenMain()
+        main.butconfigure.PerformClick()
+        ' Dynamic Routing: RIP on 192.168.1.0, which leaves its commands for a summary.
+        ClickNode(main, "Dynamic Routing")
+        Dim dynamic = Open(Of frmdynamicrouting)()
+        dynamic.dgdynamicrouting.Rows(0).Selected = True
+        dynamic.buteditdynamic.PerformClick()
+        Open(Of frmeditdynamicrouting)().butripadd.PerformClick()
+        Dim network = Open(Of frmaddnetwork)()
+        network.txtipadd1.Text = "192" : network.txtipadd2.Text = "168" : network.txtipadd3.Text = "1" : network.txtipadd4.Text = "0"
+        network.butok.PerformClick()
+        Assert.StartsWith("router rip", strcmddeldet)
+        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot main).ToList()
+            f.Close()
+        Next
+        Raise(main, "OnActivated", EventArgs.Empty)
+
+        ' Cancel takes the window away.
+        ClickNode(main, "Default Routing")
+        Dim route = Open(Of frmdefaultroute)()
+        route.butcancel.PerformClick()
+        Assert.False(route.Visible)
+        Raise(main, "OnActivated", EventArgs.Empty)
+
+        ClickNode(main, "Default Routing")
+        route = Open(Of frmdefaultroute)()
+        route.txtipadd1.Text = "10" : route.txtipadd2.Text = "0" : route.txtipadd3.Text = "0" : route.txtipadd4.Text = "2"
+        route.butnext.PerformClick()
+        Assert.StartsWith(vbCrLf & "Default Route:", Open(Of frminterfacesummary)().txtsummary.Text)
+        Assert.Empty(errors)
+    End Sub
 
     <Fact>
     Public Sub ClosedConsoleFreesTheTreeWhoseWindowsShowWhatWasTyped()

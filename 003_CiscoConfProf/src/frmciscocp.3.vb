@@ -261,8 +261,9 @@ Partial Public Class frmciscocp
             trdevconf.Enabled = False
 
             butconfigure.Enabled = False
-            ' interfacetype_wizard is cleared before the default route window opens.
+            ' interfacetype_wizard and strcmddeldet are cleared before the default route window opens.
             interfacetype_wizard = ""
+            strcmddeldet = ""
             Dim frmdefaultroute As New frmdefaultroute
             frmdefaultroute.Show()
 

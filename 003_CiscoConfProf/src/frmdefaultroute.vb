@@ -7,7 +7,6 @@ Public Class frmdefaultroute
     Private Sub frmdefaultroute_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Cleared on every close, including Cancel and the title-bar close button.
         blnisfrunning = False
-        Me.Dispose(False)
     End Sub
 
     Private Sub frmdefaultroute_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
