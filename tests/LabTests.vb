@@ -69,7 +69,6 @@ Public Class LabTests
         Assert.Equal("R1: 3/3 14, R2: 1/2 8", Progress(main))
         main.butconfigure.PerformClick()
         Assert.Equal({"Configuration has been saved to NVRAM"}, GuiTests.Answering(Sub() GuiTests.ClickNode(main, "Save Running config to PC")))
-        GuiTests.Raise(main, "OnActivated", EventArgs.Empty)
         Assert.Equal("R1: 3/3 14, R2: 2/2 11", Progress(main))
         Assert.Equal(1, Sql("select count(*) from Lab_GUIExercises where labind=1 and labcomplete=1 and labsuccess=1"))
         main.butexit.PerformClick()

@@ -237,6 +237,9 @@ Partial Public Class frmciscocp
             multicmdlevelcheck2()
             MsgBox("Configuration has been saved to NVRAM", vbOKOnly, "CYDEVEX")
             checkfor_useranswers("copy running-config startup-config")
+            ' As after Open Exported File: Mono does not activate this window again after the
+            ' message box, and Activated moves the lab progress.
+            frmciscocp_Activated(Me, EventArgs.Empty)
         ElseIf strline = "ACL Editor" Then
 
             blnisfrunning = True
