@@ -350,6 +350,15 @@ Public Class GuiTests
     End Sub
 
     <Fact>
+    Public Sub MainWindowStartsAgainWhereItWasClosed()
+        Dim main = OpenMain()
+        main.Bounds = New Drawing.Rectangle(50, 40, 800, 650)
+        main.Close()
+        main = OpenMain()
+        Assert.Equal(New Drawing.Rectangle(50, 40, 800, 650), main.Bounds)
+    End Sub
+
+    <Fact>
     Public Sub Ipv6OspfWindowSetsTheRouterProcess()
         Dim main = OpenMain()
         main.butconfigure.PerformClick()
