@@ -386,7 +386,6 @@ Partial Class frmciscocp
         Me.TextBox1.ReadOnly = True
         Me.TextBox1.TabIndex = 4
         Me.TextBox1.TabStop = False
-        Me.TextBox1.Text = "Select a community member, press Configure and choose a task."
         '
         'Panel4
         '
