@@ -3,9 +3,10 @@ Imports System.Windows.Forms
 ' The console window opened from the main window on the default network, as a user types into
 ' it: each line through the window's own Enter, Tab and "?" handling.
 Public Class ConsoleTests
-    Private Shared Sub Type(frm As frmconsole, text As String)
+    ' A line typed into the console's text box, then Enter, as the box hands its keys to the form.
+    Friend Shared Sub Type(frm As frmconsole, text As String)
         frm.txtinput.Text = text
-        frm.runline(frm.txtinput.Text)
+        GuiTests.Raise(frm.txtinput, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
 
     <Fact>
@@ -22,29 +23,36 @@ Public Class ConsoleTests
             Type(frm, line)
         Next
         Assert.Equal("R7#", frm.lblprompt.Text)
-        Type(frm, "show running-config")
+        ' Spaces between the words count as one.
+        Type(frm, "show   running-config")
         Assert.Contains("hostname R7", frm.txtoutput.Text)
         Assert.Contains("ip address 192.168.5.1 255.255.255.0", frm.txtoutput.Text)
         Assert.Contains("R1(config)#hostname R7", strconsoleres1)
+        Type(frm, "show ip interface brief")
+        Assert.Matches("FastEthernet0/0 +192\.168\.5\.1 .* up +up", frm.txtoutput.Text)
         Type(frm, "show history")
         Assert.Contains("configure terminal" & vbCrLf & "hostname R7", frm.txtoutput.Text)
 
-        Type(frm, "shw run")
-        Assert.EndsWith("% Invalid input detected at '^' marker." & vbCrLf, frm.txtoutput.Text)
-        Type(frm, "ping")
-        Assert.EndsWith("% Incomplete command." & vbCrLf, frm.txtoutput.Text)
-        Type(frm, "c")
-        Assert.Contains("% Ambiguous command:  ""c""", frm.txtoutput.Text)
+        ' A wrong or extra word, a bad value, a missing argument, an ambiguous prefix: what each line answers.
+        Dim invalid = "% Invalid input detected at '^' marker."
+        For Each pair In {"shw run|" & invalid, "show version extra|" & invalid, "ping|% Incomplete command.",
+                          "c|% Ambiguous command:  ""c""", "sh i|% Ambiguous command:  ""sh i""",
+                          "configure terminal|Enter configuration commands, one per line.  End with CNTL/Z.", "hostname R#9|" & invalid,
+                          "interface fastethernet 0/0|", "ip address 192.168.5.300 255.255.255.0|" & invalid,
+                          "ip address|% Incomplete command.", "end|"}
+            Dim line = pair.Split("|"c)
+            Type(frm, line(0))
+            Assert.EndsWith("#" & line(0) & vbCrLf & If(line(1) = "", "", line(1) & vbCrLf), frm.txtoutput.Text)
+        Next
 
         frm.txtinput.Text = "sh"
-        frm.completeline()
+        GuiTests.Raise(frm.txtinput, "OnKeyDown", New KeyEventArgs(Keys.Tab))
         Assert.Equal("show ", frm.txtinput.Text)
-        frm.txtinput.Text = "sh "
-        frm.listhelp()
-        Assert.Contains("running-config", frm.txtoutput.Text)
+        GuiTests.Raise(frm.txtinput, "OnKeyPress", New KeyPressEventArgs("?"c))
+        Assert.Matches("R7#show \?\r\nPossible completions\r\n(.*\r\n)*running-config +\r\n", frm.txtoutput.Text)
         Type(frm, "configure terminal")
         frm.txtinput.Text = "interface fastethernet "
-        frm.listhelp()
+        GuiTests.Raise(frm.txtinput, "OnKeyPress", New KeyPressEventArgs("?"c))
         Assert.Contains("<SLOT_NUMBER1>/<PORT_NUMBER1>.<SUBINT_NUM1> ", frm.txtoutput.Text)
 
         frm.Close()

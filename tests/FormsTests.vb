@@ -12,13 +12,6 @@ Public Class FormsTests
         Next
     End Sub
 
-    Private Shared Sub Type(frm As frmconsole, ParamArray lines() As String)
-        For Each line In lines
-            frm.txtinput.Text = line
-            frm.runline(frm.txtinput.Text)
-        Next
-    End Sub
-
     Private Shared Function VtyGrid(main As frmciscocp) As String()
         main.butconfigure.PerformClick()
         GuiTests.ClickNode(main, "VTY")
@@ -38,7 +31,9 @@ Public Class FormsTests
 
         main.butconsole.PerformClick()
         Dim console = GuiTests.Open(Of frmconsole)()
-        Type(console, "enable", "configure terminal", "line vty 0 4", "password cisco7", "end", "show running-config")
+        For Each line In {"enable", "configure terminal", "line vty 0 4", "password cisco7", "end", "show running-config"}
+            ConsoleTests.Type(console, line)
+        Next
         Assert.Contains("line vty 0 4 " & vbCrLf & "Password cisco7", console.txtoutput.Text)
         console.Close()
         GuiTests.Raise(main, "OnActivated", EventArgs.Empty)

@@ -28,7 +28,7 @@ Public Class frmconsole
     ''' Runs one typed line: the telnet password while one is asked for, else the engine's command
     ''' check, then prints what the engine answered and the IOS message for its flags.
     ''' </summary>
-    Public Sub runline(ByVal strtyped As String)
+    Private Sub runline(ByVal strtyped As String)
         Dim strline As String = Trim_spaces(Trim(strtyped))
         If linepass = True Then
             printline(lblprompt.Text)
@@ -89,7 +89,7 @@ Public Class frmconsole
     ''' <summary>
     ''' Tab: the engine completes the last word into cmd_left, or says why it cannot.
     ''' </summary>
-    Public Sub completeline()
+    Private Sub completeline()
         Dim strline As String = Trim_spaces(Trim(txtinput.Text))
         If strline = "" Then Exit Sub
         commandcomplete(strline)
@@ -104,7 +104,7 @@ Public Class frmconsole
     ''' <summary>
     ''' "?": the engine lists what may follow the typed words into cmd_help.
     ''' </summary>
-    Public Sub listhelp()
+    Private Sub listhelp()
         cmd_help = ""
         proctolist_availablecmds1(txtinput.Text)
         printline(lblprompt.Text & txtinput.Text & "?")
