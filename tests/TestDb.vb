@@ -12,11 +12,6 @@ Public Module TestDb
         End If
         File.WriteAllBytes(Path.Combine(App_path(), "commandsbackup.mdb"), built)
         procto_accdatabase()
-        ' The table names the program's load assigns (003 assigndeftableto_variables).
-        rvblestble = "routervariables" : rdevtble = "rout_dev" : riptbl = "route_ip"
-        osdevtble = "ospf_dev" : osiptbl = "ospf_ip" : eidevtble = "eigrp_dev" : eiiptbl = "eigrp_ip"
-        tbl_nat_dev = "nat_dev" : tbl_nat_inout = "nat_inout" : frdevtble = "frame_device"
-        friptble = "frame_ip" : frmaptble = "frame_map" : bgpdevtbl = "bgp_dev" : bgpiptbl = "bgp_ip"
     End Sub
 
     ' Runs SQL on the open database with the values bound to its ? in order.
