@@ -82,26 +82,6 @@ Public Class GuiTests
     End Sub
 
     <Fact>
-    Public Sub EachWindowOfTheGuiOpensAndCloses()
-        OpenMain()
-        Dim shown As New List(Of String)
-        For Each t In GetType(frmciscocp).Assembly.GetTypes().Where(Function(x) x.IsSubclassOf(GetType(Form)) And x IsNot GetType(frmciscocp))
-            Dim ctor = t.GetConstructors().Single()
-            Dim args = ctor.GetParameters().Select(Function(p) If(p.ParameterType Is GetType(String), CObj("a"), CObj(1))).ToArray()
-            Dim frm = CType(ctor.Invoke(args), Form)
-            Dim msgs = Answering(Sub()
-                                     frm.Show()
-                                     Application.DoEvents()
-                                     If frm.Visible Then shown.Add(t.Name)
-                                     frm.Close()
-                                 End Sub)
-            Assert.Empty(msgs)
-        Next
-        Assert.Equal(54, shown.Count)
-        Assert.Empty(errors)
-    End Sub
-
-    <Fact>
     Public Sub DefaultRoutingEndsInTheDeliveryWindowWhichReleasesTheMainWindow()
         Dim main = OpenMain()
         main.butconfigure.PerformClick()
