@@ -446,26 +446,6 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
-    Public Sub ExportTheConfigurationAndThePictureOfTheNetwork()
-        RouterAndPc()
-        Connect()
-        f.txtnetlabel.Text = "Lab one"
-        f.txtnetdes.Text = "Two hosts"
-        FileName("lab1.exp")
-        f.cmdexpconf.PerformClick()
-        Pump()
-        Dim exp As String() = File.ReadAllLines(Path.Combine(folder, "user_conf", "lab1.exp"))
-        Assert.Contains("<2501>", exp)
-        Assert.Contains("[PC1]", exp)
-        Assert.Contains("Two hosts#Lab one", exp)
-        Assert.Contains("<dev_coordinates>", exp)
-        Using jpg As New Bitmap(Path.Combine(folder, "user_conf", "lab1.jpg"))
-            Dim line = f.Line1(0)
-            Assert.True(jpg.GetPixel((line.X1 + line.X2) \ 2, (line.Y1 + line.Y2) \ 2).GetBrightness() < 0.5)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub NetworkDiagramOfTheMainWindowExportsANetworkThatLoadsBack()
         ' The main window on the program folder, and the designer its Network Diagram opens.
         For Each file1 As String In {"defaultr.exp", "defaultr.jpg"}
@@ -488,6 +468,15 @@ Public Class DesignerTests
         f.txtnetdes.Text = "Two hosts"
         FileName("net.exp")
         f.cmdexpconf.PerformClick()
+        Pump()
+        Dim exp As String() = File.ReadAllLines(Path.Combine(folder, "user_conf", "net.exp"))
+        Assert.Contains("<2501>", exp)
+        Assert.Contains("Two hosts#Lab one", exp)
+        Assert.Contains("<dev_coordinates>", exp)
+        Using jpg As New Bitmap(Path.Combine(folder, "user_conf", "net.jpg"))
+            Dim line = f.Line1(0)
+            Assert.True(jpg.GetPixel((line.X1 + line.X2) \ 2, (line.Y1 + line.Y2) \ 2).GetBrightness() < 0.5)
+        End Using
         Press("No")
         f.cmdexit.PerformClick()
         Pump()
@@ -497,17 +486,20 @@ Public Class DesignerTests
         GuiTests.ClickNode(main, "Open Exported File")
         Pump()
         Assert.Equal({"R1", "PC1"}, main.cbocomumember.Items.Cast(Of String)())
-        prompt = "#"
-        query_rec = "show ip interface brief"
-        buffer1 = ""
-        commandcheck1()
-        Assert.Contains("10.0.0.1", buffer1)
         answerer.Stop()
         GuiTests.ClickNode(main, "Interface and Connections")
         Dim connections As frminterfacesandconnections = GuiTests.Open(Of frminterfacesandconnections)()
         Assert.Equal(Path.Combine(folder, "user_conf", "net.jpg"), connections.picrouterdgm.ImageLocation)
         connections.Dispose()
         blnisfrunning = False
+        ' R1's console shows the address given in the designer.
+        main.cbocomumember.SelectedItem = "R1"
+        main.butconsole.PerformClick()
+        Dim console As frmconsole = GuiTests.Open(Of frmconsole)()
+        ConsoleTests.Type(console, "enable")
+        ConsoleTests.Type(console, "show ip interface brief")
+        Assert.Matches("Ethernet0 +10\.0\.0\.1 ", console.txtoutput.Text)
+        console.Close()
         main.Dispose()
     End Sub
 
