@@ -190,6 +190,8 @@ Public Class CommandSyntaxTests
         Assert.Equal("access", Variable("FastEthernet0/4_trunk_opmode"))
         Assert.Equal("up", Variable("FastEthernet0/3_line"))
         Assert.Equal("0/2", Sql("SELECT ports FROM mac_addr"))
+        Lines("end", "show port-security interface fastethernet 0/1")
+        Assert.Matches("Port Security +: Enabled\r\n(.*\r\n)*Violation Mode +: restrict\r\n(.*\r\n)*Maximum MAC Addresses +: 2\r\n", buffer1)
     End Sub
 
     ' 7 VLANs in vlan database and in configuration mode, VTP.
@@ -286,11 +288,12 @@ Public Class CommandSyntaxTests
                        "show interfaces|Serial0/0 is down , line protocol is down", "show interfaces serial 0/0|Hardware is PowerQUICC Serial",
                        "show controller serial 0/0|HD unit 0/0", "show cdp neighbors|Device ID      Local Intrfce",
                        "show protocols|FastEthernet0/0 is down , line protocol is down", "show arp|Internet   10.0.0.1          120",
-                       "SW1|", "enable|", "show version|WS-C2960S-24", "show interfaces|FastEthernet0/12 is down , line protocol is down",
+                       "SW1|", "show version|WS-C2960S-24", "show interfaces|FastEthernet0/12 is down , line protocol is down",
                        "show mac-address-table|Total Mac Addresses for this criterion:0", "show vlan-membership|12        1         Static",
                        "show interfaces fastethernet 0/1 switchport|Name: Fa0/1"}
             If s = "SW1|" Then
                 Console("SW1")
+                Lines("enable")
             Else
                 Lines(s.Split("|"c)(0))
                 Assert.Contains(s.Split("|"c)(1), buffer1)
