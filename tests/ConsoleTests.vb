@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 ' The console window opened from the main window on the default network, as a user types into
 ' it: each line through the window's own Enter, Tab and "?" handling.
 Public Class ConsoleTests
-    Private Shared Sub Type(frm As frmconsole, text As String)
+    Friend Shared Sub Type(frm As frmconsole, text As String)
         frm.txtinput.Text = text
         frm.runline(frm.txtinput.Text)
     End Sub
@@ -76,4 +76,31 @@ Public Class ConsoleTests
         Next
         main.Close()
     End Sub
+
+    <Fact>
+    Public Sub PingGoesFromR1AndFromPc1AcrossR1ToR2()
+        Dim main = GuiTests.OpenMain()
+        RunOn(main, 1, "enable", "configure terminal", "interface serial 0/0", "no shutdown", "exit", "interface fastethernet 0/0",
+              "no shutdown", "exit", "ip route 192.168.1.0 255.255.255.0 10.0.0.1")
+        Dim r1 = RunOn(main, 0, "enable", "configure terminal", "interface fastethernet 0/0", "no shutdown", "exit", "interface serial 0/0",
+                       "no shutdown", "exit", "ip route 192.168.2.0 255.255.255.0 10.0.0.2", "end", "ping 172.31.9.1", "ping 10.0.0.2")
+        Assert.Contains("R1#ping 172.31.9.1" & vbCrLf & "Trying 172.31.9.1" & vbCrLf & "% Destination unreachable; gateway or host down", r1)
+        Dim success = "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf
+        Assert.EndsWith(success, r1)
+        Assert.EndsWith(success, RunOn(main, 4, "ping 192.168.2.1"))
+        main.Close()
+    End Sub
+
+    ' The console of a member of the main window: the lines typed into it, then what it shows.
+    Private Shared Function RunOn(main As frmciscocp, member As Integer, ParamArray lines() As String) As String
+        main.cbocomumember.SelectedIndex = member
+        main.butconsole.PerformClick()
+        Dim frm = GuiTests.Open(Of frmconsole)()
+        For Each line In lines
+            ConsoleTests.Type(frm, line)
+        Next
+        Dim shown = frm.txtoutput.Text
+        frm.Close()
+        Return shown
+    End Function
 End Class

@@ -103,10 +103,10 @@ Partial Module modcon
         Dim temp_nhip As String, route_str As String, temp_asnum As Integer
         temp_prot = funct_toret_sourceprot1()
         'The below code retrievs nextip && outgoing interface of the device based on the source ip'''''''''''''''
-        If dev_used_ind = 1 Then
-            ' In device-used mode the next hop is the stored next_hopip of the source row. In the
-            ' other mode (below) the source address itself becomes the starting hop, with its own
-            ' mask.
+        If dev_used_ind = 1 Or dev_used_ind = 3 Then
+            ' For a router, and for a PC whose sources are its gateway's addresses, the next hop is
+            ' the stored next_hopip of the source row. Otherwise (below) the source address itself
+            ' becomes the starting hop, with its own mask.
             query = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip], [" & riptbl & "].[next_hopip],[" & riptbl & "].[next_hop_devname],[" & riptbl & "].[next_hop_intname],[" & riptbl & "].[int_status],[" & riptbl & "].[next_hopmask] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
             query.Parameters.AddWithValue("@ip", If(srcint_ip, ""))
             rs = query.ExecuteReader
@@ -116,8 +116,8 @@ Partial Module modcon
                 nexthop_ip = rs.Item(2)
                 nexthop_mask = rs.Item(6)
                 current_dev = rs.Item(0)
+                next_hop_devid = fetch_deviceid(temp_dev) 'Gives to_ret=1 if the next_hop dev is cisco and if to_ret=2 if the next_hop dev is a capture dev.
                 If nexthop_ip = "NA" Or nexthop_ip = "UA" Then
-                    next_hop_devid = fetch_deviceid(temp_dev) 'Gives to_ret=1 if the next_hop dev is cisco and if to_ret=2 if the next_hop dev is a capture dev.
                     If next_hop_devid = 2 Then
                         nexthop_ip = functo_ret_switchipaddress(temp_dev)
                         nexthop_mask = functo_ret_switchmaskaddress(temp_dev)
