@@ -91,6 +91,28 @@ Public Class ConsoleTests
         main.Close()
     End Sub
 
+    <Fact>
+    Public Sub ShowCommandsAnswerCefMplsDhcpBgpAndIpv6()
+        Dim main = GuiTests.OpenMain()
+        RunOn(main, 0, "enable", "configure terminal", "ip cef", "interface serial 0/0", "no shutdown", "mpls ip", "mpls label protocol ldp",
+              "ipv6 address 2001:db8:1::1/64", "ipv6 ospf 1 area 0", "exit", "ipv6 router ospf 1", "router-id 1.1.1.1", "exit",
+              "router bgp 100", "network 10.0.0.0", "exit", "service dhcp", "ip dhcp pool P1", "network 192.168.1.0 255.255.255.0")
+        Assert.EndsWith("serial0/0             Yes         No        Yes" & vbCrLf,
+                        RunOn(main, 2, "enable", "configure terminal", "ip cef", "interface serial 0/0", "mpls ip", "end", "show mpls interfaces"))
+        Dim r2 = RunOn(main, 1, "enable", "configure terminal", "ip cef", "interface fastethernet 0/0", "no shutdown", "exit",
+                       "interface serial 0/1", "mpls ip", "mpls label protocol ldp", "exit", "interface serial 0/0", "no shutdown", "mpls ip",
+                       "mpls label protocol ldp", "exit", "router bgp 200", "network 10.0.0.0", "network 192.168.2.0", "end", "show mpls ldp neighbor")
+        Assert.Contains("Peer LDP Ident: 10.0.0.1:0;  Local LDP Ident 192.168.2.1:0", r2)
+        Dim r1 = RunOn(main, 0, "enable", "show ip cef", "show ip route", "show ip dhcp binding", "show running-config", "show ipv6 ospf")
+        Assert.Contains("R1#show ip cef" & vbCrLf & "10.0.0.4              10.0.0.2              Serial0/0", r1)
+        Assert.Contains("B         192.168.2.0       [110/324] via 10.0.0.2, 00:00:08, Serial0/0", r1)
+        Assert.Contains("R1#show ip dhcp binding" & vbCrLf & "IP Address        Hardware Address  Lease expiration  Type", r1)
+        Assert.Contains("interface Serial0/0" & vbCrLf & "ip address 10.0.0.1" & vbCrLf & "mask address 255.255.255.252" & vbCrLf &
+                        "ipv6 address 2001:0db8:0001:0000:0000:0000:0000:0001", r1)
+        Assert.Contains("Routing Process ""ospfv3 1"" with ID 1.1.1.1", r1)
+        main.Close()
+    End Sub
+
     ' The console of a member of the main window: the lines typed into it, then what it shows.
     Private Shared Function RunOn(main As frmciscocp, member As Integer, ParamArray lines() As String) As String
         main.cbocomumember.SelectedIndex = member

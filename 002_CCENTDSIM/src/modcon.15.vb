@@ -714,7 +714,7 @@ Partial Module modcon
                 ot_neg_ip = datareader.Item(4)
 
 
-                temp_mask = datareader.Item(5)
+                temp_mask = datareader.Item(4)
 
                 If stripaddr <> "UA" Then
                     Dim tagu As Integer
@@ -723,7 +723,7 @@ Partial Module modcon
                     tagv = generatempls_label()
 
                     ' A loopback address is listed as it stands. Other interfaces are reduced to
-                    ' their network address with the mask from column 5.
+                    ' their network address with the mask from column 4.
                     If InStr(UCase(outgoing_intface), "LOOPBACK") > 0 Then
                         stripaddr = stripaddr
                     Else

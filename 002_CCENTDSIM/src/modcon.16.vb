@@ -381,7 +381,7 @@ Partial Module modcon
                 If dtr_1.HasRows Then
                     dtr_1.Read()
                     retval = CBool(dtr_1(2))
-                    strprotlist = CStr(dtr_1(3))
+                    strprotlist = CStr(IIf(IsDBNull(dtr_1(3)), "", dtr_1(3)))
 
                     ' The enabled flag must be true and the protocol column must be exactly "ldp".
                     ' A blank protocol returns False here, even though mpls_interface_det lists it
@@ -514,7 +514,6 @@ Partial Module modcon
         Dim cmd_1 As OleDbCommand
         Dim Dev_id As Integer
         Dim dtr_1 As OleDbDataReader
-        Dim buffer1 As String
 
         Dim strintval, strcheckmpls As String
         Dim bolmplsprot As Boolean

@@ -332,7 +332,7 @@ Partial Module modcon
             finalstr = " Gateway of last resort is not set"
         End If
         totalstr = "Codes: C - connected, S - static, I - IGRP, R - RIP, M - mobile, B - BGP_" & vbCrLf & "D - EIGRP, EX - EIGRP external, O - OSPF, IA - OSPF inter area" & vbCrLf & "N1 - OSPF NSSA external type 1, N2 - OSPF NSSA external type 2" & vbCrLf & "E1 - OSPF external type 1, E2 - OSPF external type 2, E - EGP" & vbCrLf & "i - IS-IS, L1 - IS-IS level-1, L2 - IS-IS level-2, ia - IS-IS inter area" & vbCrLf & "* - candidate default, U - per-user static route, o - ODR" & vbCrLf & "P - periodic downloaded static route" & vbCrLf & finalstr
-        ' Route sections are appended in the order RIP, EIGRP, OSPF, and empty ones are skipped.
+        ' Route sections are appended in the order RIP, EIGRP, OSPF, BGP, and empty ones are skipped.
         rip = findriproute("R")
         If rip <> "" Then
             totalstr = totalstr & vbCrLf & rip
@@ -346,6 +346,9 @@ Partial Module modcon
             totalstr = totalstr & vbCrLf & ospf
         End If
         bgp = findbgproute("B")
+        If bgp <> "" Then
+            totalstr = totalstr & vbCrLf & bgp
+        End If
         buffer1 = totalstr & vbCrLf
     End Sub
 

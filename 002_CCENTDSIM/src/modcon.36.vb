@@ -283,7 +283,7 @@ LineVTY:
             ' and mask are used.
             sqlstr = "select ip_fulladd,subnet_mask from IPV_Info where int_name=? and ref=" & dev_ref & " and ip_fulladd<>'UA'"
             cmd = New OleDbCommand(sqlstr, con)
-            cmd.Parameters.AddWithValue("@int_name", interface_type)
+            cmd.Parameters.AddWithValue("@int_name", reader(3))
             ipv6 = cmd.ExecuteReader
             If (ipv6.HasRows = True) Then
                 ipv6.Read()

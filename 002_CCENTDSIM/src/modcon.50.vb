@@ -68,9 +68,10 @@ Partial Module modcon
 
                 If reader.HasRows = True Then
                     reader.Read()
-                    cmd = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & reader(1))
+                    cmd = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & reader(1), con)
                     cmd.Parameters.AddWithValue("?", route_rec(1))
                     cmd.Parameters.AddWithValue("?", reader(0))
+                    cmd.ExecuteNonQuery()
 
                 End If
 
