@@ -113,6 +113,17 @@ Public Class ConsoleTests
         main.Close()
     End Sub
 
+    <Fact>
+    Public Sub DefaultRouteIsTheGatewayOfLastResortAndAPortGoesBackToVlan1()
+        Dim main = GuiTests.OpenMain()
+        Assert.Contains(" Gateway of last resort is 10.0.0.2 to network 0.0.0.0 ",
+                        RunOn(main, 0, "enable", "configure terminal", "ip route 0.0.0.0 0.0.0.0 10.0.0.2", "end", "show ip route"))
+        Dim sw1 = RunOn(main, 3, "enable", "configure terminal", "vlan 5", "exit", "interface fastethernet 0/2", "switchport access vlan 5",
+                        "switchport access vlan 1", "end", "show vlan")
+        Assert.Contains("1     default                             active  fa0/1,fa0/2,fa0/3,fa0/4," & vbCrLf, sw1)
+        main.Close()
+    End Sub
+
     ' The console of a member of the main window: the lines typed into it, then what it shows.
     Private Shared Function RunOn(main As frmciscocp, member As Integer, ParamArray lines() As String) As String
         main.cbocomumember.SelectedIndex = member

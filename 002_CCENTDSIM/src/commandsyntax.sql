@@ -517,6 +517,9 @@ INSERT INTO tblsublabcmds1 (tbl_index, ref, command, more_words) VALUES (46, 59,
 INSERT INTO tblsublabcmds2 (tbl_index, ref, command, more_words) VALUES (42, 46, '<A.B.C.D>', 1);
 INSERT INTO tblsublabcmds3 (tbl_index, ref, command, more_words) VALUES (15, 42, '<A.B.C.D>', 1);
 INSERT INTO tblsublabcmds4 (tbl_index, ref, command) VALUES (13, 15, '<A.B.C.D>');
+INSERT INTO tblsublabcmds2 (tbl_index, ref, command, more_words) VALUES (331, 46, '0.0.0.0', 1);
+INSERT INTO tblsublabcmds3 (tbl_index, ref, command, more_words) VALUES (254, 331, '0.0.0.0', 1);
+INSERT INTO tblsublabcmds4 (tbl_index, ref, command, has_values, value_count, value1) VALUES (122, 254, '<A.B.C.D>', 1, 1, 'default_gateway');
 INSERT INTO tblsublabcmds1 (tbl_index, ref, command, more_words) VALUES (47, 59, 'access-list', 1);
 INSERT INTO tblsublabcmds2 (tbl_index, ref, command, more_words) VALUES (43, 47, 'standard', 1);
 INSERT INTO tblsublabcmds3 (tbl_index, ref, command) VALUES (16, 43, '<list_name>');

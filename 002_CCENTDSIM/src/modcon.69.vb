@@ -86,11 +86,11 @@ multiplerecord:
                         End If
                     End If
                     daconf.Close()
-                    ' The VLAN must already exist for this device, or nothing is stored.
+                    ' The VLAN must exist on this device (VLAN 1 always does), or nothing is stored.
                     cmdconf = New OleDbCommand("select * from " & "vlan_info" & " where vlan_num = ? and ref_dev = " & dpeno, con)
                     cmdconf.Parameters.AddWithValue("@vlan_num", routvalues(m))
                     daconf = cmdconf.ExecuteReader
-                    If daconf.HasRows Then
+                    If daconf.HasRows Or routvalues(m) = "1" Then
 
 
                     Else
