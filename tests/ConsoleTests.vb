@@ -84,4 +84,64 @@ Public Class ConsoleTests
         Next
         main.Close()
     End Sub
+
+    <Fact>
+    Public Sub PingGoesFromR1AndFromPc1AcrossR1ToR2()
+        Dim main = GuiTests.OpenMain()
+        RunOn(main, 1, "enable", "configure terminal", "interface serial 0/0", "no shutdown", "exit", "interface fastethernet 0/0",
+              "no shutdown", "exit", "ip route 192.168.1.0 255.255.255.0 10.0.0.1")
+        Dim r1 = RunOn(main, 0, "enable", "configure terminal", "interface fastethernet 0/0", "no shutdown", "exit", "interface serial 0/0",
+                       "no shutdown", "exit", "ip route 192.168.2.0 255.255.255.0 10.0.0.2", "end", "ping 172.31.9.1", "ping 10.0.0.2")
+        Assert.Contains("R1#ping 172.31.9.1" & vbCrLf & "Trying 172.31.9.1" & vbCrLf & "% Destination unreachable; gateway or host down", r1)
+        Dim success = "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf
+        Assert.EndsWith(success, r1)
+        Assert.EndsWith(success, RunOn(main, 4, "ping 192.168.2.1"))
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ShowCommandsAnswerCefMplsDhcpBgpAndIpv6()
+        Dim main = GuiTests.OpenMain()
+        RunOn(main, 0, "enable", "configure terminal", "ip cef", "interface serial 0/0", "no shutdown", "mpls ip", "mpls label protocol ldp",
+              "ipv6 address 2001:db8:1::1/64", "ipv6 ospf 1 area 0", "exit", "ipv6 router ospf 1", "router-id 1.1.1.1", "exit",
+              "router bgp 100", "network 10.0.0.0", "exit", "service dhcp", "ip dhcp pool P1", "network 192.168.1.0 255.255.255.0")
+        Assert.EndsWith("serial0/0             Yes         No        Yes" & vbCrLf,
+                        RunOn(main, 2, "enable", "configure terminal", "ip cef", "interface serial 0/0", "mpls ip", "end", "show mpls interfaces"))
+        Dim r2 = RunOn(main, 1, "enable", "configure terminal", "ip cef", "interface fastethernet 0/0", "no shutdown", "exit",
+                       "interface serial 0/1", "mpls ip", "mpls label protocol ldp", "exit", "interface serial 0/0", "no shutdown", "mpls ip",
+                       "mpls label protocol ldp", "exit", "router bgp 200", "network 10.0.0.0", "network 192.168.2.0", "end", "show mpls ldp neighbor")
+        Assert.Contains("Peer LDP Ident: 10.0.0.1:0;  Local LDP Ident 192.168.2.1:0", r2)
+        Dim r1 = RunOn(main, 0, "enable", "show ip cef", "show ip route", "show ip dhcp binding", "show running-config", "show ipv6 ospf")
+        Assert.Contains("R1#show ip cef" & vbCrLf & "10.0.0.4              10.0.0.2              Serial0/0", r1)
+        Assert.Contains("B         192.168.2.0       [110/324] via 10.0.0.2, 00:00:08, Serial0/0", r1)
+        Assert.Contains("R1#show ip dhcp binding" & vbCrLf & "IP Address        Hardware Address  Lease expiration  Type", r1)
+        Assert.Contains("interface Serial0/0" & vbCrLf & "ip address 10.0.0.1" & vbCrLf & "mask address 255.255.255.252" & vbCrLf &
+                        "ipv6 address 2001:0db8:0001:0000:0000:0000:0000:0001", r1)
+        Assert.Contains("Routing Process ""ospfv3 1"" with ID 1.1.1.1", r1)
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DefaultRouteIsTheGatewayOfLastResortAndAPortGoesBackToVlan1()
+        Dim main = GuiTests.OpenMain()
+        Assert.Contains(" Gateway of last resort is 10.0.0.2 to network 0.0.0.0 ",
+                        RunOn(main, 0, "enable", "configure terminal", "ip route 0.0.0.0 0.0.0.0 10.0.0.2", "end", "show ip route"))
+        Dim sw1 = RunOn(main, 3, "enable", "configure terminal", "vlan 5", "exit", "interface fastethernet 0/2", "switchport access vlan 5",
+                        "switchport access vlan 1", "end", "show vlan")
+        Assert.Contains("1     default                             active  fa0/1,fa0/2,fa0/3,fa0/4," & vbCrLf, sw1)
+        main.Close()
+    End Sub
+
+    ' The console of a member of the main window: the lines typed into it, then what it shows.
+    Private Shared Function RunOn(main As frmciscocp, member As Integer, ParamArray lines() As String) As String
+        main.cbocomumember.SelectedIndex = member
+        main.butconsole.PerformClick()
+        Dim frm = GuiTests.Open(Of frmconsole)()
+        For Each line In lines
+            ConsoleTests.Type(frm, line)
+        Next
+        Dim shown = frm.txtoutput.Text
+        frm.Close()
+        Return shown
+    End Function
 End Class
