@@ -267,7 +267,7 @@ Public Class CommandSyntaxTests
         Assert.Contains("64 bytes from ::1", response)
         Lines("telnet R9")
         Assert.Equal("% Unrecognized host or address, or protocol not running.", response)
-        Lines("show sessions")
+        Lines("show users", "show sessions")
         Assert.Contains("Conn", buffer1)
         Typed("resume 1")
         Assert.False(cmdfnd)

@@ -437,6 +437,7 @@ Partial Module modcon
         device = dr.Item(1)
         prevdev = device
         deviceused = dr.GetName(1)
+        prevdevused = deviceused
         dr.Close()
 
         cmd = New OleDbCommand("select * from device where Device_Name = ?", con)
