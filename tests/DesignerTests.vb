@@ -60,6 +60,11 @@ Public Class DesignerTests
         answerer.Dispose()
         des.ModNwDes.con.Close()
         Assert.Equal("", unexpected)
+        ' Each window of the designer is disposed once it is closed: Mono would finalize it and may
+        ' die there, on its owner's layout.
+        For Each dlg As Form In answered
+            If dlg.GetType().Assembly Is GetType(des.frmdesmain).Assembly Then Assert.True(dlg.IsDisposed, dlg.Name)
+        Next
     End Sub
 
     Private Sub AnswerModal(ByVal sender As Object, ByVal e As EventArgs)

@@ -452,6 +452,7 @@ Partial Public Class frmdesmain
     Private Sub picdevmodel_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles picdevmodel.DoubleClick
         Dim frmobj As New frmimageresize(strdevmodelimgpath)
         frmobj.ShowDialog()
+        frmobj.Dispose()
     End Sub
 
     Private Sub frmdesmain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

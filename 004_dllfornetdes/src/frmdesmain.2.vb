@@ -601,10 +601,12 @@ Partial Public Class frmdesmain
         If Not ipassign_dev = "2950" And Not ipassign_dev = "1912" And Not ipassign_dev = "2960-24TT-L" And Not ipassign_dev = "2960-8TC-L" And Not ipassign_dev = "2970G-24T" And Not ipassign_dev = "2960S-24PS-L" Then
             Dim frmdevprop As frmdevicestats = New frmdevicestats
             frmdevprop.ShowDialog()
+            frmdevprop.Dispose()
         Else
 
             Dim frmSwdevprop As frmSwdevicestats = New frmSwdevicestats
             frmSwdevprop.ShowDialog()
+            frmSwdevprop.Dispose()
 
         End If
     End Sub

@@ -311,6 +311,7 @@ Partial Public Class frmdesmain
                 picnetwork.Invalidate()
                 picnetwork.Refresh()
                 frm1.ShowDialog()
+                frm1.Dispose()
                 ' concancel is reset so the next selection does not start cancelled.
                 If concancel = True Then
                     booldoinvoke = False

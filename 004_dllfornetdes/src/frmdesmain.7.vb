@@ -265,6 +265,7 @@ Partial Public Class frmdesmain
             End If
             ' The dialog is modal, so the position is read and saved only after it closes.
             itspv2.ShowDialog()
+            itspv2.Dispose()
             booldoinvoke = False
             picnetwork.Invalidate()
 
@@ -514,6 +515,7 @@ Partial Public Class frmdesmain
             If Reader.Item(3) = True Then
                 drag_device_cat = dragdevice
                 slotselfrm.ShowDialog()
+                slotselfrm.Dispose()
             End If
 
         End If

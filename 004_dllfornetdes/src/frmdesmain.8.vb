@@ -317,6 +317,7 @@ Partial Public Class frmdesmain
                         picnetwork.Invalidate()
                         picnetwork.Refresh()
                         .ShowDialog()
+                        .Dispose()
                     End With
                     Exit For
                 End If
@@ -426,6 +427,7 @@ Partial Public Class frmdesmain
     Private Sub mnuconfdev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuconfdev.Click
         With New frmIPassign
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -444,6 +446,7 @@ Partial Public Class frmdesmain
     Private Sub mnuremcon_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuremcon.Click
         With New frmremcon
             .ShowDialog()
+            .Dispose()
             booldoinvoke = False
             picnetwork.Invalidate()
             picnetwork.Refresh()

@@ -29,6 +29,7 @@ Public Class frmdevicestats
         If (hmany = True) Then
             frmsubint.lbltext.Text = "Sub Interface Configuration Details"
             frmsubint.ShowDialog()
+            frmsubint.Dispose()
         End If
     End Sub
 

@@ -41,6 +41,7 @@ Public Class frmremcon
             rem_int_sel = strint
             frmsubint.lbltext.Text = "Sub Interface Configuration Details"
             frmsubint.ShowDialog()
+            frmsubint.Dispose()
             Exit Sub
         End If
         rdr.Close()
