@@ -232,6 +232,16 @@ Public Class DesignerTests
         Pump()
     End Sub
 
+    ''' <summary>The colour of the canvas on the screen, as the user sees it, at a point.</summary>
+    Private Function Shown(ByVal x As Integer, ByVal y As Integer) As Color
+        Using bmp As New Bitmap(1, 1)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.CopyFromScreen(OnCanvas(x, y), Point.Empty, New Size(1, 1))
+            End Using
+            Return bmp.GetPixel(0, 0)
+        End Using
+    End Function
+
     ''' <summary>The colour of the canvas, as drawn, at a point.</summary>
     Private Function Drawn(ByVal x As Integer, ByVal y As Integer) As Color
         Using bmp As New Bitmap(f.picnetwork.Width, f.picnetwork.Height)
@@ -537,5 +547,16 @@ Public Class DesignerTests
         Assert.True(f.IsDisposed)
         Assert.Empty(Rows("select * from devicenames"))
         Assert.Contains("[PC1]", File.ReadAllLines(Path.Combine(folder, "user_conf", "exit.dgm")))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigureADeviceAndTheCanvasShowsItAgain()
+        RouterAndPc()
+        Address("10.0.0.5", "255.0.0.0")
+        Popup(70, 70, f.mnuconfdev)
+        Assert.Equal({"Ethernet0|10.0.0.5"}, Rows("select interfacetype,ipadd from ip where hostname='R1' and ipadd <> ''"))
+        Using icon As New Bitmap(Path.Combine(folder, "router.ico"))
+            Assert.Equal(icon.GetPixel(10, 10).ToArgb(), Shown(70, 70).ToArgb())
+        End Using
     End Sub
 End Class

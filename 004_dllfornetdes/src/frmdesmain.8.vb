@@ -428,6 +428,9 @@ Partial Public Class frmdesmain
         With New frmIPassign
             .ShowDialog()
             .Dispose()
+            booldoinvoke = False
+            picnetwork.Invalidate()
+            picnetwork.Refresh()
         End With
     End Sub
 
