@@ -372,6 +372,16 @@ Public Class DesignerTests
         Assert.Empty(Rows("select * from ip where connected = 1"))
         Assert.False(f.Line1(0).Visible)
         Assert.Equal(0, des.ModNwDes.ln)
+
+        ' An Ethernet link drawn after the Frame Relay line was moved keeps its labels in ip.
+        Reply("PC1")
+        Address("10.0.0.3", "255.0.0.0")
+        Drop("PC", 200, 250)
+        Choose("Ethernet0", "OK")
+        Drop("Ethernet", 430, 110)
+        Choose("Ethernet0", "OK")
+        Click(210, 260)
+        Assert.Equal({"R2|Ethernet0|386|159", "PC1|Ethernet0|254|216"}, Rows("select hostname,interfacetype,label_x,label_y from ip where connected = 1"))
     End Sub
 
     <Fact>

@@ -181,7 +181,6 @@ Partial Public Class frmdesmain
         Dim ipindex As String = ""
         Dim ipfromdb As String = ""
         Dim subnetfromdb As String = ""
-        Dim frompos As Integer
         Dim p As Integer
         Dim drawfrompos As Integer
         Dim drawendpos As Integer
@@ -231,7 +230,7 @@ Partial Public Class frmdesmain
             host_name = useddev(3, p)
         End If
         cmdread = New OleDbCommand("select * from ip where lineno = ? and hostname = ? ", con)
-        cmdread.Parameters.AddWithValue("@lineno", frompos + 1)
+        cmdread.Parameters.AddWithValue("@lineno", line_no)
         cmdread.Parameters.AddWithValue("@hostname", If(host_name, ""))
         readerobj = cmdread.ExecuteReader()
         frame_connection = False
@@ -243,7 +242,7 @@ Partial Public Class frmdesmain
             readerobj.Close()
         Else
             cmdread = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = ? and  [ip].hostname = ? ", con)
-            cmdread.Parameters.AddWithValue("@lineno", frompos + 1)
+            cmdread.Parameters.AddWithValue("@lineno", line_no)
             cmdread.Parameters.AddWithValue("@hostname", If(host_name, ""))
             readerobj = cmdread.ExecuteReader()
             frame_connection = True
@@ -258,6 +257,7 @@ Partial Public Class frmdesmain
         drawfrompos = useddev(0, p)
         drawendpos = useddev(1, p)
         drawlbl_move(line_no, p, rec, ipindex, drawfrompos, drawendpos, ipfromdb, subnetfromdb)
+        frame_connection = False
     End Sub
     ''' <summary>
     ''' Column 1 True gives "s" and column 2 True gives "e", with column 1 checked first. With no
