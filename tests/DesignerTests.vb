@@ -433,13 +433,36 @@ Public Class DesignerTests
     Public Sub RemoveADeviceWithItsConnection()
         RouterAndPc()
         Connect()
+        ' Line 2 joins R1 Serial0 to R2 Serial0; then R1, on lines 1 and 2, is moved, and line 3,
+        ' R1 Serial1 to R3 Serial0, is drawn after the move.
+        Reply("R2")
+        Address("10.1.0.2", "255.255.0.0")
+        Drop("2501", 60, 250)
+        Choose("Serial0", "OK")
+        Drop("Serial", 70, 70)
+        Choose("Serial0", "OK")
+        Click(70, 260)
+        Mouse(OnCanvas(70, 70), OnCanvas(100, 80))
+        Reply("R3")
+        Address("10.2.0.3", "255.255.0.0")
+        Drop("2501", 220, 250)
+        Choose("Serial1", "OK")
+        Drop("Serial", 110, 90)
+        Choose("Serial0", "OK")
+        Click(230, 260)
         Press("Yes")
         Press("OK")
         Popup(310, 160, f.mnuremdev)
-        Assert.Equal({"R1"}, Rows("select hostname from devicenames"))
-        Assert.Equal({"R1"}, Rows("select distinct hostname from ip"))
-        Assert.Empty(Rows("select * from ip where connected = 1"))
-        Assert.Equal(0, des.ModNwDes.ln)
+        Assert.Equal({"R1", "R2", "R3"}, Rows("select hostname from devicenames"))
+        Assert.Equal({"R1", "R2", "R3"}, Rows("select distinct hostname from ip"))
+        Assert.Equal({"R1|Serial0|1|70|139", "R2|Serial0|1|90|206", "R1|Serial1|2|144|139", "R3|Serial0|2|196|216"},
+                     Rows("select hostname,interfacetype,lineno,label_x,label_y from ip where connected = 1 order by lineno,hostname"))
+        Assert.Equal({"R1|True|False|1|Serial0", "R2|False|True|1|Serial0", "R1|True|False|2|Serial1", "R3|False|True|2|Serial0"},
+                     Rows("select * from linestart_endx order by lineno,hostname"))
+        Assert.Equal(2, des.ModNwDes.ln)
+        ' The line left to R2 follows it when it moves.
+        Mouse(OnCanvas(70, 260), OnCanvas(200, 250))
+        Assert.Equal(New Point(205, 255), New Point(f.Line1(0).X2, f.Line1(0).Y2))
     End Sub
 
     <Fact>

@@ -315,6 +315,12 @@ Partial Public Class frmdesmain
                 cmd.ExecuteNonQuery()
                 cmd = New OleDbCommand("UPDATE sub_int_det SET lineno = lineno - 1 where lineno > 0 and lineno > " & ln1, con)
                 cmd.ExecuteNonQuery()
+                cmd = New OleDbCommand("delete * from linestart_endx where lineno = ?", con)
+                cmd.Parameters.AddWithValue("@lineno", ln1)
+                cmd.ExecuteNonQuery()
+                cmd = New OleDbCommand("UPDATE linestart_endx SET lineno = lineno - 1 where lineno > ?", con)
+                cmd.Parameters.AddWithValue("@lineno", ln1)
+                cmd.ExecuteNonQuery()
             End If
         End While
         rdr1.Close()
