@@ -22,8 +22,13 @@ Public Class frmSlotSel
         While rdr.Read()
             ' A new slot gets its label and an empty list; its first choice, empty, means no module.
             If cboslot Is Nothing OrElse cboslot.Tag <> rdr(0) Then
-                tblslots.Controls.Add(New Label With {.Text = rdr(0), .AutoSize = True})
-                cboslot = New ComboBox With {.Tag = rdr(0), .DropDownStyle = ComboBoxStyle.DropDownList}
+                Dim lblslot As New Label
+                lblslot.Text = rdr(0)
+                lblslot.AutoSize = True
+                tblslots.Controls.Add(lblslot)
+                cboslot = New ComboBox
+                cboslot.Tag = rdr(0)
+                cboslot.DropDownStyle = ComboBoxStyle.DropDownList
                 cboslot.Items.Add("")
                 tblslots.Controls.Add(cboslot)
             End If
