@@ -206,22 +206,30 @@ Public Class DesignerTests
                End Sub)
     End Sub
 
+    ''' <summary>Drops a model at (x,y), names it and gives its first interface an address (mask 255.0.0.0).</summary>
+    Private Sub Place(ByVal model As String, ByVal host As String, ByVal ip As String, ByVal x As Integer, ByVal y As Integer)
+        Reply(host)
+        Address(ip, "255.0.0.0")
+        Drop(model, x, y)
+    End Sub
+
+    ''' <summary>Drops a connector on a device at (x1,y1), clicks the other at (x2,y2) and chooses each end's interface.</summary>
+    Private Sub Link(ByVal connector As String, ByVal from As String, ByVal x1 As Integer, ByVal y1 As Integer, ByVal [to] As String, ByVal x2 As Integer, ByVal y2 As Integer)
+        Choose(from, "OK")
+        Drop(connector, x1, y1)
+        Choose([to], "OK")
+        Click(x2, y2)
+    End Sub
+
     ''' <summary>A 2501 router R1 at (60,60) and a PC PC1 at (300,150), each with an address.</summary>
     Private Sub RouterAndPc()
-        Reply("R1")
-        Address("10.0.0.1", "255.0.0.0")
-        Drop("2501", 60, 60)
-        Reply("PC1")
-        Address("10.0.0.2", "255.0.0.0")
-        Drop("PC", 300, 150)
+        Place("2501", "R1", "10.0.0.1", 60, 60)
+        Place("PC", "PC1", "10.0.0.2", 300, 150)
     End Sub
 
     ''' <summary>Connects R1 Ethernet0 to PC1 Ethernet0 with an Ethernet cable.</summary>
     Private Sub Connect()
-        Choose("Ethernet0", "OK")
-        Drop("Ethernet", 70, 70)
-        Choose("Ethernet0", "OK")
-        Click(310, 160)
+        Link("Ethernet", "Ethernet0", 70, 70, "Ethernet0", 310, 160)
     End Sub
 
     ''' <summary>Right-clicks a device and chooses an item of its popup menu.</summary>
@@ -337,16 +345,9 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub FrameRelayLinkFollowsItsDeviceAndIsRemovedFromTheDeviceProperties()
-        Reply("R1")
-        Address("10.0.0.1", "255.0.0.0")
-        Drop("2501", 60, 60)
-        Reply("R2")
-        Address("10.0.0.2", "255.0.0.0")
-        Drop("2501", 300, 150)
-        Choose("Serial0", "OK")
-        Drop("Frame Relay", 70, 70)
-        Choose("Serial0", "OK")
-        Click(310, 160)
+        Place("2501", "R1", "10.0.0.1", 60, 60)
+        Place("2501", "R2", "10.0.0.2", 300, 150)
+        Link("Frame Relay", "Serial0", 70, 70, "Serial0", 310, 160)
         Assert.Equal({"1|R2|Serial0|1|1", "1|R1|Serial0|1|1"}, Rows("select sun_int_num,todevice,tointerface,lineno,to_sub_int_num from sub_int_det"))
         Assert.Equal({"R1|Serial0|", "R2|Serial0|"}, Rows("select hostname,interfacetype,todevice from ip where connected = 1"))
         Mouse(OnCanvas(310, 160), OnCanvas(420, 100))
@@ -374,13 +375,8 @@ Public Class DesignerTests
         Assert.Equal(0, des.ModNwDes.ln)
 
         ' An Ethernet link drawn after the Frame Relay line was moved keeps its labels in ip.
-        Reply("PC1")
-        Address("10.0.0.3", "255.0.0.0")
-        Drop("PC", 200, 250)
-        Choose("Ethernet0", "OK")
-        Drop("Ethernet", 430, 110)
-        Choose("Ethernet0", "OK")
-        Click(210, 260)
+        Place("PC", "PC1", "10.0.0.3", 200, 250)
+        Link("Ethernet", "Ethernet0", 430, 110, "Ethernet0", 210, 260)
         Assert.Equal({"R2|Ethernet0|386|159", "PC1|Ethernet0|254|216"}, Rows("select hostname,interfacetype,label_x,label_y from ip where connected = 1"))
     End Sub
 
@@ -435,21 +431,11 @@ Public Class DesignerTests
         Connect()
         ' Line 2 joins R1 Serial0 to R2 Serial0; then R1, on lines 1 and 2, is moved, and line 3,
         ' R1 Serial1 to R3 Serial0, is drawn after the move.
-        Reply("R2")
-        Address("10.1.0.2", "255.255.0.0")
-        Drop("2501", 60, 250)
-        Choose("Serial0", "OK")
-        Drop("Serial", 70, 70)
-        Choose("Serial0", "OK")
-        Click(70, 260)
+        Place("2501", "R2", "10.0.0.3", 60, 250)
+        Link("Serial", "Serial0", 70, 70, "Serial0", 70, 260)
         Mouse(OnCanvas(70, 70), OnCanvas(100, 80))
-        Reply("R3")
-        Address("10.2.0.3", "255.255.0.0")
-        Drop("2501", 220, 250)
-        Choose("Serial1", "OK")
-        Drop("Serial", 110, 90)
-        Choose("Serial0", "OK")
-        Click(230, 260)
+        Place("2501", "R3", "10.0.0.4", 220, 250)
+        Link("Serial", "Serial1", 110, 90, "Serial0", 230, 260)
         Press("Yes")
         Press("OK")
         Popup(310, 160, f.mnuremdev)
