@@ -430,7 +430,6 @@ Partial Public Class frmdesmain
             .Dispose()
             booldoinvoke = False
             picnetwork.Invalidate()
-            picnetwork.Refresh()
         End With
     End Sub
 
