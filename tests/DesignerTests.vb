@@ -60,6 +60,11 @@ Public Class DesignerTests
         answerer.Dispose()
         des.ModNwDes.con.Close()
         Assert.Equal("", unexpected)
+        ' Each window of the designer is disposed once it is closed: Mono would finalize it and may
+        ' die there, on its owner's layout.
+        For Each dlg As Form In answered
+            If dlg.GetType().Assembly Is GetType(des.frmdesmain).Assembly Then Assert.True(dlg.IsDisposed, dlg.Name)
+        Next
     End Sub
 
     Private Sub AnswerModal(ByVal sender As Object, ByVal e As EventArgs)
@@ -201,22 +206,30 @@ Public Class DesignerTests
                End Sub)
     End Sub
 
+    ''' <summary>Drops a model at (x,y), names it and gives its first interface an address (mask 255.0.0.0).</summary>
+    Private Sub Place(ByVal model As String, ByVal host As String, ByVal ip As String, ByVal x As Integer, ByVal y As Integer)
+        Reply(host)
+        Address(ip, "255.0.0.0")
+        Drop(model, x, y)
+    End Sub
+
+    ''' <summary>Drops a connector on a device at (x1,y1), clicks the other at (x2,y2) and chooses each end's interface.</summary>
+    Private Sub Link(ByVal connector As String, ByVal from As String, ByVal x1 As Integer, ByVal y1 As Integer, ByVal [to] As String, ByVal x2 As Integer, ByVal y2 As Integer)
+        Choose(from, "OK")
+        Drop(connector, x1, y1)
+        Choose([to], "OK")
+        Click(x2, y2)
+    End Sub
+
     ''' <summary>A 2501 router R1 at (60,60) and a PC PC1 at (300,150), each with an address.</summary>
     Private Sub RouterAndPc()
-        Reply("R1")
-        Address("10.0.0.1", "255.0.0.0")
-        Drop("2501", 60, 60)
-        Reply("PC1")
-        Address("10.0.0.2", "255.0.0.0")
-        Drop("PC", 300, 150)
+        Place("2501", "R1", "10.0.0.1", 60, 60)
+        Place("PC", "PC1", "10.0.0.2", 300, 150)
     End Sub
 
     ''' <summary>Connects R1 Ethernet0 to PC1 Ethernet0 with an Ethernet cable.</summary>
     Private Sub Connect()
-        Choose("Ethernet0", "OK")
-        Drop("Ethernet", 70, 70)
-        Choose("Ethernet0", "OK")
-        Click(310, 160)
+        Link("Ethernet", "Ethernet0", 70, 70, "Ethernet0", 310, 160)
     End Sub
 
     ''' <summary>Right-clicks a device and chooses an item of its popup menu.</summary>
@@ -226,6 +239,16 @@ Public Class DesignerTests
         item.PerformClick()
         Pump()
     End Sub
+
+    ''' <summary>The colour of the canvas on the screen, as the user sees it, at a point.</summary>
+    Private Function Shown(ByVal x As Integer, ByVal y As Integer) As Color
+        Using bmp As New Bitmap(1, 1)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.CopyFromScreen(OnCanvas(x, y), Point.Empty, New Size(1, 1))
+            End Using
+            Return bmp.GetPixel(0, 0)
+        End Using
+    End Function
 
     ''' <summary>The colour of the canvas, as drawn, at a point.</summary>
     Private Function Drawn(ByVal x As Integer, ByVal y As Integer) As Color
@@ -322,16 +345,9 @@ Public Class DesignerTests
 
     <Fact>
     Public Sub FrameRelayLinkFollowsItsDeviceAndIsRemovedFromTheDeviceProperties()
-        Reply("R1")
-        Address("10.0.0.1", "255.0.0.0")
-        Drop("2501", 60, 60)
-        Reply("R2")
-        Address("10.0.0.2", "255.0.0.0")
-        Drop("2501", 300, 150)
-        Choose("Serial0", "OK")
-        Drop("Frame Relay", 70, 70)
-        Choose("Serial0", "OK")
-        Click(310, 160)
+        Place("2501", "R1", "10.0.0.1", 60, 60)
+        Place("2501", "R2", "10.0.0.2", 300, 150)
+        Link("Frame Relay", "Serial0", 70, 70, "Serial0", 310, 160)
         Assert.Equal({"1|R2|Serial0|1|1", "1|R1|Serial0|1|1"}, Rows("select sun_int_num,todevice,tointerface,lineno,to_sub_int_num from sub_int_det"))
         Assert.Equal({"R1|Serial0|", "R2|Serial0|"}, Rows("select hostname,interfacetype,todevice from ip where connected = 1"))
         Mouse(OnCanvas(310, 160), OnCanvas(420, 100))
@@ -357,6 +373,11 @@ Public Class DesignerTests
         Assert.Empty(Rows("select * from ip where connected = 1"))
         Assert.False(f.Line1(0).Visible)
         Assert.Equal(0, des.ModNwDes.ln)
+
+        ' An Ethernet link drawn after the Frame Relay line was moved keeps its labels in ip.
+        Place("PC", "PC1", "10.0.0.3", 200, 250)
+        Link("Ethernet", "Ethernet0", 430, 110, "Ethernet0", 210, 260)
+        Assert.Equal({"R2|Ethernet0|386|159", "PC1|Ethernet0|254|216"}, Rows("select hostname,interfacetype,label_x,label_y from ip where connected = 1"))
     End Sub
 
     <Fact>
@@ -408,13 +429,26 @@ Public Class DesignerTests
     Public Sub RemoveADeviceWithItsConnection()
         RouterAndPc()
         Connect()
+        ' Line 2 joins R1 Serial0 to R2 Serial0; then R1, on lines 1 and 2, is moved, and line 3,
+        ' R1 Serial1 to R3 Serial0, is drawn after the move.
+        Place("2501", "R2", "10.0.0.3", 60, 250)
+        Link("Serial", "Serial0", 70, 70, "Serial0", 70, 260)
+        Mouse(OnCanvas(70, 70), OnCanvas(100, 80))
+        Place("2501", "R3", "10.0.0.4", 220, 250)
+        Link("Serial", "Serial1", 110, 90, "Serial0", 230, 260)
         Press("Yes")
         Press("OK")
         Popup(310, 160, f.mnuremdev)
-        Assert.Equal({"R1"}, Rows("select hostname from devicenames"))
-        Assert.Equal({"R1"}, Rows("select distinct hostname from ip"))
-        Assert.Empty(Rows("select * from ip where connected = 1"))
-        Assert.Equal(0, des.ModNwDes.ln)
+        Assert.Equal({"R1", "R2", "R3"}, Rows("select hostname from devicenames"))
+        Assert.Equal({"R1", "R2", "R3"}, Rows("select distinct hostname from ip"))
+        Assert.Equal({"R1|Serial0|1|70|139", "R2|Serial0|1|90|206", "R1|Serial1|2|144|139", "R3|Serial0|2|196|216"},
+                     Rows("select hostname,interfacetype,lineno,label_x,label_y from ip where connected = 1 order by lineno,hostname"))
+        Assert.Equal({"R1|True|False|1|Serial0", "R2|False|True|1|Serial0", "R1|True|False|2|Serial1", "R3|False|True|2|Serial0"},
+                     Rows("select * from linestart_endx order by lineno,hostname"))
+        Assert.Equal(2, des.ModNwDes.ln)
+        ' The line left to R2 follows it when it moves.
+        Mouse(OnCanvas(70, 260), OnCanvas(200, 250))
+        Assert.Equal(New Point(205, 255), New Point(f.Line1(0).X2, f.Line1(0).Y2))
     End Sub
 
     <Fact>
@@ -524,5 +558,16 @@ Public Class DesignerTests
         Assert.True(f.IsDisposed)
         Assert.Empty(Rows("select * from devicenames"))
         Assert.Contains("[PC1]", File.ReadAllLines(Path.Combine(folder, "user_conf", "exit.dgm")))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigureADeviceAndTheCanvasShowsItAgain()
+        RouterAndPc()
+        Address("10.0.0.5", "255.0.0.0")
+        Popup(70, 70, f.mnuconfdev)
+        Assert.Equal({"Ethernet0|10.0.0.5"}, Rows("select interfacetype,ipadd from ip where hostname='R1' and ipadd <> ''"))
+        Using icon As New Bitmap(Path.Combine(folder, "router.ico"))
+            Assert.Equal(icon.GetPixel(10, 10).ToArgb(), Shown(70, 70).ToArgb())
+        End Using
     End Sub
 End Class
