@@ -109,8 +109,11 @@ Public Class ConsoleTests
                         RunOn(main, 2, "enable", "configure terminal", "ip cef", "interface serial 0/0", "mpls ip", "end", "show mpls interfaces"))
         Dim r2 = RunOn(main, 1, "enable", "configure terminal", "ip cef", "interface fastethernet 0/0", "no shutdown", "exit",
                        "interface serial 0/1", "mpls ip", "mpls label protocol ldp", "exit", "interface serial 0/0", "no shutdown", "mpls ip",
-                       "mpls label protocol ldp", "exit", "router bgp 200", "network 10.0.0.0", "network 192.168.2.0", "end", "show mpls ldp neighbor")
+                       "mpls label protocol ldp", "ipv6 address 2001:db8:1::2/64", "ipv6 ospf 1 area 0", "exit", "ipv6 router ospf 1",
+                       "router-id 2.2.2.2", "exit", "router bgp 200", "network 10.0.0.0", "network 192.168.2.0", "end", "show mpls ldp neighbor",
+                       "show ipv6 ospf")
         Assert.Contains("Peer LDP Ident: 10.0.0.1:0;  Local LDP Ident 192.168.2.1:0", r2)
+        Assert.Contains("Routing Process ""ospfv3 1"" with ID 2.2.2.2", r2)
         Dim r1 = RunOn(main, 0, "enable", "show ip cef", "show ip route", "show ip dhcp binding", "show running-config", "show ipv6 ospf")
         Assert.Contains("R1#show ip cef" & vbCrLf & "10.0.0.4              10.0.0.2              Serial0/0", r1)
         Assert.Contains("B         192.168.2.0       [110/324] via 10.0.0.2, 00:00:08, Serial0/0", r1)

@@ -58,22 +58,14 @@ Partial Module modcon
                 reader.Close()
 
             ElseIf route_rec(0) = "router-id" Then
-                ' The router ID is written to every EIGRP row of this device.
+                ' The router ID is written to every EIGRP and OSPFv3 row of this device.
                 cmd = New OleDbCommand("update IPV6_eigrp_info set router_id =? where ref=" & vrouter_ref, con)
                 cmd.Parameters.AddWithValue("?", route_rec(1))
                 cmd.ExecuteNonQuery()
 
-                cmd = New OleDbCommand("select int_name,ref from IPV6_OSPF_Info where int_name<>'UA'", con)
-                reader = cmd.ExecuteReader
-
-                If reader.HasRows = True Then
-                    reader.Read()
-                    cmd = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & reader(1), con)
-                    cmd.Parameters.AddWithValue("?", route_rec(1))
-                    cmd.Parameters.AddWithValue("?", reader(0))
-                    cmd.ExecuteNonQuery()
-
-                End If
+                cmd = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where ref=" & vrouter_ref, con)
+                cmd.Parameters.AddWithValue("?", route_rec(1))
+                cmd.ExecuteNonQuery()
 
 
             ElseIf route_rec(0) = "no" And route_rec(1) = "shutdown" Then
