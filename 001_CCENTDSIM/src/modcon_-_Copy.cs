@@ -210,6 +210,7 @@ namespace CCENTDSIM {
                 // read from the database.
                 buffer2 = "Logging buffer size     : 500\r\ntimestamp option        : " + hstsz + "\r\nLogging history size    : 1\r\nLogging console         : enabled\r\nLogging server          : " + logserv + "\r\nServer facility         : " + srvfac + "\r\nServer severity         : " + srvserty + "\r\nCurrent Logging Session : enabled";
             }
+            dr.Close();
             buffer1 = buffer2 + "\r\n";
         }
         /// <summary>
@@ -568,6 +569,7 @@ namespace CCENTDSIM {
                 remote_msk = Conversions.ToString(dr_enc[9]);
                 toshw = "local ident (addr/mask/prot/port): (" + local_addr + "/" + local_msk + "/0/0)\r\nremote ident (addr/mask/prot/port): (" + remote_addr + "/" + remote_msk + "/0/0)\r\n";
             } else {
+                dr_enc.Close();
                 cmdesp_enc = new OleDbCommand("select * from Namd_Aclist_Det where ref_dev=" + Conversions.ToString(devnum), con);
                 dr_enc = cmdesp_enc.ExecuteReader();
                 if (dr_enc.HasRows) {
