@@ -385,6 +385,7 @@ namespace CCENTDSIM
 			{
 				result = "";
 			}
+			oleDbDataReader.Close();
 			return result;
 		}
 
@@ -487,6 +488,7 @@ namespace CCENTDSIM
 					oleDbDataReader.Read();
 					flag = Conversions.ToBoolean(oleDbDataReader[10]);
 				}
+				oleDbDataReader.Close();
             }
 			if (flag)
 			{
@@ -521,6 +523,7 @@ namespace CCENTDSIM
 					if (Operators.CompareString(strdevname, text2, false) == 0)
 					{
 						text = mast_ip[i];
+						oleDbDataReader.Close();
 						break;
 					}
 				}
@@ -547,6 +550,7 @@ namespace CCENTDSIM
 				oleDbDataReader.Read();
 				text = Conversions.ToString(oleDbDataReader[0]);
 			}
+			oleDbDataReader.Close();
 			result = text;
 			return result;
 		}
@@ -590,11 +594,12 @@ namespace CCENTDSIM
 			while (oleDbDataReader.Read())
 			{
 				string text = Conversions.ToString(oleDbDataReader[1]);
-				// On a match the method returns before the reader is closed.
+				// On a match the reader is closed and the method returns.
 				if (Operators.CompareString(text, modcon.des_ip, false) == 0)
 				{
 					modcon.ping_success = true;
 					modcon.calculatepath();
+					oleDbDataReader.Close();
 					return;
 				}
 			}
