@@ -219,6 +219,7 @@ Partial Module modcon
                   "Server facility         : " & logger_fac & vbCrLf & "Server severity         : " & logger_severe & vbCrLf & _
                   "Current Logging Session : enabled"
         End If
+        datareader.Close()
       
         buffer1 = synlog_disptempbuf & vbCrLf
     End Sub
