@@ -138,6 +138,7 @@ Partial Module modcon
             acl_des = "local ident (addr/mask/prot/port): (" + lclident_hostsubnet + "/" + lclident_mask + "/" + "0/0)" + vbCrLf + _
                         "remote ident (addr/mask/prot/port): (" + remoteident_hostsubnet + "/" + remoteident_mask + "/" + "0/0)" + vbCrLf
         Else
+            qreader_devtable.Close()
             qrecinfo = New OleDb.OleDbCommand("select * from Namd_Aclist_Det where ref_dev=" + CStr(devnum), con)
             qreader_devtable = qrecinfo.ExecuteReader
             If qreader_devtable.HasRows Then
