@@ -204,6 +204,7 @@ Partial Module modcon
                 If tmp_addr1 = des_ip Then
                     ping_success = True
                     calculatepath()
+                    dr5.Close()
                     Exit Sub
 
                 End If
