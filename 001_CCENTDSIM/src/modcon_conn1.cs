@@ -9,51 +9,48 @@ namespace CCENTDSIM
 	{
 		private static string functo_convert_hexadecimalto_binary(string strtmpipadd)
 		{
-			string result;
-			string[] array = Strings.Split(strtmpipadd, ".", -1, CompareMethod.Binary);
-			string str = "";
-			string[] array2 = array;
-			for (int i = 0; i < array2.Length; i = checked(i + 1))
+			string[] stroctets = Strings.Split(strtmpipadd, ".", -1, CompareMethod.Binary);
+			string strbinary = "";
+			for (int i = 0; i < stroctets.Length; i = checked(i + 1))
 			{
-				string text = array2[i];
-				str = str + Convert.ToString(Conversions.ToInteger(text), 2).PadLeft(8, '0') + " ";
+				string stroctet = stroctets[i];
+				strbinary = strbinary + Convert.ToString(Conversions.ToInteger(stroctet), 2).PadLeft(8, '0') + " ";
 			}
-			str = Strings.RTrim(str);
-			result = str;
-			return result;
+			strbinary = Strings.RTrim(strbinary);
+			return strbinary;
 		}
 
 		private static void proctodisp_ipcefsummarydet()
 		{
-			int num = 0;
+			int count1 = 0;
 			// stripaddarr and deviceinfoarr are shared state, reset to a single empty slot here
 			// before any of the helpers below append to them.
 			modcon.stripaddarr = new string[1];
 			// deviceinfoarr is only filled by fetchotheripsofthe_nexthopdev1_1_forcefsummary, so
 			// it has to be cleared before every summary run.
 			modcon.deviceinfoarr = new string[1];
-			int num2 = modcon.functoret_devnumfrom_routdevtable(deviceused);
+			int tmpdevno = modcon.functoret_devnumfrom_routdevtable(deviceused);
 			OleDbDataReader oleDbDataReader = new OleDbCommand
 			{
-				CommandText = ("select int_name,next_hop_devname,next_hopip from " + riptbl + " where ref=" + Conversions.ToString(num2) + " and next_hop_devname<>'UA'"),
+				CommandText = ("select int_name,next_hop_devname,next_hopip from " + riptbl + " where ref=" + Conversions.ToString(tmpdevno) + " and next_hop_devname<>'UA'"),
 				Connection = modcon.con
 			}.ExecuteReader();
 			while (oleDbDataReader.Read())
 			{
 				string strint = Conversions.ToString(oleDbDataReader[0]);
-				if (modcon.checkmplsenabled(Conversions.ToString(oleDbDataReader[0]), num2, deviceused))
+				if (modcon.checkmplsenabled(Conversions.ToString(oleDbDataReader[0]), tmpdevno, deviceused))
 				{
 					string strnexthopdevname = Conversions.ToString(oleDbDataReader[1]);
 					string strnexthopip = Conversions.ToString(oleDbDataReader[2]);
 					// Counts the prefixes learned from each directly connected neighbour whose
 					// interface passes checkmplsenabled.
-					num = checked(num + modcon.fetch_negipnetworkaddrdet1_forcefsummary(strnexthopdevname, strnexthopip, strint));
+					count1 = checked(count1 + modcon.fetch_negipnetworkaddrdet1_forcefsummary(strnexthopdevname, strnexthopip, strint));
 				}
 			}
 			oleDbDataReader.Close();
 			oleDbDataReader = new OleDbCommand
 			{
-				CommandText = ("select ip,mask from " + riptbl + " where ref=" + Conversions.ToString(num2) + " and ip<>'UA'"),
+				CommandText = ("select ip,mask from " + riptbl + " where ref=" + Conversions.ToString(tmpdevno) + " and ip<>'UA'"),
 				Connection = modcon.con
 			}.ExecuteReader();
 			while (oleDbDataReader.Read())
@@ -69,70 +66,70 @@ namespace CCENTDSIM
 			oleDbDataReader.Close();
 			// Runs after stripaddarr holds both the neighbours' networks and this device's own
 			// networks, because checknegipexistalready filters second-hop prefixes against them.
-			int num3 = modcon.fetchotheripsofthe_nexthopdev1_forcefsummary();
-			num = checked(num + num3);
-			string text;
+			int intsecondhopcount = modcon.fetchotheripsofthe_nexthopdev1_forcefsummary();
+			count1 = checked(count1 + intsecondhopcount);
+			string strsummary;
 			// A count of zero prints only the CEF state; any prefixes print the full summary, with
 			// the same count used for prefixes, forwarding entries and epoch entries.
-			if (num == 0 & modcon.check_ipcefenabled(modcon.deviceused))
+			if (count1 == 0 & modcon.check_ipcefenabled(modcon.deviceused))
 			{
-				text = "IPv4(CEF is enabled And running)";
+				strsummary = "IPv4(CEF is enabled And running)";
 			}
-			else if (num == 0 & !modcon.check_ipcefenabled(modcon.deviceused))
+			else if (count1 == 0 & !modcon.check_ipcefenabled(modcon.deviceused))
 			{
-				text = "% CEF not running";
+				strsummary = "% CEF not running";
 			}
 			else
 			{
-				text = string.Concat(new string[]
+				strsummary = string.Concat(new string[]
 				{
 					"IPv4(CEF is enabled And running)\r\nVRF Default:\r\n",
-					Conversions.ToString(num),
+					Conversions.ToString(count1),
 					" prefixes (",
-					Conversions.ToString(num),
+					Conversions.ToString(count1),
 					"/0 fwd/non-fwd)Table id 0, 1 resets\r\nDatabase epoch: 0 (",
-					Conversions.ToString(num),
+					Conversions.ToString(count1),
 					" entries at this epoch)"
 				});
 			}
-			modcon.buffer1 = text + "\r\n";
+			modcon.buffer1 = strsummary + "\r\n";
 		}
 
 		private static int fetchotheripsofthe_nexthopdev1_forcefsummary()
 		{
 			int result = 0;
-			int num = modcon.functoret_devnumfrom_routdevtable(modcon.deviceused);
+			int tmpdevno = modcon.functoret_devnumfrom_routdevtable(modcon.deviceused);
 			OleDbDataReader oleDbDataReader = new OleDbCommand
 			{
-				CommandText = ("select int_name,next_hop_devname,next_hopip from " + modcon.riptbl + " where ref=" + Conversions.ToString(num) + " and next_hop_devname<>'UA'"),
+				CommandText = ("select int_name,next_hop_devname,next_hopip from " + modcon.riptbl + " where ref=" + Conversions.ToString(tmpdevno) + " and next_hop_devname<>'UA'"),
 				Connection = modcon.con
 			}.ExecuteReader();
-			string[] array = new string[1];
+			string[] strnexthopdetarr = new string[1];
 			while (oleDbDataReader.Read())
 			{
 				// Each next-hop row is packed as "int_name#next_hop_devname#next_hopip" and split
 				// on "#" again below, so none of these three values may contain "#".
-				string value = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(oleDbDataReader[0], "#"), oleDbDataReader[1]), "#"), oleDbDataReader[2]));
-				array[Information.UBound(array, 1)] = value;
-				array = (string[])Utils.CopyArray(array, new string[checked(Information.UBound(array, 1) + 1 + 1)]);
+				string strdet = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(oleDbDataReader[0], "#"), oleDbDataReader[1]), "#"), oleDbDataReader[2]));
+				strnexthopdetarr[Information.UBound(strnexthopdetarr, 1)] = strdet;
+				strnexthopdetarr = (string[])Utils.CopyArray(strnexthopdetarr, new string[checked(Information.UBound(strnexthopdetarr, 1) + 1 + 1)]);
 			}
 			oleDbDataReader.Close();
-			int num2 = 0;
+			int intfirst = 0;
 			// The growing array always ends with one unused empty slot, so the loop stops at
 			// UBound - 1; when the reader returned no rows, UBound is 0, the upper bound is -1 and
 			// the loop body never runs.
-			int num3 = checked(Information.UBound(array, 1) - 1);
-            string[] array2;
-            for (int i = num2; i <= num3; i = checked(i + 1))
+			int intlast = checked(Information.UBound(strnexthopdetarr, 1) - 1);
+            string[] strvarr1;
+            for (int i = intfirst; i <= intlast; i = checked(i + 1))
 			{
-				array2 = Strings.Split(array[i], "#", -1, CompareMethod.Binary);
-				string strnextintname = array2[0];
-				string strnexthopdev = array2[1];
-				string strnexthopip = array2[2];
-				int num4 = modcon.functoret_devnumfrom_routdevtable(strnexthopdev);
+				strvarr1 = Strings.Split(strnexthopdetarr[i], "#", -1, CompareMethod.Binary);
+				string strnextintname = strvarr1[0];
+				string strnexthopdev = strvarr1[1];
+				string strnexthopip = strvarr1[2];
+				int tmpdevno1 = modcon.functoret_devnumfrom_routdevtable(strnexthopdev);
 				OleDbCommand oleDbCommand = new OleDbCommand
 				{
-					CommandText = ("select next_hop_devname from " + modcon.riptbl + " where ref=" + Conversions.ToString(num4) + " and next_hop_devname<>'UA'  and next_hop_devname<>?"),
+					CommandText = ("select next_hop_devname from " + modcon.riptbl + " where ref=" + Conversions.ToString(tmpdevno1) + " and next_hop_devname<>'UA'  and next_hop_devname<>?"),
 					Connection = modcon.con
 				};
 				oleDbCommand.Parameters.AddWithValue("?", modcon.deviceused ?? "");
@@ -149,23 +146,23 @@ namespace CCENTDSIM
 
 		private static int fetchotheripsofthe_nexthopdev1_1_forcefsummary(string strint1, string strdevip1, string strtmpnxthopdev)
 		{
-			int num = 0;
-			int num2 = modcon.functoret_devnumfrom_routdevtable(strtmpnxthopdev);
+			int count1 = 0;
+			int tmpdevno = modcon.functoret_devnumfrom_routdevtable(strtmpnxthopdev);
 			OleDbDataReader oleDbDataReader = new OleDbCommand
 			{
-				CommandText = ("select int_name,ip,mask from " + modcon.riptbl + " where ref=" + Conversions.ToString(num2) + " and ip<>'UA'"),
+				CommandText = ("select int_name,ip,mask from " + modcon.riptbl + " where ref=" + Conversions.ToString(tmpdevno) + " and ip<>'UA'"),
 				Connection = modcon.con
 			}.ExecuteReader();
 			while (oleDbDataReader.Read())
 			{
-				string text = Conversions.ToString(oleDbDataReader[0]);
+				string strint = Conversions.ToString(oleDbDataReader[0]);
 				string strip = Conversions.ToString(oleDbDataReader[1]);
 				string strmask = Conversions.ToString(oleDbDataReader[2]);
-				int num3;
-				int num4;
+				int intlabel;
+				int intlabel1;
 				// Loopback addresses are kept exactly as stored, while all other interfaces are
 				// reduced to their network address with the mask.
-				if (Strings.InStr(Strings.UCase(text), "LOOPBACK", CompareMethod.Binary) > 0)
+				if (Strings.InStr(Strings.UCase(strint), "LOOPBACK", CompareMethod.Binary) > 0)
 				{
 					strip = strip;
 				}
@@ -179,65 +176,63 @@ namespace CCENTDSIM
 				{
 					// The two generated labels are never read in this method; the calls are kept
 					// only because they advance the label generator.
-					num3 = modcon.generatempls_label();
-					num4 = modcon.generatempls_label();
+					intlabel = modcon.generatempls_label();
+					intlabel1 = modcon.generatempls_label();
 					// The count goes up once per distinct prefix and next-hop pair, yet the pair
 					// is appended to deviceinfoarr whether or not it was already present.
 					if (!modcon.checkipaddfinalrepeat(modcon.deviceinfoarr, strip, strdevip1))
                     {
-						num = checked(num + 1);
+						count1 = checked(count1 + 1);
 					}
 					modcon.deviceinfoarr[Information.UBound(modcon.deviceinfoarr, 1)] = strip + "#" + strdevip1;
 					modcon.deviceinfoarr = (string[])Utils.CopyArray(modcon.deviceinfoarr, new string[checked(Information.UBound(modcon.deviceinfoarr, 1) + 1 + 1)]);
 				}
 			}
 			oleDbDataReader.Close();
-			return num;
+			return count1;
 		}
 
 		private static int fetch_negipnetworkaddrdet1_forcefsummary(string strnegdevname, string strnegip, string strdevintname)
 		{
-			int num = 0;
-			int num2 = modcon.functoret_devnumfrom_routdevtable(strnegdevname);
+			int intcount1 = 0;
+			int tmpdevno = modcon.functoret_devnumfrom_routdevtable(strnegdevname);
 			OleDbCommand oleDbCommand = new OleDbCommand
 			{
-				CommandText = ("select * from " + modcon.riptbl + " where ref=" + Conversions.ToString(num2) + " and ip<>?"),
+				CommandText = ("select * from " + modcon.riptbl + " where ref=" + Conversions.ToString(tmpdevno) + " and ip<>?"),
 				Connection = modcon.con
 			};
 			oleDbCommand.Parameters.AddWithValue("?", strnegip ?? "");
 			OleDbDataReader oleDbDataReader = oleDbCommand.ExecuteReader();
-			int result = 0;
 			while (oleDbDataReader.Read())
             {
-				if (modcon.checkmplsenabled(Conversions.ToString(oleDbDataReader[2]), num2, strnegdevname))
+				if (modcon.checkmplsenabled(Conversions.ToString(oleDbDataReader[2]), tmpdevno, strnegdevname))
 				{
-					string text = Conversions.ToString(oleDbDataReader[2]);
-					string text2 = Conversions.ToString(oleDbDataReader[3]);
+					string strtmpintname = Conversions.ToString(oleDbDataReader[2]);
+					string strtmpip = Conversions.ToString(oleDbDataReader[3]);
 					string strmask = Conversions.ToString(oleDbDataReader[4]);
 					string strspeed = Conversions.ToString(oleDbDataReader[5]);
 					// Unassigned interfaces are stored as "UA" and are neither counted nor added
 					// to stripaddarr.
-					if (Operators.CompareString(text2, "UA", false) != 0)
+					if (Operators.CompareString(strtmpip, "UA", false) != 0)
 					{
-						int num3 = modcon.generatempls_label();
-						int num4 = modcon.generatempls_label();
-						if (Strings.InStr(Strings.UCase(text), "LOOPBACK", CompareMethod.Binary) > 0)
+						int intlabel = modcon.generatempls_label();
+						int intlabel1 = modcon.generatempls_label();
+						if (Strings.InStr(Strings.UCase(strtmpintname), "LOOPBACK", CompareMethod.Binary) > 0)
 						{
-							text2 = text2;
+							strtmpip = strtmpip;
 						}
 						else
 						{
-							text2 = modcon.subnetanding(text2, strmask);
+							strtmpip = modcon.subnetanding(strtmpip, strmask);
 						}
-						modcon.stripaddarr[Information.UBound(modcon.stripaddarr, 1)] = text2;
+						modcon.stripaddarr[Information.UBound(modcon.stripaddarr, 1)] = strtmpip;
 						modcon.stripaddarr = (string[])Utils.CopyArray(modcon.stripaddarr, new string[checked(Information.UBound(modcon.stripaddarr, 1) + 1 + 1)]);
-						num = checked(num + 1);
+						intcount1 = checked(intcount1 + 1);
 					}
 				}
 			}
 			oleDbDataReader.Close();
-			result = num;
-			return result;
+			return intcount1;
 		}
 
 		/// <summary>
@@ -249,103 +244,103 @@ namespace CCENTDSIM
 		private static string proctocheck_hsrpconfigured(string strdevname)
 		{
 			string result = default(string);
-			int num = modcon.functoret_devnumfrom_routdevtable(strdevname);
+			int tmpdevno = modcon.functoret_devnumfrom_routdevtable(strdevname);
 			OleDbCommand oleDbCommand = new OleDbCommand
 			{
-				CommandText = ("select * from tbl_hsrpinfo where ref_dev=" + Conversions.ToString(num)),
+				CommandText = ("select * from tbl_hsrpinfo where ref_dev=" + Conversions.ToString(tmpdevno)),
 				Connection = modcon.con
 			};
 			OleDbDataReader oleDbDataReader = oleDbCommand.ExecuteReader();
 			if (oleDbDataReader.HasRows)
 			{
 				oleDbDataReader.Read();
-				string b = Conversions.ToString(oleDbDataReader[1]);
+				string strvirtualip = Conversions.ToString(oleDbDataReader[1]);
 				if (modcon.checkdevice_swriplisttable(strdevname))
 				{
-					if (Operators.CompareString(b, "", false) != 0 & Operators.CompareString(b, "UA", false) != 0)
+					if (Operators.CompareString(strvirtualip, "", false) != 0 & Operators.CompareString(strvirtualip, "UA", false) != 0)
 					{
-						int num2 = Conversions.ToInteger(oleDbDataReader[3]);
-						bool flag = Conversions.ToBoolean(oleDbDataReader[4]);
-						int num3 = Conversions.ToInteger(oleDbDataReader[2]);
+						int tmpgrpno = Conversions.ToInteger(oleDbDataReader[3]);
+						bool hsrppreempt = Conversions.ToBoolean(oleDbDataReader[4]);
+						int tmppriority = Conversions.ToInteger(oleDbDataReader[2]);
 						// A stored priority of 0 is treated as 100 on both sides of the
 						// comparison.
-						if (num3 == 0)
+						if (tmppriority == 0)
                         {
-							num3 = 100;
+							tmppriority = 100;
 						}
-						string text = Conversions.ToString(oleDbDataReader[6]);
-						bool flag2 = modcon.checkinterface(text, strdevname);
-						if (!flag2)
+						string strhsrpint = Conversions.ToString(oleDbDataReader[6]);
+						bool validint = modcon.checkinterface(strhsrpint, strdevname);
+						if (!validint)
 						{
 							result = null;
 						}
 						else
 						{
-							string text2 = modcon.function_toret_refdevipfromhsrptable(num, text);
-							int num4 = num3;
-							string text3 = text2;
-							string text4 = strdevname;
+							string strrefip = modcon.function_toret_refdevipfromhsrptable(tmpdevno, strhsrpint);
+							int peerpriority = tmppriority;
+							string strpeerrefip = strrefip;
+							string strpeerdevname = strdevname;
 							oleDbDataReader.Close();
 							oleDbCommand = new OleDbCommand
 							{
-								CommandText = ("select * from tbl_hsrpinfo where ref_dev<>" + Conversions.ToString(num) + " and standby_grpno=" + Conversions.ToString(num2)),
+								CommandText = ("select * from tbl_hsrpinfo where ref_dev<>" + Conversions.ToString(tmpdevno) + " and standby_grpno=" + Conversions.ToString(tmpgrpno)),
 								Connection = modcon.con
 							};
 							oleDbDataReader = oleDbCommand.ExecuteReader();
 							if (oleDbDataReader.HasRows)
 							{
 								oleDbDataReader.Read();
-								int num5 = Conversions.ToInteger(oleDbDataReader[0]);
-								text4 = modcon.functoret_devnamefrom_routerdevtable(num5);
-								if (modcon.checkdevice_swriplisttable(text4))
+								int peerdevno = Conversions.ToInteger(oleDbDataReader[0]);
+								strpeerdevname = modcon.functoret_devnamefrom_routerdevtable(peerdevno);
+								if (modcon.checkdevice_swriplisttable(strpeerdevname))
 								{
-									string text5 = Conversions.ToString(oleDbDataReader[1]);
-									num2 = Conversions.ToInteger(oleDbDataReader[3]);
-									bool flag3 = Conversions.ToBoolean(oleDbDataReader[4]);
-									num4 = Conversions.ToInteger(oleDbDataReader[2]);
-									if (num4 == 0)
+									string strpeervirtualip = Conversions.ToString(oleDbDataReader[1]);
+									tmpgrpno = Conversions.ToInteger(oleDbDataReader[3]);
+									bool peerpreempt = Conversions.ToBoolean(oleDbDataReader[4]);
+									peerpriority = Conversions.ToInteger(oleDbDataReader[2]);
+									if (peerpriority == 0)
 									{
-										num4 = 100;
+										peerpriority = 100;
 									}
-									string text6 = Conversions.ToString(oleDbDataReader[6]);
-									flag2 = modcon.checkinterface(text6, text4);
-									if (!flag2)
+									string strpeerint = Conversions.ToString(oleDbDataReader[6]);
+									validint = modcon.checkinterface(strpeerint, strpeerdevname);
+									if (!validint)
 									{
 										result = "";
 									}
 									else
 									{
-										text3 = modcon.function_toret_refdevipfromhsrptable(num5, text6);
+										strpeerrefip = modcon.function_toret_refdevipfromhsrptable(peerdevno, strpeerint);
 										// Both devices have to hold the same virtual address
 										// before their priorities are compared.
-										if (Operators.CompareString(b, text5, false) == 0)
+										if (Operators.CompareString(strvirtualip, strpeervirtualip, false) == 0)
 										{
-											if (num3 != num4)
+											if (tmppriority != peerpriority)
 											{
-												if (num3 > num4)
+												if (tmppriority > peerpriority)
 												{
-													strdevname = modcon.functoret_devnamefrom_routerdevtable(num);
+													strdevname = modcon.functoret_devnamefrom_routerdevtable(tmpdevno);
 													result = strdevname;
 												}
 												else
 												{
-													strdevname = modcon.functoret_devnamefrom_routerdevtable(num5);
+													strdevname = modcon.functoret_devnamefrom_routerdevtable(peerdevno);
 													result = strdevname;
 												}
 											}
-											else if (Operators.CompareString(text2, "", false) != 0 & Operators.CompareString(text2, "UA", false) != 0 & Operators.CompareString(text3, "", false) != 0 & Operators.CompareString(text3, "UA", false) != 0)
+											else if (Operators.CompareString(strrefip, "", false) != 0 & Operators.CompareString(strrefip, "UA", false) != 0 & Operators.CompareString(strpeerrefip, "", false) != 0 & Operators.CompareString(strpeerrefip, "UA", false) != 0)
 											{
 												// The IPs are compared as strings rather than
 												// numerically. If the strings are equal, neither
 												// branch runs and result stays null.
-												if (text2.CompareTo(text3) == 1)
+												if (strrefip.CompareTo(strpeerrefip) == 1)
 												{
-													strdevname = modcon.functoret_devnamefrom_routerdevtable(num);
+													strdevname = modcon.functoret_devnamefrom_routerdevtable(tmpdevno);
 													result = strdevname;
 												}
-												else if (text2.CompareTo(text3) == -1)
+												else if (strrefip.CompareTo(strpeerrefip) == -1)
 												{
-													strdevname = modcon.functoret_devnamefrom_routerdevtable(num5);
+													strdevname = modcon.functoret_devnamefrom_routerdevtable(peerdevno);
 													result = strdevname;
 												}
 											}
@@ -391,22 +386,20 @@ namespace CCENTDSIM
 
 		private static string functoret_devnamefrom_routerdevtable(int intdevid)
 		{
-			string result = default(string);
 			OleDbCommand oleDbCommand = new OleDbCommand
 			{
 				CommandText = ("SELECT [" + modcon.rdevtble + "].[dev_name]" + "  FROM " + modcon.rdevtble + " where [" + modcon.rdevtble + "].[dev_no] = " + Conversions.ToString(intdevid)),
 				Connection = modcon.con
 			};
 			OleDbDataReader oleDbDataReader = oleDbCommand.ExecuteReader();
-			string text = "";
+			string strdevname = "";
 			if (oleDbDataReader.HasRows)
 			{
 				oleDbDataReader.Read();
-                text = Conversions.ToString(oleDbDataReader[0]);
+                strdevname = Conversions.ToString(oleDbDataReader[0]);
 			}
 			oleDbDataReader.Close();
-			result = text;
-			return result;
+			return strdevname;
 		}
 
 		private static bool checkinterface(string strintname, string strdevname)
@@ -420,15 +413,15 @@ namespace CCENTDSIM
 			oleDbCommand.Parameters.AddWithValue("?", modcon.deviceused ?? "");
 			oleDbCommand.Parameters.AddWithValue("?", strdevname ?? "");
 			OleDbDataReader oleDbDataReader = oleDbCommand.ExecuteReader();
-			string text = "";
+			string strmastint = "";
 			if (oleDbDataReader.HasRows)
 			{
 				oleDbDataReader.Read();
-                text = Conversions.ToString(oleDbDataReader[2]);
+                strmastint = Conversions.ToString(oleDbDataReader[2]);
 			}
-			// No sw_riplist row leaves text empty, so the check is true only when strintname is
+			// No sw_riplist row leaves strmastint empty, so the check is true only when strintname is
 			// empty too. Case is ignored in the match.
-			if (Operators.CompareString(Strings.UCase(strintname), Strings.UCase(text), false) == 0)
+			if (Operators.CompareString(Strings.UCase(strintname), Strings.UCase(strmastint), false) == 0)
 			{
 				result = true;
 			}
@@ -470,11 +463,11 @@ namespace CCENTDSIM
 		/// </summary>
 		private static object check_interface_up(string[] mast_ip)
 		{
-			bool flag = false;
+			bool isup = false;
 			object result = default(object);
-			int num = 1;
-			int num2 = Information.UBound(mast_ip, 1);
-			for (int i = num; i <= num2; i = checked(i + 1))
+			int intfirst = 1;
+			int intlast = Information.UBound(mast_ip, 1);
+			for (int i = intfirst; i <= intlast; i = checked(i + 1))
 			{
 				OleDbCommand oleDbCommand = new OleDbCommand
 				{
@@ -486,11 +479,11 @@ namespace CCENTDSIM
 				if (oleDbDataReader.HasRows)
 				{
 					oleDbDataReader.Read();
-					flag = Conversions.ToBoolean(oleDbDataReader[10]);
+					isup = Conversions.ToBoolean(oleDbDataReader[10]);
 				}
 				oleDbDataReader.Close();
             }
-			if (flag)
+			if (isup)
 			{
 				result = true;
 			}
@@ -499,12 +492,11 @@ namespace CCENTDSIM
 
 		private static string fetch_ipaddress_fromethiplisttable(string strdevname, string[] mast_ip)
 		{
-			string result = default(string);
-			string text = "";
-			int num = 1;
-			int num2 = Information.UBound(mast_ip, 1);
+			string strmastip = "";
+			int intfirst = 1;
+			int intlast = Information.UBound(mast_ip, 1);
 			// Starts at index 1, so the first element of mast_ip is never looked up.
-			for (int i = num; i <= num2; i = checked(i + 1))
+			for (int i = intfirst; i <= intlast; i = checked(i + 1))
 			{
 				OleDbCommand oleDbCommand = new OleDbCommand
 				{
@@ -516,21 +508,20 @@ namespace CCENTDSIM
 				if (oleDbDataReader.HasRows)
 				{
 					oleDbDataReader.Read();
-					string text2 = Conversions.ToString(oleDbDataReader[3]);
+					string strmastdev = Conversions.ToString(oleDbDataReader[3]);
 					// Returns the first address whose sw_riplist row has column 3 equal to
 					// strdevname, compared case-sensitively; if none matches, an empty string is
 					// returned.
-					if (Operators.CompareString(strdevname, text2, false) == 0)
+					if (Operators.CompareString(strdevname, strmastdev, false) == 0)
 					{
-						text = mast_ip[i];
+						strmastip = mast_ip[i];
 						oleDbDataReader.Close();
 						break;
 					}
 				}
 				oleDbDataReader.Close();
 			}
-			result = text;
-			return result;
+			return strmastip;
 		}
 
 		private static string fetchipaddress_from_etheriplist_table(string mastip)
@@ -542,17 +533,15 @@ namespace CCENTDSIM
 			};
 			oleDbCommand.Parameters.AddWithValue("?", mastip ?? "");
 			OleDbDataReader oleDbDataReader = oleDbCommand.ExecuteReader();
-			string result = default(string);
-			string text = "";
+			string strsubip = "";
 			// Only the first matching row is used; an empty string is returned when there is none.
 			if (oleDbDataReader.HasRows)
 			{
 				oleDbDataReader.Read();
-				text = Conversions.ToString(oleDbDataReader[0]);
+				strsubip = Conversions.ToString(oleDbDataReader[0]);
 			}
 			oleDbDataReader.Close();
-			result = text;
-			return result;
+			return strsubip;
 		}
 
 		public static bool checkforconnectivity(string q_str)
@@ -576,7 +565,7 @@ namespace CCENTDSIM
 
 		private static void default_gateway_condfor_ipv6(string[] ipaddress1, string[] current_dev_int1, string ip_add1, int uip_index, int uip_index1, string[] used_ip, string[] path, string def_dev1, string current_dev, int k)
 		{
-			int num = modcon.functoret_devnumfrom_routdevtable(def_dev1);
+			int tmp = modcon.functoret_devnumfrom_routdevtable(def_dev1);
 			// The search succeeds at once when the gateway address is itself the destination;
 			// otherwise every IPV_Info address of def_dev1 is checked against des_ip.
 			if (Operators.CompareString(ip_add1, modcon.des_ip, false) == 0)
@@ -587,15 +576,15 @@ namespace CCENTDSIM
 			}
 			OleDbCommand oleDbCommand = new OleDbCommand
 			{
-				CommandText = ("select * from IPV_Info where ref=" + Conversions.ToString(num)),
+				CommandText = ("select * from IPV_Info where ref=" + Conversions.ToString(tmp)),
 				Connection = modcon.con
 			};
 			OleDbDataReader oleDbDataReader = oleDbCommand.ExecuteReader();
 			while (oleDbDataReader.Read())
 			{
-				string text = Conversions.ToString(oleDbDataReader[1]);
+				string tmp_addr1 = Conversions.ToString(oleDbDataReader[1]);
 				// On a match the reader is closed and the method returns.
-				if (Operators.CompareString(text, modcon.des_ip, false) == 0)
+				if (Operators.CompareString(tmp_addr1, modcon.des_ip, false) == 0)
 				{
 					modcon.ping_success = true;
 					modcon.calculatepath();
