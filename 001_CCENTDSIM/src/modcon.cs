@@ -134,7 +134,6 @@ namespace CCENTDSIM
         /// <returns>"dr" if default route is configured otherwise empty string</returns>
         public static string checkfor_defroute(string dev_use)
         {
-            string functionReturnValue;
             OleDbDataAdapter adp;
             string dr_state;
             var dt = new DataTable();
@@ -172,8 +171,7 @@ namespace CCENTDSIM
                 dr_state = "";
             }
 
-            functionReturnValue = dr_state;
-            return functionReturnValue;
+            return dr_state;
         }
 
         /// <summary>
@@ -183,7 +181,6 @@ namespace CCENTDSIM
         /// <returns>"sr" is static route is configured otherwise empty string</returns>
         public static string checkfor_staroute(string dev_use)
         {
-            string functionReturnValue;
             OleDbCommand cmd;
             int devid = 0;
             OleDbDataReader dr;
@@ -214,8 +211,7 @@ namespace CCENTDSIM
             }
 
             dr.Close();
-            functionReturnValue = sr_state;
-            return functionReturnValue;
+            return sr_state;
         }
 
         /// <summary>
