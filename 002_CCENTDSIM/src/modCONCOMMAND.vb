@@ -438,7 +438,7 @@ L1:
                 For char_val = 1 To 4
                     temp_bin_ipaddstr = Left(temp_ipaddstr, 1)
                     Select Case temp_bin_ipaddstr
-                        ' Digit cases compare numerically under Option Strict Off. Letters match
+                        ' Digit cases compare as text. Letters match
                         ' in either case. Any other character adds no bits and shortens the
                         ' result.
                         Case 0
@@ -587,7 +587,9 @@ L1:
                 End If
                 ' The lengths count four-digit groups joined by colons. 9 means two groups, so six
                 ' zero groups are added to make eight. 34 means seven groups, so one is added.
-                If Len(part_sum) = 9 Then
+                If Len(part_sum) = 4 Then
+                    part_add3 = ":0000:0000:0000:0000:0000:0000:0000:"
+                ElseIf Len(part_sum) = 9 Then
                     part_add3 = ":0000:0000:0000:0000:0000:0000:"
                 ElseIf Len(part_sum) = 14 Then
                     part_add3 = ":0000:0000:0000:0000:0000:"
