@@ -89,6 +89,7 @@ Partial Module modcon
                         fwtimer = 15
                     End If
                 End If
+                rdr.Close()
                 sp_rootswitch = functofindrootswitchdetforpvst(dev_name, spvlannum)
                 Dim sp_rootswarry
                 sp_rootswarry = Split(sp_rootswitch, "#")
@@ -125,6 +126,7 @@ Partial Module modcon
                 fwtimer = 15
             End If
         End If
+        reader.Close()
         ' Fields are ordered priority#hello#forward#maxage. display_pvstinfo reads index 1 as
         ' hello, 2 as forward delay and 3 as max age, so both places must change together.
         retstr = rootpriority & "#" & helotimer & "#" & fwtimer & "#" & maxagetimer
@@ -157,7 +159,7 @@ Partial Module modcon
             functofind_rootswitchforpvst = sp_rootswinfo
             reader.Close()
         Else
-            tempstr = "select devnum,devname,switch_priority from pvst_info where switch_priority=(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ")"
+            tempstr = "select devnum,devname,switch_priority from pvst_info where vlan_num=" & vlnum & " and switch_priority=(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ")"
             cmd = New OleDbCommand(tempstr, con)
             reader = cmd.ExecuteReader
             If reader.HasRows Then
@@ -180,7 +182,7 @@ Partial Module modcon
             reader.Close()
             If rootcode <> 0 Then
                 If rootcode > 1 Then
-                    cmd = New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum, con)
+                    cmd = New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum & " and switch_priority=" & rootpriority, con)
                     reader = cmd.ExecuteReader
                     While reader.Read
                         rootpriorityarry(UBound(rootpriorityarry)) = reader(0)
@@ -212,9 +214,9 @@ Partial Module modcon
                                 reader.Read()
                                 mac_addr(UBound(mac_addr)) = reader(0)
                             End If
+                            reader.Close()
                             ReDim Preserve mac_addr(UBound(mac_addr) + 1)
                         Next
-                        reader.Close()
                         ' A priority tie is broken by the lowest MAC compared as strings, so all
                         ' MACs must be stored in one spelling and case for string order to match
                         ' numeric order.
@@ -342,6 +344,7 @@ Partial Module modcon
                     fwtimer = 15
                 End If
             End If
+            reader.Close()
         End If
         ' The result is mac#priority#hello#forward#maxage. With no flagged root in tempstp every
         ' part keeps its initial value, giving "#0#0#0#0", because the timer defaults are applied
@@ -458,6 +461,7 @@ Partial Module modcon
                         sp_rootswitchdevname = reader(0)
                         strmacaddr = reader(1)
                     End If
+                    reader.Close()
                 ElseIf rootcode = 1 Then
                     strmacaddr = find_macaddressof_switch(sp_rootswitchdevname)
                 End If
@@ -542,10 +546,11 @@ Partial Module modcon
                 If deviceid = 2 Then
                     myvtpmode = fetch_vtpmode(otherdevname)
                     myvtpdomain = fetch_vtpdomainname(nextdevname)
-                    myvtppass = fetch_vtppass(otherdevname)
-                    myvtptrunkopmode = fetch_trunkmode(nextdevname, myvtptrunkint)
+                    myvtppass = fetch_vtppass(nextdevname)
+                    myvtptrunkopmode = fetch_trunkmode(nextdevname, nexttrunkint)
                 End If
             End While
+            reader.Close()
         End If
 
 
