@@ -68,7 +68,7 @@ Partial Module modcon
         Dim cmd As OleDbCommand
         Dim dr As OleDbDataReader
         Dim tmpnextdevn, tmplastdevy As String
-        Dim tmpip As Integer
+        Dim tmpip As String
         Dim nextdev As String = ""
         tmpip = ipaddress(k)
         cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM" & " " & rdevtble & " " & "INNER JOIN" & " " & riptbl & " " & "ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip]" & " = " & "'" & tmpip & "'", con)
@@ -80,12 +80,13 @@ Partial Module modcon
         dr.Close()
         For i = k To UBound(ipaddress)
             tmplastdevy = ipaddress(i)
-            cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM" & " " & rdevtble & " " & "INNER JOIN" & " " & riptbl & " " & "ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip]" & " = " & "'" & tmpip & "'", con)
+            cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM" & " " & rdevtble & " " & "INNER JOIN" & " " & riptbl & " " & "ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip]" & " = " & "'" & tmplastdevy & "'", con)
             dr = cmd.ExecuteReader
             If dr.HasRows = True Then
                 dr.Read()
                 If nextdev <> dr.Item(0) Then
                     tmpnextdevn = dr.Item(0)
+                    dr.Close()
                     Exit For
                 End If
             End If
@@ -156,6 +157,7 @@ Partial Module modcon
                 End If
             End If
         Loop
+        dr.Close()
         condfor_l_check1_formpls = k
         Return condfor_l_check1_formpls
     End Function
@@ -254,6 +256,7 @@ Partial Module modcon
             If dr.Item(1) = des_ip And (mplsen_true = True) Then
                 Call calculatepath()
                 fetch_otheripsformpls = True
+                dr.Close()
                 Exit Function
             End If
         Loop
@@ -271,6 +274,7 @@ Partial Module modcon
         interface_name = ""
         cmd = New OleDbCommand(strsql, con)
         dr = cmd.ExecuteReader
+        dr.Close()
         ' With l = 0 this gives an empty array. Nothing is stored in it, because the l > 0 branch
         ' is skipped.
         ReDim Preserve IpAddress(l - 1)
@@ -306,6 +310,7 @@ Partial Module modcon
         Else
             ' With m = -1 the walk below does not run, and path is reset to a single empty slot.
             m = -1
+            dr.Close()
             ReDim path(0)
             uip_index1 = 0
 
