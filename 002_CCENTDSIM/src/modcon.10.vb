@@ -18,6 +18,7 @@ Partial Module modcon
         ' that read those must call this first.
         Dim cmdselsntx As New OleDbCommand("select * from tblevalsyntax", con)
         Dim drselsntx As OleDbDataReader = cmdselsntx.ExecuteReader
+        Try
         ' A Boolean starts as False, so a branch that never assigns check leaves a rejection.
         Dim check As Boolean
         ' Rows are read in table order and the first branch that exits decides the result. Rows
@@ -973,9 +974,10 @@ Partial Module modcon
                 End Select
             End If
         End While
-        ' Reached only when no branch has left the function, that is, after every row has been
-        ' read.
+        ' Runs whether a branch has left the function or every row has been read.
+        Finally
         drselsntx.Close()
+        End Try
     End Function
 #End Region
 End Module
