@@ -100,7 +100,7 @@ Partial Module modcon
                 ' The first group must be exactly four characters and start with 2-9, a-e or A-E.
                 isnumger = Len(arrstrv(0))
                 chkstr = Left(arrstrv(0), 1)
-                strvresult = chkstr Like "[2-9 a-e A-E]"
+                strvresult = (chkstr Like "[2-9 a-e A-E]") And isnumger = 4
 
                 If strvresult = True And isnumger = 4 Then
                     For i = 0 To UBound(arrstrv)
@@ -117,6 +117,9 @@ Partial Module modcon
                                 End If
                                 section = Right(section, Len(section) - 1)
                             Next isnumger
+                            If strvresult = False Then
+                                Exit For
+                            End If
 
                         Else
                             'this section has more than four hex value 
@@ -442,10 +445,9 @@ Partial Module modcon
                 If varslot = "FastEthernet0/0" Then
                     varslot = "FastEthernet0"
                 End If
-                ' And does not short-circuit, so CDbl runs on the text after the first dot for
-                ' every row. A non-numeric value there throws InvalidCastException on the first
-                ' row. The accepted range is 1 to 429497293 inclusive.
-                If StrComp(varslot, interface_type, vbTextCompare) = 0 And CDbl(dot_port(1)) >= 1 And CDbl(dot_port(1)) <= 429497293 Then
+                ' The text after the first dot must pass condtocheck_numeric before CDbl runs on
+                ' it. The accepted range is 1 to 429497293 inclusive.
+                If StrComp(varslot, interface_type, vbTextCompare) = 0 AndAlso condtocheck_numeric(dot_port(1)) AndAlso CDbl(dot_port(1)) >= 1 AndAlso CDbl(dot_port(1)) <= 429497293 Then
                     '>= .1 and .4294
                     'found_interfaces should be set to true when both fast / gig ethernet interface  name and the value after dot point should be valid
                     'and should be greater than 1 
@@ -461,6 +463,7 @@ Partial Module modcon
                 End If
 
             Loop
+            oledbcmdret.Close()
         End If
         condfor_slotnumslashportnumdotsubintnum = found_interfaces
 
