@@ -10,8 +10,9 @@ Partial Module modcon
         var = Split(cmdvalue, "-")
         If UBound(var) > 0 Then
             If (var(0) <> "" And var(1) <> "") Then
-                first_val = var(0)
-                second_val = var(1)
+                If Not Integer.TryParse(var(0), first_val) OrElse Not Integer.TryParse(var(1), second_val) Then
+                    Return False
+                End If
                 If (first_val >= 2 And first_val <= 4094) Then
                     If (first_val < second_val) Then
                         If (second_val > first_val And second_val <= 4094) Then
@@ -65,6 +66,7 @@ Partial Module modcon
             msgval = Left(msgval, tpos - 1)
             msgval = LTrim(msgval)
             msgval = RTrim(msgval)
+            index = Len(msgval)
             If index <= 255 Then
                 condfor_bannercommand = True
                 routvalues(rval) = msgval
@@ -356,7 +358,7 @@ Partial Module modcon
                     If UBound(v1) > 0 And UBound(v1) = 7 Then
                         len1 = Len(v1(0))
                         first_val = Left(v1(0), 1)
-                        blnret = first_val Like "[2-9 a-e A-E]"
+                        blnret = (first_val Like "[2-9 a-e A-E]") And len1 = 4
                         If blnret = True And len1 = 4 Then
                             For Each znum In v1
                                 len1 = Len(znum)
