@@ -93,6 +93,8 @@ Partial Module modcon
                                         Exit For
                                     End If
                                 Next
+                            Else
+                                valid_ipaddress = False
                             End If
                         ElseIf UBound(allstrvalues1) = 0 Then
                             lenofstr = Len(eight_str)
@@ -193,6 +195,8 @@ Partial Module modcon
                         validateipaddandmask = False
                         Exit For
                     End If
+                Else
+                    Exit For
                 End If
             Next
         End If
