@@ -53,13 +53,13 @@ Partial Module modcon
 
                     disp_ntpentry = disp_ntpentry & "*~" & str_n & Space(20 - forglobalsake) & _
                         strntp_devip & Space(18 - (Len(strntp_devip))) & intntpstratum & Space(5 - Len(CStr(intntpstratum))) & _
-                        "-     -     -      -      -       -" & vbCrLf & "* master (synced)   # master (unsynced)"
+                        "-     -     -      -      -       -" & vbCrLf
                 End If
             End If
         End While
 
         datareader.Close()
-        buffer1 = disp_header & disp_ntpentry & vbCrLf
+        buffer1 = disp_header & disp_ntpentry & If(disp_ntpentry <> "", "* master (synced)   # master (unsynced)", "") & vbCrLf
     End Sub
     Private Function fetch_stratum_forntpmaster(ByVal intdevid As Integer) As Integer
         Dim cmd As OleDbCommand
@@ -561,6 +561,7 @@ Partial Module modcon
         Else
             strtempdisp = "privilege level is not set"
         End If
+        datareader.Close()
 
         buffer1 = strtempdisp & vbCrLf
     End Sub
