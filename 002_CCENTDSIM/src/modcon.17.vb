@@ -184,7 +184,8 @@ Partial Module modcon
             bridgeddev(UBound(bridgeddev)) = cmxreader(1)
             'now the neighbouring devices need to be inserted so that they can be ORed & process after the current device is completely processed
             'that is update temppvst by port and neighbour switch & neighbour switch port
-            mycommand = New OleDbCommand("insert into temppvst(rootswitch,devname,ports,desport,vlannum) values(" & True & ",'" & brdgdevname & "','" & cmxreader(0) & "'," & True & "," & spvlannum & ")")
+            mycommand = New OleDbCommand("insert into temppvst(rootswitch,devname,ports,desport,vlannum) values(" & True & ",'" & brdgdevname & "','" & cmxreader(0) & "'," & True & "," & spvlannum & ")", con)
+            mycommand.ExecuteNonQuery()
             ReDim Preserve bridgeddev(UBound(bridgeddev) + 1)
         Loop
         cmxreader.Close()
@@ -238,6 +239,7 @@ Partial Module modcon
                                     ReDim Preserve SrcPriority(UBound(SrcPriority) + 1)
                                     mac_addattable(UBound(mac_addattable)) = functofndmacadd(cmxreader1(1))
                                     ReDim Preserve mac_addattable(UBound(mac_addattable) + 1)
+                                    cmxreader2.Close()
                                     Exit For
                                 Else
                                     cmxreader2.Close()
@@ -295,8 +297,10 @@ Partial Module modcon
                                     mycommand.Parameters.AddWithValue("?", cmxreader2(0))
                                     mycommand.ExecuteNonQuery()
                                 End If
+                                cmxreader2.Close()
                             End If
                         End If
+                        cmxreader1.Close()
                     Else
                         ' The lowest priority is mapped back to a device name; the root port is
                         ' stored only if that device is the current neighbour.
@@ -312,10 +316,12 @@ Partial Module modcon
                                 mycommand.Parameters.AddWithValue("?", cmxreader2(0))
                                 mycommand.ExecuteNonQuery()
                             End If
+                            cmxreader2.Close()
                         End If
                     End If
                 End If
             Loop
+            cmxreader.Close()
         Next
     End Sub
     ''' <summary>
@@ -402,16 +408,18 @@ Partial Module modcon
         Do While cmdreader.Read
             pvstvlan_num = cmdreader(0)
             pvstvlan_name = cmdreader(1)
+            Dim vlanroot As String = ""
             cmd = New OleDbCommand("select devname from temppvst where vlannum=" & pvstvlan_num & " and rootswitch=Yes", con)
             cmdreader1 = cmd.ExecuteReader()
             If cmdreader1.HasRows = True Then
                 cmdreader1.Read()
-                ' swhname is not reset per VLAN, so a VLAN without a root row is judged by the
-                ' previous VLAN's root.
+                ' swhname keeps the last root found, while vlanroot holds only this VLAN's
+                ' root.
                 swhname = cmdreader1(0)
+                vlanroot = swhname
             End If
             cmdreader1.Close()
-            If swhname = deviceused Then
+            If vlanroot = deviceused Then
                 If strtemp <> "none" Then
                     strtemp = strtemp & "," & pvstvlan_name
                 Else
@@ -454,7 +462,6 @@ Partial Module modcon
             newstr = "Switch is in " & swmode & " mode" & vbCrLf & "Root switch for vlans: " & strtemp & vbCrLf & "Portfast is " & r & " for bridge." & vbCrLf & "UplinkFast is " & p & vbCrLf & "Backbonefast is " & q & vbCrLf & vbCrLf & "Summary of connected spanning tree ports by vlan" & vbCrLf & "Name      Blocking   Listening   Learning  Forwarding   STP Active"
         End If
         buffer1 = newstr
-        buffer1 = buffer1 & vbCrLf & newstr
         newstr = functoret_blkedandfwdport()
         buffer1 = buffer1 & vbCrLf & newstr
 
