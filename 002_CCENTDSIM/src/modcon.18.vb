@@ -35,6 +35,7 @@ Partial Module modcon
                 dbrder4.Read()
                 binary1 = dbrder4(0)
             End If
+            dbrder4.Close()
             ' binary1 is not reset for each VLAN, so a VLAN with no sp_endis row reuses the flag
             ' of the VLAN read before it.
             If binary1 = True Then
@@ -66,6 +67,7 @@ Partial Module modcon
                 buffer1 = buffer1 & vbCrLf & tmpstrings1
             End If
         End While
+        dbrder2.Close()
         If noofvlans = 0 Then
             calctot = templen + totstuffblked
             buffer1 = buffer1 & vbCrLf & tmpstrings1
@@ -77,7 +79,7 @@ Partial Module modcon
         Else
             calctot = templen + totstuffblked
             noofvlans = noofvlans + 1
-            buffer1 = buffer1 & vbCrLf & tmpstrings1
+            buffer1 = buffer1 & vbCrLf
             ' The label counts one more than the enabled VLANs: with two enabled VLANs it reads "3
             ' VLANS". The totals are sums over all enabled VLANs.
             tmpstrings = noofvlans & " VLANS   " & templen & Space(11 - Len(CStr(templen))) & "0           0         " & totstuffblked & Space(13 - Len(CStr(totstuffblked))) & totstuffblked + templen
@@ -123,9 +125,12 @@ Partial Module modcon
 
                     blkedport = blkedport + 1
                 End If
+                dbrder2.Close()
             End If
+            dbrder1.Close()
 
         End While
+        dbrder.Close()
 
         stuff = flag1 & "#" & blkedport
         Return stuff
@@ -185,6 +190,7 @@ Partial Module modcon
             tempblkedport = blkedport
             calctot = numofports + blkedport
             tmpstrings = "VLAN1     " & blkedport & Space(11 - Len(CStr(blkedport))) & "0           0         " & numofports & Space(13 - Len(CStr(numofports))) & numofports + blkedport
+            functoret_blkedandfwdport = tmpstrings
 
         End If
         dbrder.Close()
@@ -254,6 +260,7 @@ Partial Module modcon
                 portfsttype = "disabled"
             End If
         End If
+        dbrder.Close()
         ' Returns "uplink#backbone#portfast", each "enabled" or "disabled", for example
         ' "enabled#disabled#disabled". With no stp_info row for the device it returns "##".
         tmpstrings = uplnktype & "#" & bkbnk & "#" & portfsttype
@@ -277,6 +284,7 @@ Partial Module modcon
                     proctosel_desport_forpvst1(vlannum)
                     display_spanningtree_pvstinfo(vlannum)
                 Else
+                    dbrder.Close()
                     Exit Sub
                 End If
             End If
@@ -345,7 +353,12 @@ Partial Module modcon
         Dim rtmstrings34, Newstr4() As String, oldstrings34 As String
         Dim tmpstrings34 As String, mroot2 As Long
         tmpdevind = functofnddevid(deviceused)
-        tmpstrings34 = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & mroot2 & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & t_helotime & " sec Max Age " & m_age & " sec Forward Delay " & farwdelay & " sec"
+        Newstr4 = Split(strpvstinfo, "#")
+        t_helotime = Newstr4(1)
+        farwdelay = Newstr4(2)
+        m_age = Newstr4(3)
+        mroot2 = Newstr4(4)
+        tmpstrings34 = "VLAN" & vlannum.ToString("0000") & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & mroot2 & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & t_helotime & " sec Max Age " & m_age & " sec Forward Delay " & farwdelay & " sec"
         buffer1 = buffer1 & vbCrLf & tmpstrings34
         actmacaddr = functofndmacadd(deviceused)
         printpri = func_tofindpriority(deviceused, vlannum)
@@ -371,6 +384,7 @@ Partial Module modcon
         ' display_desportdet calls display_otherdesportdet, which appends its rows straight to
         ' buffer1, so those rows reach the output during this call.
         tmpstrings34 = display_desportdet(tmpdevind, vlannum)
+        buffer1 = buffer1 & vbCrLf & tmpstrings34
 
 
     End Sub
@@ -400,7 +414,7 @@ Partial Module modcon
             End If
             dbrder6.Close()
             t12 = CInt(CStr(port1))
-            m2 = Len(t12)
+            m2 = Len(CStr(t12))
             cmd6 = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, con)
             cmd6.Parameters.AddWithValue("?", str4)
             dbrder6 = cmd6.ExecuteReader
@@ -415,14 +429,16 @@ Partial Module modcon
                 If dbrder5.HasRows Then
                     dbrder5.Read()
                     sa = str4 & Space(2) & "Desg    FWD   19    " & port1 & Space(10 - m2) & "P2p"
-                    str2 = sa
+                    str2 = If(str2 = "", sa, str2 & vbCrLf & sa)
                 Else
                     strtmp3 = str4 & Space(2) & "Altn    BLK   19    " & port1 & Space(10 - m2) & "P2p"
-                    str2 = strtmp3
+                    str2 = If(str2 = "", strtmp3, str2 & vbCrLf & strtmp3)
                 End If
                 dbrder5.Close()
             End If
+            dbrder6.Close()
         End While
+        dbrder4.Close()
         str2 = str2 & vbCrLf & display_otherdesportdet(tmpdevind, vlannum)
         display_desportdet = str2
     End Function
@@ -457,7 +473,7 @@ Partial Module modcon
             End If
             dbrder6.Close()
             m = CInt(CStr(port1))
-            m_len = Len(m)
+            m_len = Len(CStr(m))
             cmd6 = New OleDbCommand("select ports from temppvst where devname=? and ports=? and vlannum=" & vlannum, con)
             cmd6.Parameters.AddWithValue("?", If(deviceused, ""))
             cmd6.Parameters.AddWithValue("?", chosport(tmp_devptr))
@@ -488,6 +504,7 @@ Partial Module modcon
                 End If
                 dbrder7.Close()
             End If
+            dbrder6.Close()
         Next
 
 
@@ -499,7 +516,7 @@ Partial Module modcon
         Dim dbrder6, dbrder7, dbrder8 As OleDbDataReader
         Dim port1 As Long, str As String
         str = ""
-        cmd6 = New OleDbCommand("select ports from temppvst where devname=? and rootport=Yes", con)
+        cmd6 = New OleDbCommand("select ports from temppvst where devname=? and rootport=Yes" & " and vlannum=" & vlannum, con)
         cmd6.Parameters.AddWithValue("?", If(deviceused, ""))
         dbrder6 = cmd6.ExecuteReader()
         While dbrder6.Read()
@@ -516,7 +533,7 @@ Partial Module modcon
             End If
             dbrder7.Close()
             m = CInt(CStr(port1))
-            m_len = Len(m)
+            m_len = Len(CStr(m))
 
             cmd6 = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, con)
             cmd6.Parameters.AddWithValue("?", str1)
