@@ -24,7 +24,7 @@ Partial Module modcon
         r_maxage = CInt(strpvstinfo1(3))
         rootswitchprio = strpvstinfo1(4)
         deviceindexid = functofnddevid(r_rootswitchprio)
-        buff = "VLAN000" & vlannum & vbCrLf & _
+        buff = "VLAN" & vlannum.ToString("0000") & vbCrLf & _
         "Spanning tree enabled protocol ieee" & vbCrLf & _
         "Root ID Priority " & rootswitchprio & vbCrLf & _
         "Address " & rtmacaddr & vbCrLf & _
@@ -308,8 +308,10 @@ Partial Module modcon
                         ReDim Preserve priorityarr(UBound(priorityarr) + 1)
                         macaddrarr(UBound(macaddrarr)) = functofndmacadd(rs2tst(1))
                         ReDim Preserve macaddrarr(UBound(macaddrarr) + 1)
+                        rs3tst.Close()
                         Exit For
                     End If
+                    rs3tst.Close()
                 End If
             Next
             ' tmpdevname1's own interface facing tmpnxthopdev is marked designated for every link
@@ -369,8 +371,8 @@ Partial Module modcon
                 End If
                 rs2tst1.Close()
             End If
-            rs2tst.Close()
         End If
+        rs2tst.Close()
     End Sub
     ''' <summary>
     ''' Marks each of the root's non-UA ports as designated and flags those rows as the root switch.
@@ -425,6 +427,7 @@ Partial Module modcon
         Else
             ' Used when the device is not in rdevtble. The first column of device is taken as its
             ' number, and 0 remains when neither table has the device.
+            rs2tst.Close()
             strtst = New OleDbCommand("select * from device where Device_Name = ?", con)
             strtst.Parameters.AddWithValue("?", If(deviceused, ""))
             rs2tst = strtst.ExecuteReader
