@@ -40,7 +40,7 @@ Partial Module modcon
             'For config-if level and config-line level
             If encom = "ip" Or encom = "dial" Or encom = "dialer" Then
                 strsql = "SELECT * From tblsublabcmds WHERE command = ? and commandprompt = ? And ref = ?"
-                con1cmd = firstlevel_command(strsql, encom, Trim(prompt))
+                con1cmd = firstlevel_command(strsql, encom, Trim(cmdpmt))
                 con1rec = con1cmd.ExecuteReader
                 If con1rec.HasRows Then
                     con1rec.Read()
@@ -51,6 +51,7 @@ Partial Module modcon
                     checkthecommand_inseclevel(cmdtypedsplit(1), tblind(0), strin, strdocmd, docmdpmt)
                     Exit Sub
                 End If
+                con1rec.Close()
             Else
                 incompcmd = False
                 cmdfnd = True
@@ -128,9 +129,17 @@ Partial Module modcon
                     prompt = prompttemp
                     scmds(1) = con2rec(1)
                     con2rec.Close()
-                    Call checkthecommand_inthirdlevel(cmdtypedsplit(2), prompttemp, strdocmd, docmdpmt)
+                    If UBound(cmdtypedsplit) > 1 Then
+                        Call checkthecommand_inthirdlevel(cmdtypedsplit(2), prompttemp, strdocmd, docmdpmt)
+                    Else
+                        cmdfnd = True
+                        cmdstatus = True
+                        incompcmd = True
+                        Call checkfor_endcmd_inthirdlevel(prompttemp)
+                    End If
                     Exit Sub
                 Else
+                    con2rec.Close()
                     Exit Sub
                 End If
             ElseIf temp = 1 Then
