@@ -40,7 +40,7 @@ Partial Module modcon
                     tmpstring2 = tmpdesnetport(tmpint1)
                     tmpuint1 = functo_retportpriority(tmprootswitch, tmpstring2)
                     tmpint6 = CInt(CStr(tmpuint1))
-                    tmpint6 = Len(tmpint6)
+                    tmpint6 = Len(CStr(tmpuint1))
                     tmpstring1 = tmpstring2 & Space(2) & "Desg    FWD   19    " & tmpuint1 & Space(10 - tmpint6) & "P2p"
                     buffer1 = buffer1 & vbNewLine & tmpstring1 & vbNewLine
                 Next
@@ -98,8 +98,8 @@ Partial Module modcon
             End If
             tmprd1.Close()
             tmpint2 = CInt(CStr(tmpportpri))
-            tmpint2 = Len(tmpint2)
-            tmpstring1 = tmpport & Space(2) & "Desg    FWD   19    " & tmpportpri & Space(10 - tmpint2) & "P2p"
+            tmpint2 = Len(CStr(tmpint2))
+            tmpstring1 = tmpstring1 & vbNewLine & tmpport & Space(2) & "Desg    FWD   19    " & tmpportpri & Space(10 - tmpint2) & "P2p"
         Loop
         tmprd.Close()
         ReDim tmpports(0)
@@ -123,14 +123,14 @@ Partial Module modcon
             End If
             tmprd.Close()
             tmpint2 = CInt(CStr(tmpportpri))
-            tmpint2 = Len(tmpint2)
+            tmpint2 = Len(CStr(tmpint2))
             tmpcmd = New OleDbCommand("select ports from tempstp where devname=? and ports=?", con)
             tmpcmd.Parameters.AddWithValue("?", If(deviceused, ""))
             tmpcmd.Parameters.AddWithValue("?", If(tmpports(tmpint1), ""))
             tmprd = tmpcmd.ExecuteReader
             If tmprd.HasRows = False Then
                 tmprd.Read()
-                tmpstring1 = tmpports(tmpint1) & Space(2) & "NDP     BLK   19    " & tmpportpri & Space(10 - tmpint2) & "P2p"
+                tmpstring1 = tmpstring1 & vbNewLine & tmpports(tmpint1) & Space(2) & "NDP     BLK   19    " & tmpportpri & Space(10 - tmpint2) & "P2p"
             End If
             tmprd.Close()
         Next
@@ -161,8 +161,9 @@ Partial Module modcon
             Else
                 tmpportpri = 128
             End If
+            tmprd1.Close()
             tmpint1 = CInt(CStr(tmpportpri))
-            tmpint1 = Len(tmpint1)
+            tmpint1 = Len(CStr(tmpint1))
             tmpstring1 = tmpstring1 & vbNewLine & tmpport & Space(2) & "RP      FWD   19    " & tmpportpri & Space(10 - tmpint1) & "P2p"
         Loop
         tmprd.Close()
@@ -281,6 +282,7 @@ Partial Module modcon
         Else
             tmpportpri1 = 128
         End If
+        tmprd1.Close()
         tmpportpri = tmpportpri1
         functo_retportpriority = tmpportpri
     End Function
@@ -344,6 +346,7 @@ Partial Module modcon
                 tmpint2 = 15
                 tmpuint1 = 32768
             End If
+            tmprd1.Close()
         End If
         tmprd.Close()
         ' For example "SW1#2#15#20#32768". With no root row, every numeric field stays 0.
@@ -527,7 +530,7 @@ Partial Module modcon
         Dim tmpcmd As OleDbCommand
         Dim tmprd As OleDbDataReader
         Dim tmpdevname As String
-        tmpcmd = New OleDbCommand("select devname from stp_info where port_priority=" & priority, con)
+        tmpcmd = New OleDbCommand("select devname from stp_info where switch_priority=" & priority, con)
         tmprd = tmpcmd.ExecuteReader
         If tmprd.HasRows = True Then
             tmprd.Read()
@@ -554,6 +557,7 @@ Partial Module modcon
             tmppriority = 32768
             findswitchpriority = tmppriority
         End If
+        tmprd.Close()
     End Function
 #End Region
 End Module
