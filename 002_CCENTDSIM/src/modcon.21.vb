@@ -31,6 +31,7 @@ Partial Module modcon
             reader.Read()
             tmppriority1 = reader(0)
         End If
+        reader.Close()
         ' A lower switch priority wins the designated port. A priority with no stp_info row stays
         ' 0.
         If tmppriority < tmppriority1 Then
@@ -176,7 +177,9 @@ Partial Module modcon
                 End If
                 ReDim Preserve tmpbrdgdevname(UBound(tmpbrdgdevname) + 1)
             End While
+            reader1.Close()
         End While
+        reader.Close()
     End Sub
     Private Function checkfor_switchpriority(ByVal devname As String, ByVal devname1 As String, ByVal tmpdevind As Integer) As String
         Dim int_name As String
@@ -214,10 +217,10 @@ Partial Module modcon
         smallpriority = tmppriority(0)
         ' The upper bound excludes the empty slot left at the end by the ReDim Preserve above.
         ' With no links the loop never runs, smallpriority stays 0 and tmpflag stays False.
-        For i = 0 To UBound(tmppriority) - 1
+        For i = 1 To UBound(tmppriority) - 1
             ' StrComp compares the text forms of the two Longs, which are equal exactly when the
-            ' numbers are equal. tmpflag becomes True whenever an entry matches the current
-            ' minimum, the first entry included. It is cleared only when a strictly smaller value
+            ' numbers are equal. The first entry is the starting minimum, so tmpflag becomes True
+            ' whenever a later entry matches the current minimum. It is cleared only when a strictly smaller value
             ' replaces the minimum. Priorities 128,64 end False and select the port with priority
             ' 64. Priorities 64,64 end True and select by lowest interface name.
             If StrComp(smallpriority, tmppriority(i), CompareMethod.Text) = 0 Then
@@ -271,7 +274,7 @@ Partial Module modcon
         reader.Close()
 
         smallpriority = tmppriority(0)
-        For i = 0 To UBound(tmppriority) - 1
+        For i = 1 To UBound(tmppriority) - 1
             If StrComp(smallpriority, tmppriority(i), CompareMethod.Text) = 0 Then
                 smallpriority = tmppriority(i)
                 tmpflag = True
@@ -283,11 +286,12 @@ Partial Module modcon
             End If
         Next
         If tmpflag Then
-            int_name = functoret_switchinterface(devname, devname1, tmpdevind)
+            int_name = functoret_switchinterface(devname1, devname, tmpdevind)
         Else
-            int_name = functoret_switchinterface1(devname, devname1, tmpdevind, smallpriority)
+            int_name = functoret_switchinterface1(devname1, devname, tmpdevind, smallpriority)
         End If
-        Return int_name
+        Dim tmpparts() As String = Split(int_name, "#")
+        Return tmpparts(1) & "#" & tmpparts(0)
     End Function
     Private Function functoret_switchinterface1(ByVal devname As String, ByVal devname1 As String, ByVal tmpdevind As Integer, ByVal smallpriority As Long) As String
         Dim command As OleDbCommand
@@ -333,7 +337,7 @@ Partial Module modcon
         reader = command.ExecuteReader
         If reader.HasRows Then
             reader.Read()
-            int_name = reader(0)
+            int_name = reader(0).ToString()
         End If
         reader.Close()
         command = New OleDbCommand("select next_hop_intname from " & riptbl & " where ref=" & tmpdevind & " and next_hop_devname=? and int_name=?", con)
@@ -441,6 +445,7 @@ Partial Module modcon
                     reader1.Read()
                     tmpinfo = reader1(0)
                 End If
+                reader1.Close()
                 ' Only VLANs whose sp_endis flag is set are appended to the report.
                 If tmpinfo Then
                     tmpdata = tmpdata & vbCrLf & tmpinfo1
