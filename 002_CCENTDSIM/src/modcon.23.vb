@@ -135,6 +135,7 @@ Partial Module modcon
             dvreader = cmd.ExecuteReader()
             dvreader.Read()
             countvlans = dvreader(0)
+            dvreader.Close()
         End If
         domainname = fetch_vtpdomainname(deviceused)
         vtprunmode = fetch_vtp_prun()
@@ -255,7 +256,7 @@ Partial Module modcon
                         If intvlan(i1) = Val(vlanid) Then
                             intvlan(i1) = vlanid
                         Else
-                            intvlan(i) = 1
+                            intvlan(i1) = 1
                         End If
                         Exit For
                     End If
