@@ -64,6 +64,7 @@ Partial Module modcon
             dat2.Read()
             retval = dat2(0)
         Else
+            dat2.Close()
             cmd = New OleDbCommand("select * from device where Device_Name = ?", con)
             cmd.Parameters.AddWithValue("@Device_Name", If(deviceused, ""))
             dat2 = cmd.ExecuteReader()
