@@ -42,6 +42,7 @@ Partial Module modcon
                     forstr = forstr & vbCrLf & drrouteripnext(0) & Space(18 - Len(drrouteripnext(0))) & "1      " & "FULL     " & "00:00:36     " & drrouteripnext(1) & Space(18 - Len(drrouteripnext(1))) & int_add & vbCrLf
                 End If
             End If
+            drrouteripnext.Close()
 
         End While
         drrouterdevnext.Close()
@@ -75,6 +76,7 @@ Partial Module modcon
                 foreth = foreth & vbCrLf & fetch_ospfinterfacedet(interface_num, routerl_id)
                 foreth = foreth & vbCrLf & fetch_lsatypedet(interface_num, routerl_id)
             End While
+            drrouterdevnext.Close()
         End If
         buffer1 = foreth & vbCrLf
     End Sub
@@ -109,11 +111,12 @@ Partial Module modcon
             ' Neighbors reached through an interface whose name contains "Ethernet" get no row of
             ' their own.
             If InStr(int_name, "Ethernet") = 0 Then
-                cmdrouter = New OleDbCommand("SELECT [" & osdevtble & "].[device_id] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name]= ? and [" & osiptbl & "].[int_name] = ? and [" & osiptbl & "].[int_area_num] = " & area_num & " and [" & osiptbl & "].[int_status] = yes and [" & osiptbl & "].[nw_protocol] = 'o' and [" & osiptbl & "].[int_name] like '" & whr & "' ", con)
+                cmdrouter = New OleDbCommand("SELECT [" & osdevtble & "].[device_id] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name]= ? and [" & osiptbl & "].[int_name] = ? and [" & osiptbl & "].[int_area_num] = " & area_num & " and [" & osiptbl & "].[int_status] = yes and [" & osiptbl & "].[nw_protocol] = 'o' ", con)
                 cmdrouter.Parameters.AddWithValue("@dev_name", dev_name)
                 cmdrouter.Parameters.AddWithValue("@int_name", int_name)
                 drrouterdevnext1 = cmdrouter.ExecuteReader
                 If drrouterdevnext1.HasRows Then
+                    drrouterdevnext1.Read()
                     interface_id = drrouterdevnext1(0)
                     drrouterdevnext1.Close()
                     cmdrouter = New OleDbCommand("SELECT [" & osiptbl & "].[int_name] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name]= ? and [" & osiptbl & "].[int_area_num] = " & area_num & " and [" & osiptbl & "].[int_status] = yes and [" & osiptbl & "].[nw_protocol] = 'o' ", con)
@@ -129,10 +132,12 @@ Partial Module modcon
                             netl_no = netl_no + 1
                         End If
                     End While
+                    drrouterdevnext2.Close()
                     netfor = netfor & vbCrLf & interface_id & Space(22 - Len(interface_id)) & interface_id & Space(22 - Len(interface_id)) & "128   0x80000007    0XCEFF         " & netl_no
                 End If
             End If
         End While
+        drrouterdevnext.Close()
         Return netfor
     End Function
 
@@ -187,7 +192,10 @@ Partial Module modcon
                                 totalrouterlsa = totalrouterlsa + 1
                             End If
                         End While
+                        drrouterdevnextint.Close()
                         foreth = foreth & vbCrLf & int_id & Space(22 - Len(int_id)) & int_id & Space(22 - Len(int_id)) & "128   0x80000007    0XCEFF         " & totalrouterlsa
+                    Else
+                        drrouterdevnext.Close()
                     End If
                 End If
             End While
@@ -322,6 +330,7 @@ Partial Module modcon
             static_nw = drrouterdevnext1(0)
             static_ip = drrouterdevnext1(2)
         End If
+        drrouterdevnext1.Close()
         ' A default gateway takes precedence over a static route. "UA", "NA", empty and
         ' "Unassigned" in either casing all count as unset.
         If dg <> "UA" And dg <> "NA" And dg <> "" And dg <> "Unassigned" And dg <> "unassigned" Then
