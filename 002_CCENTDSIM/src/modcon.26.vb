@@ -94,12 +94,12 @@ Partial Module modcon
                 ' numerically. 1-127 is class A, 128-191 is B and 192-223 is C. A first octet
                 ' of 0 or 224 and above gives no output.
                 If ipclass > 0 And ipclass < 128 Then
-                    ipeigrp = condfor_classAipadd(eigrpoutnetwork, substring, subnetarr, eigrpnxdev, ipclass, strtmp)
+                    ipeigrp = ipeigrp & vbCrLf & condfor_classAipadd(eigrpoutnetwork, substring, subnetarr, eigrpnxdev, ipclass, strtmp)
                 ElseIf ipclass > 127 And ipclass < 192 Then
                     ' The classful network is passed as its leading octets: "172.16" for class
                     ' B, "192.168.1" for class C.
                     ipclass = tok1(0) & "." & tok1(1)
-                    ipeigrp = condfor_classBipadd(eigrpoutnetwork, substring, subnetarr, eigrpnxdev, ipclass, strtmp)
+                    ipeigrp = ipeigrp & vbCrLf & condfor_classBipadd(eigrpoutnetwork, substring, subnetarr, eigrpnxdev, ipclass, strtmp)
                 ElseIf ipclass > 191 And ipclass < 224 Then
                     ipclass = tok1(0) & "." & tok1(1) & "." & tok1(2)
                     ipeigrp = ipeigrp & vbCrLf & condfor_classCipadd(eigrpoutnetwork, substring, subnetarr, eigrpnxdev, ipclass, strtmp)
@@ -163,8 +163,7 @@ Partial Module modcon
                     freip = prtstr(1)
                     nxhopdev = rs1.Item(3)
                     ' The via address is the interface on that router that does not face
-                    ' nxhopdev. If nothing matches, nxhopint and nxhopip keep their values
-                    ' from an earlier row, or stay empty.
+                    ' nxhopdev. If nothing matches, nxhopint and nxhopip are left empty.
                     cmd = New OleDb.OleDbCommand("select int_name,ip from " & riptbl & " where ref=" & refno & " and ip<>'UA' and next_hop_devname<>?", con)
                     cmd.Parameters.AddWithValue("?", nxhopdev)
                     rs2 = cmd.ExecuteReader
@@ -172,6 +171,9 @@ Partial Module modcon
                         rs2.Read()
                         nxhopint = rs2.Item(0)
                         nxhopip = rs2.Item(1)
+                    Else
+                        nxhopint = ""
+                        nxhopip = ""
                     End If
                     rs2.Close()
                     If ipfirst > 0 And ipfirst < 128 Then
@@ -203,6 +205,9 @@ Partial Module modcon
                         rs2.Read()
                         nxhopint = rs2.Item(0)
                         nxhopip = rs2.Item(1)
+                    Else
+                        nxhopint = ""
+                        nxhopip = ""
                     End If
                     rs2.Close()
                     If ipfirst > 0 And ipfirst < 128 Then
