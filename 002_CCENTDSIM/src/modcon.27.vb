@@ -44,6 +44,7 @@ Partial Friend Module modcon
             ReDim Preserve ospfint(UBound(ospfint) + 1)
             ReDim Preserve ntkosnexhpip(UBound(ntkosnexhpip) + 1)
         End While
+        rd.Close()
         cmd = New OleDbCommand("SELECT [" & osiptbl & "].[int_name],[" & osiptbl & "].[next_hop_devname],[" & osiptbl & "].[next_hop_intname],[" & osiptbl & "].[next_hopip] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name] = ? and [" & osiptbl & "].[nw_protocol] = 'o' ", con)
         cmd.Parameters.AddWithValue("dev_name", If(deviceused, ""))
         rd = cmd.ExecuteReader
@@ -98,10 +99,10 @@ Partial Friend Module modcon
                 ' Octet 0 and 224 and above add nothing. For class B sadd becomes "172.16", and
                 ' for class C it becomes "192.168.1".
                 If sadd > 0 And sadd < 128 Then
-                    strif = condfor_classAipadd(nwordadd, ntkosnexhpip, ospfint, adnwbrd, sadd, strtmp)
+                    strif = strif & vbCrLf & condfor_classAipadd(nwordadd, ntkosnexhpip, ospfint, adnwbrd, sadd, strtmp)
                 ElseIf sadd > 127 And sadd < 192 Then
                     sadd = tmparray1(0) & "." & tmparray1(1)
-                    strif = condfor_classBipadd(nwordadd, ntkosnexhpip, ospfint, adnwbrd, sadd, strtmp)
+                    strif = strif & vbCrLf & condfor_classBipadd(nwordadd, ntkosnexhpip, ospfint, adnwbrd, sadd, strtmp)
                 ElseIf sadd > 191 And sadd < 224 Then
                     sadd = tmparray1(0) & "." & tmparray1(1) & "." & tmparray1(2)
                     strif = strif & vbCrLf & condfor_classCipadd(nwordadd, ntkosnexhpip, ospfint, adnwbrd, sadd, strtmp)
@@ -170,8 +171,9 @@ Partial Friend Module modcon
                     cmd = New OleDbCommand("select int_name,ip from " & riptbl & " where ref=" & processfound & " and ip<>'UA' and next_hop_devname<>?", con)
                     cmd.Parameters.AddWithValue("next_hop_devname", If(strnext_hop_dev, ""))
                     rd2 = cmd.ExecuteReader
-                    ' If no row matches, strintname and next_hopip keep the values from the
-                    ' previous row, which start as "".
+                    ' If no row matches, strintname and next_hopip stay "".
+                    strintname = ""
+                    next_hopip = ""
                     If rd2.HasRows = True Then
                         rd2.Read()
                         strintname = rd2.Item(0)
@@ -201,6 +203,8 @@ Partial Friend Module modcon
                     cmd = New OleDbCommand("select int_name,ip from " & eiiptbl & " where ref=" & processfound & " and ip<>'UA' and next_hop_devname<>?", con)
                     cmd.Parameters.AddWithValue("next_hop_devname", If(strnext_hop_dev, ""))
                     rd2 = cmd.ExecuteReader
+                    strintname = ""
+                    next_hopip = ""
                     If rd2.HasRows = True Then
                         rd2.Read()
                         strintname = rd2.Item(0)
