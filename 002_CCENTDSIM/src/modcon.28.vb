@@ -100,10 +100,10 @@ Partial Module modcon
                 ' The first octet picks the class: 1 to 127 is A, 128 to 191 is B, 192 to 223 is
                 ' C; 0 and 224 or more add nothing.
                 If class3 > 0 And class3 < 128 Then
-                    mainstr = condfor_classAipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classAipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
                 ElseIf class3 > 127 And class3 < 192 Then
                     class3 = mymask(0) + "." + mymask(1)
-                    mainstr = condfor_classBipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classBipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
                 ElseIf class3 > 191 And class3 < 224 Then
                     class3 = mymask(0) + "." + mymask(1) + "." + mymask(2)
                     mainstr = mainstr + vbCrLf + condfor_classCipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
@@ -199,10 +199,10 @@ Partial Module modcon
                 mymask = Split(ipadd(i), ".")
                 class3 = mymask(0)
                 If class3 > 0 And class3 < 128 Then
-                    mainstr = condfor_classAipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classAipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
                 ElseIf class3 > 127 And class3 < 192 Then
                     class3 = mymask(0) + "." + mymask(1)
-                    mainstr = condfor_classBipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classBipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
                 ElseIf class3 > 191 And class3 < 224 Then
                     class3 = mymask(0) + "." + mymask(1) + "." + mymask(2)
                     mainstr = mainstr + vbCrLf + condfor_classCipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
@@ -281,6 +281,8 @@ Partial Module modcon
                     cmd = New OleDbCommand("select int_name,ip from " + eiiptbl + " where ref=" + CStr(myrouter) + " and ip<>'UA' and next_hop_devname<>?", con)
                     cmd.Parameters.AddWithValue("?", onexthopint)
                     r2 = cmd.ExecuteReader
+                    eiprouteadd = ""
+                    nextthopipadd = ""
                     If r2.HasRows = True Then
                         r2.Read()
                         eiprouteadd = r2.Item(0)
@@ -314,6 +316,8 @@ Partial Module modcon
                     cmd = New OleDbCommand("select int_name,ip from " + osiptbl + " where ref=" + CStr(myrouter) + " and ip<>'UA' and next_hop_devname<>?", con)
                     cmd.Parameters.AddWithValue("?", onexthopint)
                     r2 = cmd.ExecuteReader
+                    eiprouteadd = ""
+                    nextthopipadd = ""
                     If r2.HasRows = True Then
                         r2.Read()
                         eiprouteadd = r2.Item(0)
@@ -325,7 +329,7 @@ Partial Module modcon
                     ElseIf firstoct > 127 And firstoct < 192 Then
                         functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + "." + secondoct + ".0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
                     ElseIf firstoct > 191 And firstoct < 224 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + subnwpr + " is subnetted, 1 subnets " + vbCrLf + "D EX      " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + subnwpr + " is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
                     End If
                 End If
                 r1.Close()
