@@ -87,7 +87,7 @@ Partial Module modcon
                         End If
                     Else
                         If via_ip(tt) = "NA" Then
-                            buff = buff & vbCrLf & "C      is directly connected, " & out_interface(tt)
+                            buff = buff & vbCrLf & "C      is directly connected, " & itfgname
                         Else
                             buff = buff & vbCrLf & strtmp & "                                   [110/324] via " & via_ip(tt) & ", 00:00:08, " & itfgname
                         End If
@@ -128,7 +128,7 @@ Partial Module modcon
                         End If
                     Else
                         If via_ip(tt) = "NA" Then
-                            buff = buff & vbCrLf & "C          is directly connected, " & out_interface(tt)
+                            buff = buff & vbCrLf & "C          is directly connected, " & itfgname
                         Else
                             buff = buff & vbCrLf & strtmp & "                                   [110/324] via " & via_ip(tt) & ", 00:00:08, " & itfgname
                         End If
@@ -194,6 +194,7 @@ Partial Module modcon
                 rdr2 = cmdd.ExecuteReader()
                 rdr2.Read()
                 succes_count = rdr2(0)
+                rdr2.Close()
                 ' buff is always empty here, so the line reads "P <subnet> , n successors, FD is -
                 ' ".
                 buffer = buffer & vbCrLf & "P " & fullsubnet & " " & buff & ", " & succes_count & " successors, FD is - " & vbCrLf & "via " & statusupdate & ", " & nhopip & vbCrLf
@@ -291,20 +292,20 @@ Partial Module modcon
                 joineingrpnwk = rdr2(1)
                 getneigrpaf = Split(eigrp, ".")
                 getnmeigrpaf = Split(joineingrpnwk, ".")
-                ' Only a four-part address is masked. Otherwise getrip keeps the previous row's
-                ' octets, or stays empty on the first row. The mask must have at least as many
-                ' parts as the address, or indexing fails.
+                ' Only a four-part address is masked and listed. The mask must have at least as
+                ' many parts as the address, or indexing fails.
                 If UBound(getneigrpaf) = 3 Then
                     Dim x As Integer
                     For x = 0 To UBound(getneigrpaf)
                         getrip(x) = getneigrpaf(x) And getnmeigrpaf(x)
                     Next
+                    nwrv = getrip(0) & "." & getrip(1) & "." & getrip(2) & "." & getrip(3)
+                    buffer = buffer & nwrv & vbCrLf
                 End If
-                nwrv = getrip(0) & "." & getrip(1) & "." & getrip(2) & "." & getrip(3)
-                buffer = buffer & nwrv & vbCrLf
             End While
             rdr2.Close()
         End If
+        rdr1.Close()
         functoret_ipospfprotdet = buffer
     End Function
     Private Function functoret_ipripprotdet() As String
@@ -347,18 +348,19 @@ Partial Module modcon
                 joineingrpnwk = rdr2(1)
                 getneigrpaf = Split(eigrp, ".")
                 getnmeigrpaf = Split(joineingrpnwk, ".")
-                ' Same masking rule as the OSPF section: a non four-part address leaves the
-                ' previous row's octets in getrip.
+                ' Same masking rule as the OSPF section: a non four-part address is not listed.
                 If UBound(getneigrpaf) = 3 Then
                     Dim x As Integer
                     For x = 0 To UBound(getneigrpaf)
                         getrip(x) = getneigrpaf(x) And getnmeigrpaf(x)
                     Next
+                    nwrv = getrip(0) & "." & getrip(1) & "." & getrip(2) & "." & getrip(3)
+                    buffer = buffer & nwrv & vbCrLf
                 End If
-                nwrv = getrip(0) & "." & getrip(1) & "." & getrip(2) & "." & getrip(3)
-                buffer = buffer & nwrv & vbCrLf
             End While
+            rdr2.Close()
         End If
+        rdr1.Close()
         functoret_ipripprotdet = buffer
     End Function
 End Module
