@@ -62,11 +62,12 @@ Partial Module modcon
                         bitwiseand_arr(lp_var) = CLng(splitstr(lp_var)) And CLng(splitsub(lp_var))
                     Next
 
+                    rt_netwk = bitwiseand_arr(0) & "." & bitwiseand_arr(1) & "." & bitwiseand_arr(2) & "." & bitwiseand_arr(3)
+                    bufferholder &= rt_netwk & Chr(13) & Chr(10)
                 End If
-                rt_netwk = bitwiseand_arr(0) & "." & bitwiseand_arr(1) & "." & bitwiseand_arr(2) & "." & bitwiseand_arr(3)
-                bufferholder &= rt_netwk & Chr(13) & Chr(10)
 
             End While
+            intrec.Close()
         End If
         retrec.Close()
         functoret_ipeigrpprotdet = bufferholder
@@ -114,7 +115,7 @@ Partial Module modcon
         ' output.
         If (routerspecifyingas <> 0) Then
             bufferholder = "BGP currently operating :" & Chr(13) & Chr(10) & "AS: " & routerspecifyingas & Chr(13) & Chr(10) & "Router ID: " & bgp_routerid
-            bufferholder = "Neighbor           V  AS      MsgRcvd  MsgSent  Up/Down  State/PfxRcd"
+            bufferholder &= Chr(13) & Chr(10) & "Neighbor           V  AS      MsgRcvd  MsgSent  Up/Down  State/PfxRcd"
             ' yes is the Access boolean literal, so only rows whose int_status is true are read.
             cmd = New OleDbCommand("select ip_add from " & bgpdevtbl & " inner join " & bgpiptbl & " on " & bgpdevtbl & ".dev_no=" & bgpiptbl & ".ref where " & bgpdevtbl & ".dev_name=? and " & bgpiptbl & ".nw_protocol='b' and " & bgpiptbl & ".int_status=yes", con)
             cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
@@ -132,6 +133,7 @@ Partial Module modcon
                 If (bgpret1.HasRows) Then
                     bgpret1.Read()
                     next_hopip = bgpret1(0)
+                    bgpret1.Close()
                     cmd = New OleDbCommand("select neg_asnum,neg_conn,shutdown from bgp_negtbl where neg_ip=? and ref=" & devno, con)
                     cmd.Parameters.AddWithValue("@neg_ip", If(next_hopip, ""))
                     bgpret1 = cmd.ExecuteReader()
@@ -144,11 +146,13 @@ Partial Module modcon
                     bgpret1.Close()
                     ' A neighbour row is printed only when neg_conn is true and shutdown is false.
                     If (negex And (Not negcon)) Then
-                        bufferholder &= Chr(13) & Chr(10) & next_hopip & Space(19 - Len(next_hopip)) & "4  " & neg_asnum & Space(8 - Len(CStr(routerspecifyingas))) & "-        -        never    estab"
+                        bufferholder &= Chr(13) & Chr(10) & next_hopip & Space(19 - Len(next_hopip)) & "4  " & neg_asnum & Space(8 - Len(CStr(neg_asnum))) & "-        -        never    estab"
 
                     End If
 
 
+                Else
+                    bgpret1.Close()
                 End If
 
             End While
@@ -190,7 +194,7 @@ Partial Module modcon
             End If
             bgpret1.Close()
             If (negex And (Not negcon)) Then
-                bufferholder = "BGP neighbor " & next_hopip & " using remote AS " & neg_asnum & Chr(13) & Chr(10) & "router ID: " & next_hopip & " version: 4" & Chr(13) & Chr(10) & "state: Active time: 23:37:29" & Chr(13) & Chr(10) & "Update src: loopback 0" & Chr(13) & Chr(10) & "hold time: 0 sec keepalive time: 0 sec" & Chr(13) & Chr(10) & "configured hold time/keepalive time: 180/60 sec" & Chr(13) & Chr(10) & "advertisement interval: 5 sec" & Chr(13) & Chr(10)
+                bufferholder &= If(bufferholder <> "", Chr(13) & Chr(10), "") & "BGP neighbor " & next_hopip & " using remote AS " & neg_asnum & Chr(13) & Chr(10) & "router ID: " & next_hopip & " version: 4" & Chr(13) & Chr(10) & "state: Active time: 23:37:29" & Chr(13) & Chr(10) & "Update src: loopback 0" & Chr(13) & Chr(10) & "hold time: 0 sec keepalive time: 0 sec" & Chr(13) & Chr(10) & "configured hold time/keepalive time: 180/60 sec" & Chr(13) & Chr(10) & "advertisement interval: 5 sec" & Chr(13) & Chr(10)
                 bufferholder &= Chr(13) & Chr(10) & "[output omitted for brevity]"
             End If
         End While
