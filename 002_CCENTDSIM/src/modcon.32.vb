@@ -85,12 +85,14 @@ Partial Module modcon
                 End If
 
                 tempstr3 = reader(3)
-                tempstr4 = Split(tempstr3, ":")
                 ' Shortens the link-local address to its first group, "::" and groups five to
                 ' eight, e.g. fe80:0:0:0:a:b:c:d becomes fe80::a:b:c:d. This branch also runs when
-                ' only the global address is assigned, so link_localaddr then still needs eight
-                ' groups.
-                tempstr3 = tempstr4(0) & "::" & tempstr4(4) & ":" & tempstr4(5) & ":" & tempstr4(6) & ":" & tempstr4(7)
+                ' only the global address is assigned, so an unassigned link_localaddr is shown
+                ' as "UA".
+                If tempstr3 <> "UA" Then
+                    tempstr4 = Split(tempstr3, ":")
+                    tempstr3 = tempstr4(0) & "::" & tempstr4(4) & ":" & tempstr4(5) & ":" & tempstr4(6) & ":" & tempstr4(7)
+                End If
                 tempstr = "up"
                 tempbuff = tempbuff & vbCrLf & descinterface & _
                     " is " & tempstr & "," & " line protocol is " & _
