@@ -65,6 +65,7 @@ Partial Module modcon
             tempread2.Close()
             tempstring = tempread(1)
             tempstring = functocheck_waninterfaces(tempstring)
+            If buffer <> "" Then buffer = buffer & vbCrLf
             buffer = buffer & tempstring & " " & "(" & tempstring2 & ")" & " : ip " & tempread(2) & " " & "dlci " & tempread(3) & ", Dynamic,"
             If tempread(4) = True Then buffer = buffer & " Broadcast,"
             ' Frame type "NA" means no type text is appended.
@@ -262,6 +263,7 @@ Partial Module modcon
             tempread = tempcmd.ExecuteReader
             tempread.Read()
             curdev_no = tempread(0)
+            address = ""
             tempread.Close()
             tempcmd = New OleDbCommand("SELECT * from " & riptbl & " where next_hop_devname = ? and ref = " & curdev_no & "   ", con)
             tempcmd.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -280,6 +282,7 @@ Partial Module modcon
             tempread = tempcmd.ExecuteReader
             tempread.Read()
             curdev_no = tempread(0)
+            address = ""
             tempread.Close()
             tempcmd = New OleDbCommand("SELECT * from " & riptbl & " where next_hop_devname = ? and ref = " & curdev_no & "   ", con)
             tempcmd.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -354,6 +357,7 @@ Partial Module modcon
                 ipaddress = tempread(0)
                 tempread.Close()
             Else
+                tempread.Close()
 
                 tempcmd = New OleDbCommand("select beg_in_global from nat_pool", con)
                 tempread = tempcmd.ExecuteReader
@@ -363,9 +367,10 @@ Partial Module modcon
                 Else
                     ipaddress = address
                 End If
+                tempread.Close()
             End If
             ' The user name is padded to 10 characters; a longer name makes Space fail.
-            buffer = "*2 vty 0" & Space(5) & prevdevused & Space(10 - Len(prevdevused)) & "idle       00:00:00    " & ipaddress
+            buffer = buffer & vbCrLf & "*2 vty 0" & Space(5) & prevdevused & Space(10 - Len(prevdevused)) & "idle       00:00:00    " & ipaddress
             buffer1 = buffer & Chr(13) + Chr(10)
         End If
     End Sub
