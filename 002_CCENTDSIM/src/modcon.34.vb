@@ -235,8 +235,19 @@ Module modcon
             If src_ip = "0.0.0.0" And src_wild = "255.255.255.255" And dst_ip = "0.0.0.0" And dst_wild = "255.255.255.255" Then
                 namdacc_det = namdacc_det & vbCrLf & "Extended IP access list " & ref & vbCrLf & action & " " & proto & " any any"
 
-            Else
+            ElseIf src_wild = "0.0.0.0" Then
                 namdacc_det = namdacc_det & vbCrLf & "Extended IP access list " & ref & vbCrLf & action & " " & proto & " host " & src_ip & " " & dst_ip & " " & dst_wild
+            Else
+                Dim src_str As String
+                If src_ip = "0.0.0.0" And src_wild = "255.255.255.255" Then
+                    src_str = "any"
+                Else
+                    src_str = src_ip & " " & src_wild
+                End If
+                If src_port <> "UA" Then
+                    src_str = src_str & " " & src_port & " " & src_port_no
+                End If
+                namdacc_det = namdacc_det & vbCrLf & "Extended IP access list " & ref & vbCrLf & action & " " & proto & " " & src_str & " " & dst_ip & " " & dst_wild
             End If
 
         End While
@@ -294,6 +305,7 @@ Module modcon
                 ipaddr = readip.Item(1)
                 mac_add = readip.Item(2)
             End If
+            readip.Close()
 
             rdevnamestr = rdevnamestr & vbCrLf & "Internet   " & ipaddr & Space(18 - Len(ipaddr)) & "120        " & mac_add & Space(18 - Len(mac_add)) & "ARPA   " & interface_fetched
         End While
@@ -353,13 +365,19 @@ Module modcon
                 commd = New OleDbCommand("SELECT * from " & rdevtble & " where dev_name = ? ", con)
                 commd.Parameters.AddWithValue("@dev_name", nhopdevname)
                 readeri = commd.ExecuteReader()
-                readeri.Read()
-                rdevno = readeri.Item(0)
-                commd = New OleDbCommand("select int_status from " + riptbl + " where int_name=? and ref=" & rdevno, con)
-                commd.Parameters.AddWithValue("@int_name", If(interface_type, ""))
-                readerref = commd.ExecuteReader()
-                readerref.Read()
-                int_status = readerref.Item(0)
+                int_status = False
+                If readeri.Read() Then
+                    rdevno = readeri.Item(0)
+                    readeri.Close()
+                    commd = New OleDbCommand("select int_status from " + riptbl + " where int_name=? and ref=" & rdevno, con)
+                    commd.Parameters.AddWithValue("@int_name", If(interface_type, ""))
+                    readerref = commd.ExecuteReader()
+                    readerref.Read()
+                    int_status = readerref.Item(0)
+                    readerref.Close()
+                Else
+                    readeri.Close()
+                End If
                 If Len(nhopdevname) >= Len("Device ID") Then
                     device_width = Len(nhopdevname) - Len("Device ID") + 2
                     device_id_width = 2
