@@ -37,13 +37,14 @@ Partial Module modcon
                     For i = 0 To UBound(ip_each_split)
                         ip_each(i) = CStr(CLng(ip_each_split(i)) And CLng(bfrom_ip_mask_splits(i)))
                     Next
+                    rip_ip = CStr(ip_each(0)) & "." & CStr(ip_each(1)) & "." & CStr(ip_each(2)) & "." & CStr(ip_each(3))
+                    rip_string = rip_string & "network " & rip_ip & vbCrLf
                 End If
-                rip_ip = CStr(ip_each(0)) & "." & CStr(ip_each(1)) & "." & CStr(ip_each(2)) & "." & CStr(ip_each(3))
-                rip_string = rip_string & "network " & rip_ip & vbCrLf
             Loop
             reader2.Close()
         End If
 
+        reader.Close()
         functoret_ripprotdet = rip_string
     End Function
 
@@ -95,13 +96,14 @@ Partial Module modcon
                     For i = 0 To UBound(ip_each_split)
                         ip_each(i) = CStr(CLng(ip_each_split(i)) And CLng(bfrom_ip_mask_splits(i)))
                     Next
+                    eigrp_ip = CStr(ip_each(0)) & "." & CStr(ip_each(1)) & "." & CStr(ip_each(2)) & "." & CStr(ip_each(3))
+                    eigrp_string = eigrp_string & "network " & eigrp_ip & vbCrLf
                 End If
-                eigrp_ip = CStr(ip_each(0)) & "." & CStr(ip_each(1)) & "." & CStr(ip_each(2)) & "." & CStr(ip_each(3))
-                eigrp_string = eigrp_string & "network " & eigrp_ip & vbCrLf
             Loop
             reader2.Close()
         End If
 
+        reader.Close()
         functoret_eigrpprotdet = eigrp_string
     End Function
 
@@ -165,7 +167,7 @@ Partial Module modcon
                 rip_mask = CStr(own_mask_each(0)) & "." & CStr(own_mask_each(1)) & "." & CStr(own_mask_each(2)) & "." & CStr(own_mask_each(3))
                 ' The area comes from the third selected column, int_area_num, one per network
                 ' line.
-                ospf_string = ospf_string & "network " & rip_ip & " " & rip_mask & " area " & reader2(2) & vbCrLf
+                If UBound(ip_each_split) = 3 Then ospf_string = ospf_string & "network " & rip_ip & " " & rip_mask & " area " & reader2(2) & vbCrLf
             Loop
             reader2.Close()
         End If
@@ -294,6 +296,7 @@ LineVTY:
                 ipv6_ip_address = "Not Set"
                 ipv6_mask_address = "Not Set"
             End If
+            ipv6.Close()
             ipintstring = ipintstring & "interface " & interface_type & vbCrLf & "ip address " & int_ip & vbCrLf & "mask address " & own_mask & vbCrLf & "ipv6 address " + ipv6_ip_address + vbCrLf & "ipv6 mask address " + ipv6_mask_address + vbCrLf & "description " + device_details + vbCrLf
         End While
         reader.Close()
@@ -343,7 +346,7 @@ LineVTY:
                "no service pad" & vbCrLf & _
                "service timestamps debug uptime" & vbCrLf & _
                "service timestamps log uptime" & vbCrLf & _
-               "no service password-encryption!" & vbCrLf + _
+               "no service password-encryption" & vbCrLf & "!" & vbCrLf + _
                "HostName" & vbCrLf
         da = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = 'hostname' ", con)
         da.Fill(dt)
