@@ -114,7 +114,7 @@ Partial Module modcon
         Next
         If retval = "enable" Then
             If staticstr = "" Then
-                staticstr = "Switchport port-security"
+                staticstr = "switchport port-security"
             Else
                 staticstr = staticstr + vbCrLf + "switchport port-security"
             End If
@@ -135,7 +135,7 @@ Partial Module modcon
         Next
         intportnum2 = CInt(retval)
         If intportnum2 <> 1 Then
-            staticstr = staticstr + vbCrLf + "switchport port-security maximum " + CStr(intportnum2)
+            staticstr = staticstr + If(staticstr <> "", vbCrLf, "") + "switchport port-security maximum " + CStr(intportnum2)
         End If
         dtable.Rows.Clear()
         vablename = "FastEthernet0/" + CStr(intportnum) + "_sec_violat_mode"
@@ -152,7 +152,7 @@ Partial Module modcon
             Exit For
         Next
         If retval <> "shutdown" Then
-            staticstr = staticstr + vbCrLf + "switchport port-security violation " + retval
+            staticstr = staticstr + If(staticstr <> "", vbCrLf, "") + "switchport port-security violation " + retval
         End If
         dtable.Rows.Clear()
         vablename = "FastEthernet0/" + CStr(intportnum) + "_speed"
@@ -212,10 +212,10 @@ Partial Module modcon
         End If
         dbreader.Close()
         If mac_address_port_sec <> "UA" And mac_address_port_sec <> "" Then
-            staticstr = staticstr + vbCrLf + "switchport port-security mac-address " + mac_address_port_sec
+            staticstr = staticstr + If(staticstr <> "", vbCrLf, "") + "switchport port-security mac-address " + mac_address_port_sec
         End If
         If mac_sticky_address_port_sec <> "UA" And mac_sticky_address_port_sec <> "" Then
-            staticstr = staticstr + vbCrLf + "switchport port-security mac-address sticky " + mac_sticky_address_port_sec
+            staticstr = staticstr + If(staticstr <> "", vbCrLf, "") + "switchport port-security mac-address sticky " + mac_sticky_address_port_sec
         End If
         Return staticstr
     End Function
@@ -258,6 +258,7 @@ Partial Module modcon
             interface_det2 = interface_det1 + vbCrLf + int_type1 + Space(28 - Len(int_type1)) + ip_addr1 + Space(15 - Len(ip_addr1)) + "YES   Manual     " + ip_addr2 + Space(10 - Len(ip_addr2)) + status
             interface_det1 = interface_det2
         End While
+        dbreader.Close()
         ' With no joined rows, buffer1 holds only the header line.
         buffer1 = interface_det1 + vbCrLf
     End Sub
