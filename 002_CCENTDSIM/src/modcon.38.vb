@@ -418,8 +418,8 @@ id2:
     Private Function fetch_interfaceprotdet(ByVal strtmpintname As String) As String
         Dim tmpprot As String = ""
         Dim table12 As New DataTable()
-        ' The suffix added here is "prot", with no underscore.
-        strtmpintname = strtmpintname & "prot"
+        ' The suffix added here is "_prot", with an underscore.
+        strtmpintname = strtmpintname & "_prot"
         Dim sqldat1 As New OleDb.OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = ?", con)
         sqldat1.SelectCommand.Parameters.AddWithValue("@Config_Variable", strtmpintname)
         sqldat1.Fill(table12)
