@@ -457,12 +457,14 @@ rsbannerdet & vbCrLf &
             rsfetch_device_usedindex = fetch_device_usedindex(rsdname)
 
             ' 1 means router and 2 means switch. fetch_device_usedindex returns 0 when the device
-            ' has no row. Any value other than 1 or 2 leaves rsdev_cat as set for the previous
-            ' device.
+            ' has no row. Any value other than 1 or 2 leaves rsdev_cat empty, so nothing is saved
+            ' for that device.
             If rsfetch_device_usedindex = 1 Then
                 rsdev_cat = "Router"
             ElseIf rsfetch_device_usedindex = 2 Then
                 rsdev_cat = "Switch"
+            Else
+                rsdev_cat = ""
             End If
 
             Dim rsrunmemconf As String = "Current Configuration: 500 bytes" & vbCrLf &
@@ -474,6 +476,13 @@ rsbannerdet & vbCrLf &
 
             If rsdev_cat = "Router" Then
 
+                Dim rshostname As String = ""
+                Dim dthostname As New DataTable
+                da = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = 'hostname' ", con)
+                da.Fill(dthostname)
+                For Each dc As DataColumn In dthostname.Columns
+                    If StrComp(dc.ColumnName, rsdname, CompareMethod.Text) = 0 Then rshostname = dthostname.Rows(0)(dc)
+                Next
                 cmd = New OleDbCommand("SELECT * FROM int_device INNER JOIN int_det ON int_device.int_index = int_det.ref where int_device.dev_name = ? ", con)
                 cmd.Parameters.AddWithValue("?", rsdname)
                 drint = cmd.ExecuteReader
@@ -533,7 +542,7 @@ rsbannerdet & vbCrLf &
 
                     End If
 
-                    intserialconfig = intserialconfig + vbCrLf + "hostname " + device + vbCrLf + "interface " + interface_type + vbCrLf + "ip address " + rsintip + vbCrLf + "mask address " + rsipintmar + vbCrLf + "ipv6 address " + rs2459 + vbCrLf + "ipv6 mask address " + ripintmar + vbCrLf + "description " + rs234
+                    intserialconfig = vbCrLf + "hostname " + rshostname + vbCrLf + "interface " + interface_type + vbCrLf + "ip address " + rsintip + vbCrLf + "mask address " + rsipintmar + vbCrLf + "ipv6 address " + rs2459 + vbCrLf + "ipv6 mask address " + ripintmar + vbCrLf + "description " + rs234
 
                     rsrunmemconf = rsrunmemconf + vbCrLf & intserialconfig
 
@@ -565,7 +574,13 @@ rsbannerdet & vbCrLf &
                 Next
             ElseIf rsdev_cat = "Switch" Then
 
-                intserialconfig = fetch_runningconfdet()
+                Dim rsprevdevused As String = deviceused
+                deviceused = rsdname
+                Try
+                    intserialconfig = fetch_runningconfdet()
+                Finally
+                    deviceused = rsprevdevused
+                End Try
 
                 da = New OleDbDataAdapter("SELECT * from " & rvblestble & " where " & "Config_Variable = " & "'startup-config' ", con)
                 da.Fill(dtatbl05)
@@ -734,7 +749,7 @@ rsbannerdet & vbCrLf &
                         "no service pad" & vbCrLf &
                         "service timestamps debug uptime" & vbCrLf &
                         "service timestamps log uptime" & vbCrLf &
-                        "no service password-encryption" & "!" & vbCrLf &
+                        "no service password-encryption" & vbCrLf & "!" & vbCrLf &
                         "HostName" & vbCrLf & snstr & vbCrLf &
                         "!" & vbCrLf & "!" & vbCrLf &
                         "ip subnet - zero" & vbCrLf & "!" & vbCrLf &
