@@ -93,6 +93,7 @@ Partial Module modcon
                 If constrreader(7) = True Then
                     tblind(3) = constrreader(0)
                     checkthecommand_infifthlevel(cmdtypedsplit(4), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -232,7 +233,7 @@ Partial Module modcon
             temp = temp + 1
             i = i + 1
         Next
-        cmdtoexe = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4)
+        cmdtoexe = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5)
 
         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
             add_int_details(rvbles, cmdtoexe)
@@ -407,7 +408,7 @@ Partial Module modcon
             temp = temp + 1
             i = i + 1
         Next
-        cmdtoexe = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8)
+        cmdtoexe = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8) & " " & scmds(9)
 
         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
             add_int_details(rvbles, cmdtoexe)
