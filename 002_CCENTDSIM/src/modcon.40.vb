@@ -89,7 +89,7 @@ Partial Module modcon
             While identify.Read()
                 ' With Step 2 the loop visits 2, 4, 6 and so on, for example 2 and 4 when
                 ' FieldCount is 5.
-                For i = 2 To counter Step 2
+                For i = 2 To counter - 1 Step 2
                     If (identify.Item(i) = strQuerySplit(1)) Then
                         comm = New OleDbCommand("select * from " & rvblestble & " where Config_Variable = 'telnetsession_id' or Config_Variable = 'hostname' ", con)
                         identifyid = comm.ExecuteReader()
@@ -199,6 +199,7 @@ Partial Module modcon
 
         If dev_used_ind <> 1 Then
 
+            ping_success = False
             destination_ip = mast_rout_lookup()
 
             If UBound(destination_ip) > 0 Then
@@ -207,12 +208,13 @@ Partial Module modcon
 
                 ' Index 0 of the lookup arrays is skipped. An upper bound of 0 means no entries
                 ' were found.
+                source_ip = ip_add
                 For mas_index = 1 To UBound(destination_ip)
 
                     src_dev = destination_ip(mas_index)
                     start_dev = destination_ip(mas_index)
 
-                    source_ip = ip_add
+                    ip_add = source_ip
                     ' des_ip1 keeps the address as typed, because checkforsamevlan looks up the
                     ' next hop of that address.
                     des_ip1 = ip_add
@@ -332,12 +334,13 @@ Partial Module modcon
 
                     Dim mas_index, mast_index1 As Integer
 
+                    source_ip = ip_add1
                     For mas_index = 1 To UBound(destination_ip)
 
                         src_dev = destination_ip(mas_index)
                         start_dev = destination_ip(mas_index)
 
-                        source_ip = ip_add1
+                        ip_add1 = source_ip
 
                         destination1_ip = mast_lookup(ip_add1)
                         If UBound(destination1_ip) > 0 Then
@@ -431,6 +434,7 @@ Partial Module modcon
                 Else
                     route_ping = False
                 End If
+                Results.Close()
                 Exit Function
             End If
 
@@ -555,6 +559,7 @@ Partial Module modcon
                 Else
                     pingsame_device = False
                 End If
+                Results.Close()
                 Exit Function
             End If
 
@@ -772,7 +777,7 @@ Partial Module modcon
                 selectintfornewping = nxtdev_intforpingchktrunk & "_vlan"
 
                 seleintfornewping = nxtdev_intforpingchktrunk & "_trunk_opmode"
-                getdeviceid = fetch_deviceid(nxtdev_usedforpingint)
+                getdeviceid = fetch_deviceid(nxtdev_usedforpingchktrunk)
 
                 If getdeviceid = 2 Then
                     srvlanip = srcvlan_numfor_switch(selectintfornewping, nxtdev_usedforpingchktrunk)
@@ -792,6 +797,7 @@ Partial Module modcon
             End If
 
         End If
+        record.Close()
 
     End Function
 
