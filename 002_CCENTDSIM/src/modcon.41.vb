@@ -54,7 +54,7 @@ Partial Module modcon
                             start_dev = mast_dev(i)
                             ' des_ip keeps the host's own address before mast_ip is overwritten
                             ' with the lookup candidates. The success message prints des_ip.
-                            des_ip = mast_ip
+                            If i = 1 Then des_ip = mast_ip Else mast_ip = des_ip
                             mas_dev1 = mast_lookup(mast_ip)
                             If UBound(mas_dev1) > 0 Then
                                 For j As Integer = 1 To UBound(mas_dev1)
@@ -193,7 +193,7 @@ Partial Module modcon
 
                         src_dev = mast_dev(i)
                         start_dev = mast_dev(i)
-                        des_ip = mast_ip
+                        If i = 1 Then des_ip = mast_ip Else mast_ip = des_ip
                         mas_dev1 = mast_lookup(mast_ip)
                         If UBound(mas_dev1) > 0 Then
                             For j As Integer = 1 To UBound(mas_dev1)
@@ -279,7 +279,7 @@ Partial Module modcon
 
                             src_dev = mast_dev(i)
                             start_dev = mast_dev(i)
-                            des_ip = mast_ip
+                            If i = 1 Then des_ip = mast_ip Else mast_ip = des_ip
                             mas_dev1 = mast_lookup(mast_ip)
                             If UBound(mas_dev1) > 0 Then
                                 For j As Integer = 1 To UBound(mas_dev1)
@@ -345,6 +345,8 @@ Partial Module modcon
 
         If dev_used_ind <> 1 Then
 
+            ipadd = ip_add
+            ping_success = False
             mast_dev = mast_rout_lookup()
             If UBound(mast_dev) > 0 Then
                 For i As Integer = 1 To UBound(mast_dev)
@@ -352,7 +354,7 @@ Partial Module modcon
                     start_dev = mast_dev(i)
                     ' ipadd keeps the typed address, while ip_add is reused for each candidate
                     ' from mast_lookup.
-                    ipadd = ip_add
+                    ip_add = ipadd
                     mas_dev1 = mast_lookup(ip_add)
                     If UBound(mas_dev1) > 0 Then
                         For j As Integer = 1 To UBound(mas_dev1)
@@ -376,8 +378,11 @@ Partial Module modcon
                         dtamast.Close()
                         response = response & vbCrLf
                     End If
-
+                    If ping_success = True Then Exit For
                 Next
+            End If
+            If Not ping_success Then
+                response = vbCrLf & "Trying " & ipadd & vbCrLf & "% Destination unreachable; gateway or host down"
             End If
         Else
 
@@ -443,7 +448,7 @@ Partial Module modcon
             Dim j As Integer
             devip_lowee = 0
             While dtarem.Read
-                If dtarem.Item(0) = src_dev And (dtarem.Item(1) <> "UA" Or dtarem.Item(1) <> "") Then
+                If dtarem.Item(0) = src_dev And (dtarem.Item(1) <> "UA" And dtarem.Item(1) <> "") Then
                     devip_lowee = devip_lowee + 1
                 End If
             End While
@@ -458,7 +463,7 @@ Partial Module modcon
             Dim cmd1 As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip],[" & riptbl & "].[int_status] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref]", con)
             Dim dtarem1 As OleDb.OleDbDataReader = cmd1.ExecuteReader
             While dtarem1.Read
-                If dtarem1.Item(0) = src_dev And (dtarem1.Item(1) <> "UA" Or dtarem1.Item(1) <> "") Then
+                If dtarem1.Item(0) = src_dev And (dtarem1.Item(1) <> "UA" And dtarem1.Item(1) <> "") Then
                     source_dev_int(devip_lowee) = dtarem1.Item(1)
                     devip_lowee = devip_lowee + 1
                 End If
@@ -649,6 +654,7 @@ Partial Module modcon
                 Exit While
             End If
         End While
+        dtapingsamedev.Close()
         Return success_iprt
 
     End Function
