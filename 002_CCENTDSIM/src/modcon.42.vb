@@ -57,6 +57,7 @@ Partial Module modcon
             If rdr2.Item(1) = des_ip And rdr2.Item(0) = start_dev And rdr2.Item(1) <> "UA" And stripv6routingmode = "enable" Then
                 response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & des_ip & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms"
                 checkforipv6_ping = True
+                rdr2.Close()
                 Exit Function
             Else
                 ' The loopback answer sits inside the row loop, so it is given only when the join
@@ -64,6 +65,7 @@ Partial Module modcon
                 If des_ip = "::1" Or des_ip = "0000:0000:0000:0000:0000:0000:0000:0001" Or des_ip = "0:0:0:0:0:0:0:1" Then
                     response = vbCrLf & "64 bytes from ::1 icmp_seq=1 tt1=64 time=0.026 ms"
                     checkforipv6_ping = True
+                    rdr2.Close()
                     Exit Function
                 End If
             End If
@@ -357,6 +359,7 @@ Partial Module modcon
             strstincind = rdr.Item(3)
 
             Dim lpcntr2 As Integer
+            route_match_index = False
             For lpcntr2 = 0 To UBound(used_ip)
                 If strrefdev = used_ip(lpcntr2) Then
                     route_match_index = True
@@ -477,12 +480,12 @@ Partial Module modcon
         strsubmask = "64"
 
         bintrip = converttobinary(des_ip)
-        rtwmask = strsubmask
+        rtwmask = stdesmask
         strstdesip = stdesip
         binsubnet = converttobinary(strstdesip)
-        ' The route prefix is cut to stdesmask bits, but the tested address is always cut to 64
-        ' bits. stdesmask must be a numeric string for CInt. For example, with mask 64, both sides
-        ' keep their first 64 bits and must match exactly.
+        ' The route prefix and the tested address are both cut to stdesmask bits. stdesmask must
+        ' be a numeric string for CInt. For example, with mask 64, both sides keep their first 64
+        ' bits and must match exactly.
         binsubnet = Left(binsubnet, CInt(stdesmask))
         bintrip = Left(bintrip, CInt(rtwmask))
 
@@ -544,6 +547,7 @@ Partial Module modcon
                 ripcondition = False
                 ospfcondition = False
                 eigrpcondition = False
+                ipcond = False
                 If strSrcIFaceProt = "r" Then
                     ripcondition = rip_cond_check(srcint_ip, nexthop_ip, srcintname, strint1)
                 ElseIf strSrcIFaceProt = "e" Then
@@ -552,8 +556,8 @@ Partial Module modcon
                     ospfcondition = ospf_cond_check(srcint_ip, nexthop_ip, srcintname, strint1)
                 End If
                 If ripcondition = True Or eigrpcondition = True Or ospfcondition = True Then
-                    ' ipcond is never cleared within a call. Once one interface passes, every
-                    ' later assigned interface also counts.
+                    ' ipcond is cleared for each interface, so only an interface that passes
+                    ' counts.
                     ipcond = True
                 End If
             End If
