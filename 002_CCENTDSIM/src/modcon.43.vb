@@ -60,10 +60,12 @@ Partial Module modcon
             If (dr(1) = des_ip And dr(0) = start_dev And dr(1) <> "UA" And routingmode = "enable") Then
                 response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Tracing route to  " & des_ip & " 1000 msec 8 msec 4 msec"
                 flg = True
+                dr.Close()
                 Return flg
             ElseIf (des_ip = "::1" Or des_ip = "0000:0000:0000:0000:0000:0000:0000:0001" Or des_ip = "0:0:0:0:0:0:0:1") Then
                 response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Tracing route to  " & des_ip & " 1000 msec 8 msec 4 msec"
                 flg = True
+                dr.Close()
                 Return flg
             End If
         End While
@@ -234,10 +236,11 @@ Partial Module modcon
                     ' succeeds.
                     mast = mast_rout_lookup()
                     If UBound(mast) > 0 Then
+                        mstip = ip_address
                         For ind = 1 To UBound(mast)
                             src_dev = mast(ind)
                             start_dev = mast(ind)
-                            mstip = ip_address
+                            ip_address = mstip
                             switch_mast = mast_lookup(ip_address)
                             ' Each candidate address from mast_lookup is tried until route_telnet
                             ' succeeds. With no candidates, the address itself is tried once.
@@ -377,10 +380,11 @@ Partial Module modcon
             If dev_used_ind <> 1 Then
                 mast = mast_rout_lookup()
                 If UBound(mast) > 0 Then
+                    mstip = ip_add
                     For ind = 1 To UBound(mast)
                         src_dev = mast(ind)
                         start_dev = mast(ind)
-                        mstip = ip_add
+                        ip_add = mstip
                         switch_mast = mast_lookup(ip_add)
                         If UBound(switch_mast) > 0 Then
                             For ind1 = 1 To UBound(switch_mast)
@@ -539,12 +543,14 @@ Partial Module modcon
         ReDim switch_mast(0)
 
         If dev_used_ind <> 1 Then
+            ping_success = False
             mast = mast_rout_lookup()
             If UBound(mast) > 0 Then
+                mstip = ip_add
                 For ind = 1 To UBound(mast)
                     src_dev = mast(ind)
                     start_dev = mast(ind)
-                    mstip = ip_add
+                    ip_add = mstip
                     switch_mast = mast_lookup(ip_add)
                     If UBound(switch_mast) > 0 Then
                         For ind1 = 1 To UBound(switch_mast)
@@ -560,6 +566,12 @@ Partial Module modcon
                     If ping_success Then Exit For
                 Next
             End If
+            If Not ping_success Then
+                response = "% Unrecognized host or address, or protocol not running."
+                If dev_used_ind = 3 Then prompt = ":"
+            End If
+            src_dev = ""
+            start_dev = ""
         Else
             procfor_telnet_whenipaddresstyped_forrouter(ip_add)
         End If
