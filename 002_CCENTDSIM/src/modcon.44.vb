@@ -17,6 +17,7 @@ Partial Module modcon
             ' a path search.
             If r1.Item(1) = des_ip And r1.Item(0) = start_dev And r1.Item(1) <> "UA" And r1.Item(2) = True Then
                 ret_bool = True
+                r1.Close()
                 resolve_telneted_device()
                 Return ret_bool
             End If
@@ -32,7 +33,7 @@ Partial Module modcon
         ' below. When no row matches, the array is left as it was.
         icount = 0
         While r1.Read
-            If r1.Item(0) = src_dev And (r1.Item(1) <> "UA" Or r1.Item(1) <> "") Then
+            If r1.Item(0) = src_dev And (r1.Item(1) <> "UA" And r1.Item(1) <> "") Then
                 icount = icount + 1
             End If
         End While
@@ -46,7 +47,7 @@ Partial Module modcon
         r1 = cmd1.ExecuteReader()
 
         While r1.Read
-            If r1.Item(0) = src_dev And (r1.Item(1) <> "UA" Or r1.Item(1) <> "") Then
+            If r1.Item(0) = src_dev And (r1.Item(1) <> "UA" And r1.Item(1) <> "") Then
                 source_dev_int(icount) = r1.Item(1)
                 icount = icount + 1
             End If
@@ -340,7 +341,7 @@ Partial Module modcon
 
             While r1.Read
                 ' Tables other than routervariables are matched at even column indexes only.
-                For i As Integer = 2 To tmp1 Step 2
+                For i As Integer = 2 To tmp1 - 1 Step 2
                     If r1.Item(i) = host_name Then
                         If r1.HasRows = False Then
                             r1.Close()
@@ -452,7 +453,7 @@ Partial Module modcon
         Else
             fast_instancenumber = fast_instancenumber + 1
         End If
-        inst_num = "FE80:0000:0000:0000:0000:FEFF:FE00:000" & fast_instancenumber
+        inst_num = "FE80:0000:0000:0000:0000:FEFF:FE00:" & fast_instancenumber.ToString("D4")
         cmd = New OleDbCommand("update IPV_Info set ipv6_enable=1 , link_localaddr=? where int_name=? and ref=?", con)
         cmd.Parameters.AddWithValue("@link_localaddr", inst_num)
         cmd.Parameters.AddWithValue("@int_name", If(interface_type, ""))
