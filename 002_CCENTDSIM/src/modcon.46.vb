@@ -26,10 +26,9 @@ Partial Module modcon
         Dim strtmp() As String = Split(query_rec, " ")
         If UBound(strtmp) > 0 Then
             If strtmp(1) = "master" Then
-                ' The lookup matches on the value as well as the device. A row is reused only when
-                ' it already holds the same value; a different value adds another row for the
-                ' device.
-                cmd = New OleDbCommand("select * from tbl_ntp where ntp_master=" & CInt(strtmp(2)) & " and ref=" & dev_num, con)
+                ' The lookup matches on the device only, so an existing row for the device takes
+                ' the new value instead of gaining another row.
+                cmd = New OleDbCommand("select * from tbl_ntp where ref=" & dev_num, con)
                 reader = cmd.ExecuteReader
                 If reader.HasRows = True Then
                     cmd = New OleDbCommand("update tbl_ntp set ntp_master=" & CInt(strtmp(2)) & " where ref=" & dev_num, con)
@@ -38,9 +37,10 @@ Partial Module modcon
                     cmd = New OleDbCommand("insert into tbl_ntp(ntp_master,ref) values(" & CInt(strtmp(2)) & "," & dev_num & ")", con)
                     cmd.ExecuteNonQuery()
                 End If
+                reader.Close()
             ElseIf strtmp(1) = "server" Then
-                ' Same rule as the master branch: a new server name adds a row instead of
-                ' replacing the old one.
+                ' Unlike the master branch, the lookup matches on the value: a new server name
+                ' adds a row instead of replacing the old one.
                 cmd = New OleDbCommand("select * from tbl_ntp where ntp_server='" & escape_sqlquote(strtmp(2)) & "' and ref=" & dev_num, con)
                 reader = cmd.ExecuteReader
                 If reader.HasRows = True Then
@@ -50,6 +50,7 @@ Partial Module modcon
                     cmd = New OleDbCommand("insert into tbl_ntp(ntp_server,ref) values('" & escape_sqlquote(strtmp(2)) & "'," & dev_num & ")", con)
                     cmd.ExecuteNonQuery()
                 End If
+                reader.Close()
             End If
         End If
     End Sub
@@ -265,6 +266,8 @@ Partial Module modcon
                 addzeros = ":0000:"
             ElseIf Len(ipadd_part) = 29 Then
                 addzeros = ":0000:0000:"
+            ElseIf Len(ipadd_part) = 4 Then
+                addzeros = ":0000:0000:0000:0000:0000:0000:0000:"
             End If
 
             If secondpart <> "" Then
@@ -300,6 +303,7 @@ Partial Module modcon
 
             If reader.HasRows = False Then
                 response = "Host device is not configured with this ip address"
+                reader.Close()
                 Exit Sub
             End If
             reader.Read()
@@ -311,6 +315,7 @@ Partial Module modcon
             Dim status As Boolean = check_hostname_matches(strtmp(2), devname)
             If status = False Then
                 response = "Host name doesnot match, please check"
+                reader.Close()
                 Exit Sub
             End If
 
@@ -372,6 +377,7 @@ Partial Module modcon
                     cmd = New OleDbCommand("update tbl_passwd_limit set secpass_encryption = false where ref=" & dev_num, con)
                     cmd.ExecuteNonQuery()
                 End If
+                reader.Close()
 
             ElseIf strtmp(0) = "no" And strtmp(1) = "security" Then
                 cmd = New OleDbCommand("select * from tbl_passwd_limit where ref=" & dev_num, con)
@@ -383,6 +389,7 @@ Partial Module modcon
                     cmd = New OleDbCommand("update tbl_passwd_limit set secpass_minlength = -1 where ref=" & dev_num, con)
                     cmd.ExecuteNonQuery()
                 End If
+                reader.Close()
 
             End If
         End If
