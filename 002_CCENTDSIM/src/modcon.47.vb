@@ -138,6 +138,7 @@ Partial Module modcon
         Else
             check_transformset_name = False
         End If
+        r.Close()
 
     End Function
     Private Function check_acl_configured(ByVal straclname As String, ByVal devnum As Integer) As Boolean
@@ -232,14 +233,14 @@ Partial Module modcon
                        ",?,?,?)", con)
                 cmd.Parameters.AddWithValue("@transformset_name", srarry(3))
                 cmd.Parameters.AddWithValue("@encry_method", srarry(4))
-                cmd.Parameters.AddWithValue("@authentication_method", srarry(5))
+                cmd.Parameters.AddWithValue("@authentication_method", If(UBound(srarry) >= 5, srarry(5), ""))
                 cmd.ExecuteNonQuery()
             Else
                 cmd = New OleDbCommand("update tbl_vpntranformset_info set transformset_name=?, encry_method=?, authentication_method=?" _
                                          & " where dev_ref=" & intdevnum, con)
                 cmd.Parameters.AddWithValue("@transformset_name", srarry(3))
                 cmd.Parameters.AddWithValue("@encry_method", srarry(4))
-                cmd.Parameters.AddWithValue("@authentication_method", srarry(5))
+                cmd.Parameters.AddWithValue("@authentication_method", If(UBound(srarry) >= 5, srarry(5), ""))
                 cmd.ExecuteNonQuery()
             End If
 
@@ -399,7 +400,7 @@ Partial Module modcon
         r.Close()
         srarry = Split(query_rec)
 
-        If UBound(srarry) > 0 Then
+        If UBound(srarry) > 1 Then
             'Lab-R(config-if)#standby 1 ip 10.5.5.2()->applycase()->sw11(config-if)#do sh hsrp
             If srarry(2) = "ip" And UBound(srarry) = 3 Then  ' this is hsrp ip address command 
                 If check_hsrpinfo_existsfordevice(intdevnum, interface_type) = False Then
@@ -537,6 +538,7 @@ Partial Module modcon
         Else
             check_hsrpinfo_existsfordevice = False
         End If
+        r.Close()
     End Function
     Private Function check_hsrp_groupexists(ByVal intdev_num As Integer, ByVal intgrpno As Integer, ByVal strintname As String) As Boolean
         'this function checks if hsrp is configured in that indiviual grp 
@@ -552,6 +554,7 @@ Partial Module modcon
         Else
             check_hsrp_groupexists = False
         End If
+        r.Close()
     End Function
 #End Region
 
