@@ -19,6 +19,7 @@ Partial Module modcon
         Else
             check_hsrpinfo_existsfordevice1 = False
         End If
+        rdid.Close()
 
 
     End Function
@@ -249,6 +250,7 @@ Partial Module modcon
         Else
             checkintnamefordevexists = False
         End If
+        rdid.Close()
 
 
     End Function
@@ -456,12 +458,14 @@ Partial Module modcon
                 cmd.Parameters.AddWithValue("?", mss(1))
                 rid3 = cmd.ExecuteReader()
                 If rid3.HasRows Then
+                    rid3.Close()
                     ' Every neighbour in the peer group is flagged as shut down and kept, whereas
                     ' the reset handler deletes rows.
                     cmd = New OleDbCommand("update bgp_negtbl set shutdown=1 where ref=" & refnum & " and peer_grpname=?", con)
                     cmd.Parameters.AddWithValue("?", mss(1))
                     cmd.ExecuteNonQuery()
                 Else
+                    rid3.Close()
                     response = "Peer group name doesn't exist"
                     Exit Sub
                 End If
