@@ -248,7 +248,7 @@ Public Class CommandSyntaxTests
         Assert.Equal(10, Sql("SELECT As_Num FROM eigrp_asnum"))
         Lines("router ospf 1", "network 10.0.0.0 0.0.0.3 area 0", "area 1 stub no-summary", "area 1 virtual-link 2.2.2.2",
               "exit", "router bgp 100", "network 192.168.1.0", "bgp default local-preference 150", "neighbor 10.0.0.2 remote-as 200")
-        Assert.Equal("This autonomous system number doesn't exist", response)
+        Assert.Equal("Neighbor ip doesn't match or check the AS number of this router", response)
         Lines("exit", "no router rip", "no router eigrp 10")
         Assert.Equal("d", RouteIp("nw_protocol", "WAN Slot 0/Serial0"))
         Assert.Equal(0L, Rows("eigrp_asnum"))

@@ -15,7 +15,7 @@ Partial Module modcon
                 ' Returns the neighbour's device name only when the stored AS equals aut_sysnum.
                 ' Otherwise it sets response and returns a message string.
                 strip = checkbgpnegipexists(arr(1), devnum)
-                If strip <> "" And strip <> "UA" Then
+                If strip <> "" And strip <> "UA" And strip <> "Please check the AS number of this router" Then
                     ' The neighbour's own device id, needed so remote-as can be compared with the
                     ' AS configured on that device.
                     negdevnum = findbgpnegdevid(strip)
@@ -99,6 +99,7 @@ Partial Module modcon
                 Return False
             End If
         End If
+        reader.Close()
         Return False
     End Function
 
@@ -158,14 +159,17 @@ Partial Module modcon
         If reader.HasRows Then
             reader.Read()
             asnum = reader(1)
+            Dim negdevname As Object = reader(0)
+            reader.Close()
             ' aut_sysnum is this module's AS value, and a row with a different AS is refused.
             If asnum = aut_sysnum Then
-                Return reader(0)
+                Return negdevname
             Else
                 response = "Please check the AS number of this router"
                 Return "Please check the AS number of this router"
             End If
         Else
+            reader.Close()
             response = "Neighbor ip doesn't match"
             Return "Please check the AS number of this router"
         End If
@@ -205,7 +209,7 @@ Partial Module modcon
             If UBound(arr) > 0 Then
                 ' For "clear ip dhcp binding <ip|*>" the address or "*" is token 4, and any other
                 ' token count does nothing.
-                If UBound(arr) = 4 And arr(4) <> "*" Then
+                If UBound(arr) = 4 AndAlso arr(4) <> "*" Then
                     strfind = arr(4)
                     comm = New OleDbCommand("select ip_add from dhcp_info_tbl where ip_add=? and next_hop_dev=?", con)
                     comm.Parameters.AddWithValue("?", strfind)
@@ -229,7 +233,7 @@ Partial Module modcon
                         comm.ExecuteNonQuery()
                     End If
                     reader.Close()
-                ElseIf UBound(arr) = 4 And arr(4) = "*" Then
+                ElseIf UBound(arr) = 4 AndAlso arr(4) = "*" Then
                     comm = New OleDbCommand("select ip_add from dhcp_info_tbl where ip_add<>'UA'and next_hop_dev=?", con)
                     comm.Parameters.AddWithValue("?", deviceused)
                     reader = comm.ExecuteReader
@@ -248,6 +252,7 @@ Partial Module modcon
                             comm.ExecuteNonQuery()
                         Loop
                     End If
+                    reader.Close()
                 End If
             End If
         End If
@@ -321,9 +326,11 @@ Partial Module modcon
         comm.Parameters.AddWithValue("?", interface_type)
         reader = comm.ExecuteReader
         If reader.HasRows Then
+            reader.Close()
             response = "Address is already assigned to this interface,remove that address using no ip address command"
             Return
         Else
+            reader.Close()
             ' "ETHERNET" also matches names containing "FASTETHERNET".
             If InStr(UCase(interface_type), "ETHERNET") = 0 And InStr(UCase(interface_type), "FASTETHERNET") = 0 Then
                 response = "Only Ethernet interface is allowed to assign the IP address"
@@ -347,6 +354,7 @@ Partial Module modcon
             strserveradd = reader(3)
             strthirdip = reader(4)
             neigbourdevname = reader(5)
+            reader.Close()
             If strserveradd = "UA" Then
                 response = "IP address of a DNS server that is available to a DHCP client is not specified"
                 Return
@@ -382,9 +390,9 @@ Partial Module modcon
                     GoTo stepahead
                 End If
             Next
-' Reached either by the GoTo at the first free address or after the loop ends. If every candidate
-' is taken, address keeps the last one built. If intfirstip exceeds intlastip the loop never runs
-' and address is still the pool value read from the row.
+            response = "There is no free address left in the pool"
+            Return
+' Reached only by the GoTo at the first free address.
 stepahead:  If Not (checkiparr(address)) Then
                 ' Fill the spare last slot, then add a new spare. This relies on ipaddarr already
                 ' having at least one element.
@@ -400,6 +408,7 @@ stepahead:  If Not (checkiparr(address)) Then
             comm.Parameters.AddWithValue("?", interface_type)
             comm.ExecuteNonQuery()
         Else
+            reader.Close()
             response = "There is no address in the pool,first configure dhcp pool or there is no proper connection between client and server to assign the address"
             Return
         End If
