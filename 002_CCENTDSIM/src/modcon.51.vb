@@ -207,8 +207,8 @@ Partial Module modcon
     Private Sub condfor_ipnatcommand()
 
         ' This reads the module-level scmds. "ip nat pool P ..." has "pool" at index 2, and
-        ' "ip nat inside source list 1 pool P" has it at index 6. Both indexes are read, so
-        ' the command needs at least seven words or this line throws.
+        ' "ip nat inside source list 1 pool P" has it at index 6. Both indexes are read; scmds
+        ' always has 11 slots, blank past the typed words, so a short command does not throw.
         If scmds(2) = "pool" Or scmds(6) = "pool" Then
             nat_pool_insert(query_rec, scmds(2), scmds(6))
         Else
