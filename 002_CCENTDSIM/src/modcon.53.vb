@@ -147,7 +147,9 @@ Partial Module modcon
             swcmask = "0.0.0.0"
             ipd_wcmask = "0.0.0.0"
             If UBound(dep_query) > 6 Then
-                If dep_query(7) <> "log" Then
+                If dep_query(6) = "host" Then
+                    ips = dep_query(7)
+                ElseIf dep_query(7) <> "log" Then
                     ipd_wcmask = dep_query(7)
                 End If
             End If
@@ -170,6 +172,7 @@ Partial Module modcon
                     Else
                         prefixip = dep_query(9)
                     End If
+                    rd.Close()
                 End If
             End If
             cmd = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & acclnum & "," & perm & "," & deny & ",?,?,?,?,?,?," & prefixip & "," & cdevnum & ")", con)
@@ -185,16 +188,18 @@ Partial Module modcon
             swcmask = "255.255.255.255"
             ips = dep_query(6)
             ipd_wcmask = "0.0.0.0"
-            cportf = dep_query(7)
-            dportf = dep_query(8)
-            cmd = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-            cmd.Parameters.AddWithValue("@prot_name", UCase(dportf))
-            rd = cmd.ExecuteReader
-            If rd.HasRows = True Then
-                rd.Read()
-                prefixip = rd.Item(0)
-            Else
-                prefixip = dep_query(8)
+            If UBound(dep_query) > 7 Then
+                cportf = dep_query(7)
+                dportf = dep_query(8)
+                cmd = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
+                cmd.Parameters.AddWithValue("@prot_name", UCase(dportf))
+                rd = cmd.ExecuteReader
+                If rd.HasRows = True Then
+                    rd.Read()
+                    prefixip = rd.Item(0)
+                Else
+                    prefixip = dep_query(8)
+                End If
             End If
             rd.Close()
             cmd = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device)values(" & acclnum & "," & perm & "," & deny & ",?,?,?,?,?,?," & prefixip & "," & cdevnum & ")", con)
@@ -216,12 +221,29 @@ Partial Module modcon
             swcmask = secondaddr
             ips = firstaddr
             ipd_wcmask = fourthaddr
-            cmd = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,ref_device)values(" & acclnum & "," & perm & "," & deny & ",?,?,?,?,?," & cdevnum & ")", con)
+            If UBound(dep_query) > 8 Then
+                If dep_query(8) = "eq" Or dep_query(8) = "lt" Or dep_query(8) = "gt" Or dep_query(8) = "neq" Then
+                    cportf = dep_query(8)
+                    dportf = dep_query(9)
+                    cmd = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
+                    cmd.Parameters.AddWithValue("@prot_name", UCase(dportf))
+                    rd = cmd.ExecuteReader
+                    If rd.HasRows = True Then
+                        rd.Read()
+                        prefixip = rd.Item(0)
+                    Else
+                        prefixip = dep_query(9)
+                    End If
+                    rd.Close()
+                End If
+            End If
+            cmd = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device)values(" & acclnum & "," & perm & "," & deny & ",?,?,?,?,?,?," & prefixip & "," & cdevnum & ")", con)
             cmd.Parameters.AddWithValue("@saddr", saddr)
             cmd.Parameters.AddWithValue("@daddr", daddr)
             cmd.Parameters.AddWithValue("@swcmask", swcmask)
             cmd.Parameters.AddWithValue("@ips", ips)
             cmd.Parameters.AddWithValue("@ipd_wcmask", ipd_wcmask)
+            cmd.Parameters.AddWithValue("@cportf", cportf)
             cmd.ExecuteNonQuery()
         ElseIf dep_query(4) = "host" And dep_query(6) = "any" Then
             daddr = dep_query(5)
@@ -240,6 +262,7 @@ Partial Module modcon
                 Else
                     prefixip = dep_query(8)
                 End If
+                rd.Close()
             End If
             cmd = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & acclnum & "," & perm & "," & deny & ",?,?,?,?,?,?," & prefixip & "," & cdevnum & ")", con)
             cmd.Parameters.AddWithValue("@saddr", saddr)
@@ -360,7 +383,7 @@ Partial Module modcon
                 cmd.Parameters.AddWithValue("@dest_ipadd", frame_values(4))
                 cmd.ExecuteNonQuery()
             ElseIf lframe_values = 6 Then
-                If scmds(5) = "broadcast" Then
+                If scmds(6) = "broadcast" Then
                     cmd = New OleDbCommand("delete * from " & frmaptble & " where subint_num = 'NA'and subint_ip = 'NA' and subint_mask = 'NA' and protocol_name = ? and dest_ipadd = ? and dlci_num = " & dlci_num & " and broadcast = 1 and frame_type = 'NA' and ref = " & ref, con)
                     cmd.Parameters.AddWithValue("@protocol_name", frame_values(3))
                     cmd.Parameters.AddWithValue("@dest_ipadd", frame_values(4))
