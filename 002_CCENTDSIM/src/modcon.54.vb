@@ -194,7 +194,7 @@ Partial Module modcon
         Dim interface_refno As Integer = 0
 
         ' No subinterface is selected, so there is nowhere to store the address.
-        If subint_num = "" Then
+        If subint_num = "" OrElse subint_num = "-1" Then
             response = "Please create the suninterface fiirst"
             Return
         End If
