@@ -119,6 +119,7 @@ Partial Friend Module modcon
                     Exit Sub
                 End If
             End While
+            reader.Close()
             If count_end = 4 Then
                 ' Rows for a physical interface are marked by subint_num -1 and 'NA' subinterface
                 ' address and mask.
@@ -196,9 +197,10 @@ Partial Friend Module modcon
                 macinsertcmd_port_security1.ExecuteNonQuery()
             Else
                 updatecmd = "update port_security set port=?" +
-                    ",port_security=True where ref=" + CStr(devnum)
+                    ",port_security=True where ref=" + CStr(devnum) + " and port=?"
                 macinsertcmd_port_security1 = New OleDbCommand(updatecmd, con)
                 macinsertcmd_port_security1.Parameters.AddWithValue("@port", If(t_portnum, ""))
+                macinsertcmd_port_security1.Parameters.AddWithValue("@port_key", If(t_portnum, ""))
                 macinsertcmd_port_security1.ExecuteNonQuery()
             End If
         ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "violation" And UBound(maccmds) = 3 Then
@@ -211,10 +213,11 @@ Partial Friend Module modcon
                 macinsertcmd_port_security1.ExecuteNonQuery()
             Else
                 updatecmd = "update port_security set port=?" +
-                    ",violation_mode=? where ref=" + CStr(devnum)
+                    ",violation_mode=? where ref=" + CStr(devnum) + " and port=?"
                 macinsertcmd_port_security1 = New OleDbCommand(updatecmd, con)
                 macinsertcmd_port_security1.Parameters.AddWithValue("@port", If(t_portnum, ""))
                 macinsertcmd_port_security1.Parameters.AddWithValue("@violation_mode", maccmds(3))
+                macinsertcmd_port_security1.Parameters.AddWithValue("@port_key", If(t_portnum, ""))
                 macinsertcmd_port_security1.ExecuteNonQuery()
             End If
         ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "mac-address" And UBound(maccmds) = 3 Then
@@ -227,10 +230,11 @@ Partial Friend Module modcon
                 macinsertcmd_port_security1.ExecuteNonQuery()
             Else
                 updatecmd = "update port_security set port=?" +
-                    ",mac_addr=? where ref=" + CStr(devnum)
+                    ",mac_addr=? where ref=" + CStr(devnum) + " and port=?"
                 macinsertcmd_port_security1 = New OleDbCommand(updatecmd, con)
                 macinsertcmd_port_security1.Parameters.AddWithValue("@port", If(t_portnum, ""))
                 macinsertcmd_port_security1.Parameters.AddWithValue("@mac_addr", maccmds(3))
+                macinsertcmd_port_security1.Parameters.AddWithValue("@port_key", If(t_portnum, ""))
                 macinsertcmd_port_security1.ExecuteNonQuery()
             End If
         ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "maximum" And UBound(maccmds) = 3 Then
@@ -243,13 +247,14 @@ Partial Friend Module modcon
                 macinsertcmd_port_security1.ExecuteNonQuery()
             Else
                 updatecmd = "update port_security set port=?" +
-                    ",max_macaddr=? where ref=" + CStr(devnum)
+                    ",max_macaddr=? where ref=" + CStr(devnum) + " and port=?"
                 macinsertcmd_port_security1 = New OleDbCommand(updatecmd, con)
                 macinsertcmd_port_security1.Parameters.AddWithValue("@port", If(t_portnum, ""))
                 macinsertcmd_port_security1.Parameters.AddWithValue("@max_macaddr", maccmds(3))
+                macinsertcmd_port_security1.Parameters.AddWithValue("@port_key", If(t_portnum, ""))
                 macinsertcmd_port_security1.ExecuteNonQuery()
             End If
-        ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "mac-address" And maccmds(3) = "sticky" And UBound(maccmds) = 4 Then
+        ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "mac-address" AndAlso UBound(maccmds) = 4 AndAlso maccmds(3) = "sticky" Then
             If check_portsecuritydetails_exists(devnum) = False Then
                 insertcmd = "INSERT INTO port_security (port,sticky_macaddr,ref) VALUES (?,?," +
                                        CStr(devnum) + ")"
@@ -259,13 +264,14 @@ Partial Friend Module modcon
                 macinsertcmd_port_security1.ExecuteNonQuery()
             Else
                 updatecmd = "update port_security set port=?" +
-                    ",sticky_macaddr=? where ref=" + CStr(devnum)
+                    ",sticky_macaddr=? where ref=" + CStr(devnum) + " and port=?"
                 macinsertcmd_port_security1 = New OleDbCommand(updatecmd, con)
                 macinsertcmd_port_security1.Parameters.AddWithValue("@port", If(t_portnum, ""))
                 macinsertcmd_port_security1.Parameters.AddWithValue("@sticky_macaddr", maccmds(4))
+                macinsertcmd_port_security1.Parameters.AddWithValue("@port_key", If(t_portnum, ""))
                 macinsertcmd_port_security1.ExecuteNonQuery()
             End If
-        ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "aging" And maccmds(3) = "time" And UBound(maccmds) = 4 Then
+        ElseIf maccmds(0) = "switchport" And maccmds(1) = "port-security" And maccmds(2) = "aging" AndAlso UBound(maccmds) = 4 AndAlso maccmds(3) = "time" Then
             If check_portsecuritydetails_exists(devnum) = False Then
                 insertcmd = "INSERT INTO port_security (port,aging_time,ref) VALUES (?,?," +
                                        CStr(devnum) + ")"
@@ -275,10 +281,11 @@ Partial Friend Module modcon
                 macinsertcmd_port_security1.ExecuteNonQuery()
             Else
                 updatecmd = "update port_security set port=?" +
-                    ",aging_time =? where ref=" + CStr(devnum)
+                    ",aging_time =? where ref=" + CStr(devnum) + " and port=?"
                 macinsertcmd_port_security1 = New OleDbCommand(updatecmd, con)
                 macinsertcmd_port_security1.Parameters.AddWithValue("@port", If(t_portnum, ""))
                 macinsertcmd_port_security1.Parameters.AddWithValue("@aging_time", maccmds(4))
+                macinsertcmd_port_security1.Parameters.AddWithValue("@port_key", If(t_portnum, ""))
                 macinsertcmd_port_security1.ExecuteNonQuery()
             End If
         End If
