@@ -44,6 +44,7 @@ Partial Module modcon
             End If
         End While
         reader.Close()
+        If ret_string IsNot Nothing Then Return ret_string
 
         achk = False
         cmd = New OleDbCommand("SELECT [" + rdevtble + "].[dev_name], [" + osiptbl + "].[int_area_num] FROM " + rdevtble + " INNER JOIN " + osiptbl + " ON [" + rdevtble + "].[dev_no]=[" + osiptbl + "].[ref] where [" + rdevtble + "].[dev_name] = ? ", con)
@@ -85,13 +86,13 @@ Partial Module modcon
                 transit_wan_ip_1 = Split(device_id, ".")
                 transit_wan_ip_2 = Split(reader.Item(1), ".")
                 If UBound(transit_wan_ip_1) = 3 And UBound(transit_wan_ip_2) = 3 Then
-                    first_oct = transit_wan_ip_1(0)
-                    sec_oct = transit_wan_ip_2(0)
-                    For i = 1 To 3
-                        first_oct = first_oct & transit_wan_ip_1(i)
-                        sec_oct = sec_oct + transit_wan_ip_2(i)
+                    first_oct = 0
+                    For i = 0 To 3
+                        sec_oct = transit_wan_ip_2(i)
+                        first_oct = CInt(transit_wan_ip_1(i)).CompareTo(CInt(sec_oct))
+                        If first_oct <> 0 Then Exit For
                     Next
-                    If first_oct < sec_oct Then
+                    If first_oct < 0 Then
                         achk = False
                         Exit While
                     End If
@@ -153,7 +154,7 @@ Partial Module modcon
                             If int_area <> 0 And int_area <> -1 Then
                                 cmd = New OleDbCommand("UPDATE " & osiptbl & " SET  con_to_backbone  = true where int_area_num = " & int_area, con)
                                 cmd.ExecuteNonQuery()
-                                cmd = New OleDbCommand("UPDATE " & osiptbl & " SET  nxt_con_to_backbone  = true where nxt_int_area_type = " & int_area & "", con)
+                                cmd = New OleDbCommand("UPDATE " & osiptbl & " SET  nxt_con_to_backbone  = true where nxt_int_area_num = " & int_area & "", con)
                                 cmd.ExecuteNonQuery()
                             End If
                         End If
@@ -207,7 +208,7 @@ Partial Module modcon
             End If
         End If
 
-        ' This is Nothing unless the stub check set a message.
+        ' The stub check returned its message above, so this is Nothing.
         Return ret_string
     End Function
 
@@ -265,6 +266,7 @@ Partial Module modcon
             reader.Read()
             i = reader.Item(0)
         End If
+        reader.Close()
         For j = 0 To UBound(redist_prot)
             If redist_prot(j) = "static" Then
                 cmd = New OleDbCommand("insert into redist_tbl(nw_protocol,statictoeigrp,ref) values(?," & True & "," & i & ")", con)
