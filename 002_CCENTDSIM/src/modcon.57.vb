@@ -18,6 +18,7 @@ Partial Module modcon
             reader.Read()
             devno = reader(0)
         End If
+        reader.Close()
 
         arr_segs = Split(qrec, " ")
 
@@ -86,6 +87,7 @@ Partial Module modcon
             devno = reader(0)
 
         End If
+        reader.Close()
 
         ' devno is 0 here if the device was not found.
         com = New OleDbCommand("insert into eigrp_asnum(dev_no,As_Num) values (" & devno & ",?)", con)
@@ -119,7 +121,7 @@ Partial Module modcon
 
         ElseIf prot_used = "o" Then
 
-            If UBound(ips) <= 1 Then
+            If UBound(ips) < 4 Then
                 cmdfnd = False
                 Exit Sub
 
@@ -206,6 +208,7 @@ Partial Module modcon
                 End If
             End If
         End While
+        reader.Close()
 
     End Sub
 
@@ -488,8 +491,7 @@ Partial Module modcon
 
             'Code for disabling individual vlan by running no vlan 1 at pc1 gets executed here
         ElseIf vlancmd1 = "no" And vlancmd2 = "vlan" Then
-            ' For "no vlan 20", token 2 is the VLAN number. The delete below is not limited to
-            ' this device's rows.
+            ' For "no vlan 20", token 2 is the VLAN number.
             intvalnum = arr_segs(2)
 
 
@@ -507,7 +509,7 @@ Partial Module modcon
             reader.Close()
 
             If (found_vlan = True) Then
-                com = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & intvalnum, con)
+                com = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & intvalnum & " and ref_dev = " & dev_no, con)
                 com.ExecuteNonQuery()
             End If
 
@@ -582,6 +584,7 @@ Partial Module modcon
             reader.Read()
             device_no = reader(0)
         Else
+            reader.Close()
             ' If rdevtble has no such device, the device table is tried by Device_Name. The
             ' function returns 0 when neither table has it.
             com = New OleDbCommand("select * from device where Device_Name = ?", con)
