@@ -59,14 +59,14 @@ Partial Module modcon
             Dim reader111 As OleDbDataReader = cmd111.ExecuteReader()
             Dim vlan_presence As Boolean = False
             While reader111.Read
-                If i = reader111(0) Then
+                If (i = reader111(0)) And devid = reader111(2) Then
                     vlan_presence = True
                     Exit While
                 End If
             End While
             reader111.Close()
             If vlan_presence = True Then
-                cmd111 = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & CType(i, String), con)
+                cmd111 = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & CType(i, String) & " and ref_dev = " & devid, con)
                 cmd111.ExecuteNonQuery()
             End If
             Dim dt23 As New DataTable
@@ -138,7 +138,7 @@ l1:             dt23.Rows.Clear()
                 protocol_disable()
             End If
         ElseIf prot_used = "o" Then
-            If UBound(scmds) <= 2 Then
+            If UBound(scmds) < 5 Then
                 cmdfnd = False
                 Exit Sub
             Else
@@ -247,6 +247,7 @@ l1:             dt23.Rows.Clear()
             reader222.Read()
             devnum = CType(reader222(0), Integer)
         Else
+            reader222.Close()
             cmd222 = New OleDbCommand("select * from device where Device_Name = ?", con)
             cmd222.Parameters.AddWithValue("@Device_Name", If(deviceused, ""))
             reader222 = cmd222.ExecuteReader()
