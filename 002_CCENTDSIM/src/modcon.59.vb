@@ -98,10 +98,13 @@ Partial Module modcon
             cmdnoofreprecEIverbles = New OleDbCommand(sqlcmdforcheckmap, con)
             cmdnoofreprecEIverbles.Parameters.AddWithValue("@dev_name", next_hopdevname)
             Drnoofreprecddiworkflow = cmdnoofreprecEIverbles.ExecuteReader()
-            Drnoofreprecddiworkflow.Read()
             ' devno is reused here to hold the next-hop device's number, so the UPDATEs below
             ' change the peer device's interface, not this one.
-            devno = Drnoofreprecddiworkflow(0)
+            If Drnoofreprecddiworkflow.Read() Then
+                devno = Drnoofreprecddiworkflow(0)
+            Else
+                next_hopintname = ""
+            End If
 
             If ((next_hopintname <> "") And (next_hopintname <> "UA")) Then
                 ' The peer interface's next-hop fields are set to 'UA' in all three address
@@ -469,6 +472,7 @@ Partial Module modcon
                 ReDim Preserve curr_ints(0 To no_of_currdev)
                 ReDim path(0 To no_of_path)
                 ' An address already present in curr_ints is not walked again.
+                ass_var = False
                 For loop_check = 0 To UBound(curr_ints)
                     If (next_hop_ip = curr_ints(loop_check)) Then
                         ass_var = True
