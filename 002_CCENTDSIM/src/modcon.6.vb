@@ -46,9 +46,9 @@ Partial Module modcon
                         k = k + 1
                     End If
                 Next
-                ' The end_cmd row adds no word of its own, so the command passed on is the eight
-                ' matched words scmds(0) to scmds(7) joined by single spaces.
-                cmd_toexecute = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7)
+                ' The end_cmd row adds no word of its own, so the command passed on is the seven
+                ' matched words scmds(0) to scmds(6) joined by single spaces.
+                cmd_toexecute = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6)
                 'executing the end of the eighth level command
                 If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
                     add_int_details(rvbles, cmd_toexecute)
@@ -373,7 +373,7 @@ Partial Module modcon
                     Next
 
                     'end of storing values of variables
-                    cmd_toexecute = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8)
+                    cmd_toexecute = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8) & " " & scmds(9)
                     'executing the end of cmd of the tenth level command
                     If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
 
