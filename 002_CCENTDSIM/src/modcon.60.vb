@@ -35,7 +35,7 @@ Partial Module modcon
             End If
             rs_91.Close()
         ElseIf dev_used_ind <> 1 Then
-            dbcmd912 = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[mask] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
+            dbcmd912 = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[mask], [" & riptbl & "].[int_name] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
             dbcmd912.Parameters.AddWithValue("@ip", If(srcint_ip, ""))
             rs_91 = dbcmd912.ExecuteReader
             If rs_91.HasRows Then
@@ -44,7 +44,7 @@ Partial Module modcon
                 nexthop_ip = srcint_ip
                 nexthop_mask = rs_91.GetValue(1)
                 current_dev = rs_91.GetValue(0)
-                int_name = rs_91.GetValue(4)
+                int_name = rs_91.GetValue(2)
             End If
             rs_91.Close()
         End If
@@ -140,8 +140,8 @@ Partial Module modcon
                 If (rs_91.GetValue(1) <> "") And (rs_91.GetValue(1) <> "UA") Then
                     nexthop_ip1 = rs_91.GetValue(1)
                     int_name1 = rs_91.GetValue(2)
-                    devno = functoret_devnumfrom_routdevtable(rs_91.GetValue(2))
-                    mpls_nexthop1 = checkmplsenabled(int_name1, devno, rs_91.GetValue(2))
+                    devno = functoret_devnumfrom_routdevtable(rs_91.GetValue(0))
+                    mpls_nexthop1 = checkmplsenabled(int_name1, devno, rs_91.GetValue(0))
                     state_ind = interfaceup_check(nexthop_ip1)
                 End If
                 ' Text comparison makes "Unassigned" match in any case. InStr returns 0 when
@@ -175,7 +175,11 @@ Partial Module modcon
                     ' after it.
                     For rem_tptr = 0 To UBound(path)
                         If path(rem_tptr) = ip_temp Then
-                            ReDim Preserve path(rem_tptr - 1)
+                            If rem_tptr > 0 Then
+                                ReDim Preserve path(rem_tptr - 1)
+                            Else
+                                ReDim path(0)
+                            End If
                             Exit For
                         End If
                     Next
@@ -242,7 +246,7 @@ Partial Module modcon
         For nb = k To UBound(ipaddress)
             new_int_dev = ipaddress(nb)
             dbcmd91 = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ?", con)
-            dbcmd91.Parameters.AddWithValue("@ip", If(ip_i, ""))
+            dbcmd91.Parameters.AddWithValue("@ip", If(new_int_dev, ""))
             rs_91 = dbcmd91.ExecuteReader
             If rs_91.HasRows Then
                 rs_91.Read()
@@ -253,7 +257,7 @@ Partial Module modcon
             End If
             rs_91.Close()
         Next nb
-        Dim nexthop_dev1 As String = rs_91.GetValue(0)
+        Dim nexthop_dev1 As String = int_name
     End Sub
 
 
@@ -374,6 +378,7 @@ Partial Module modcon
                 state_ind = interfaceup_check(int_ip)
             End If
             If rs_91.GetValue(1) = des_ip And mpls_nexthop Then
+                rs_91.Close()
                 Call calculatepath()
                 ' Exit Function returns Nothing. VB treats Nothing as equal to "", so the caller's
                 ' empty check sees no further record.
