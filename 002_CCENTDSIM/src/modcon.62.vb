@@ -8,7 +8,7 @@ Partial Module modcon
     ''' that address to path and used_ip when the hop is usable, and returns the updated candidate
     ''' index k.
     ''' </summary>
-    Private Function condforpathfind_for_nexthopip_formpls(ByVal src1_ip As String, ByVal src_ipaddress() As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByVal IpAddress() As String) As Integer
+    Private Function condforpathfind_for_nexthopip_formpls(ByVal src1_ip As String, ByVal src_ipaddress() As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByRef IpAddress() As String) As Integer
         Dim nexthop_dev1 As String = ""
         Dim nexthop_ip1 As String = ""
         Dim nexthop_intname_1 As String
@@ -101,7 +101,7 @@ Partial Module modcon
     ''' Expands the device reached by a hop. It pushes that device's unvisited interfaces onto
     ''' IpAddress and returns the new top index k, or backtracks when there are none.
     ''' </summary>
-    Private Function fetch_otheripsfor_nexthopdev1_formpls(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal IpAddress() As String, ByVal k As Integer)
+    Private Function fetch_otheripsfor_nexthopdev1_formpls(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByRef IpAddress() As String, ByVal k As Integer)
         Dim cmdsc_n As OleDbCommand
         Dim readdata As OleDbDataReader
         Dim unassignedip As Boolean
@@ -133,6 +133,7 @@ Partial Module modcon
                 shwip = readdata.Item(2)
             End If
             If (readdata.Item(1) = des_ip And mplsenbl_nxtdev = True) Then
+                readdata.Close()
                 calculatepath()
                 Exit Function
             End If
@@ -303,7 +304,7 @@ Partial Module modcon
                 response = vbCrLf & _
                 "Tracing MPLS Label Switched Path to " & des_ip & ", timeout is 2 seconds" & vbCrLf & _
                 "Codes: '!' - success, 'Q' - request not sent, '.' - timeout," & vbCrLf & _
-                "- labeled output interface, 'B' - unlabeled output interface," & vbCrLf & _
+                "'L' - labeled output interface, 'B' - unlabeled output interface," & vbCrLf & _
                               "'D' - DS Map mismatch, 'F' - no FEC mapping, 'f' - FEC mismatch," & vbCrLf & _
                               "'M' - malformed request, 'm' - unsupported tlvs, 'N' - no label entry," & vbCrLf & _
                               "'P' - no rx intf label prot, 'p' - premature termination of LSP," & vbCrLf & _
@@ -311,6 +312,7 @@ Partial Module modcon
                               "'X' - unknown return code, 'x' - return code 0"
                 samsubnet = True
                 routetrace_formpls = samsubnet
+                readdata.Close()
                 Exit Function
             End If
         End While
@@ -322,7 +324,7 @@ Partial Module modcon
 
         j = 0
         While readdata.Read()
-            If readdata.Item(0) = src_dev And (readdata.Item(1) <> "UA" Or readdata.Item(1) <> "") Then
+            If readdata.Item(0) = src_dev And (readdata.Item(1) <> "UA" And readdata.Item(1) <> "") Then
                 j = j + 1
             End If
         End While
@@ -339,7 +341,7 @@ Partial Module modcon
         cmdsc = New OleDbCommand("SELECT " & "[" & rdevtble & "]" & "." & "[" & "dev_name" & "]" & ", " & "[" & riptbl & "]" & "." & "[" & "ip" & "]" & "," & "[" & riptbl & "]" & "." & "[" & "int_status" & "]" & " " & "FROM" & " " & rdevtble & " " & "INNER JOIN" & " " & riptbl & " " & "ON" & " " & "[" & rdevtble & "]" & "." & "[" & "dev_no" & "]" & "=" & "[" & riptbl & "]" & "." & "[" & "ref" & "]", con)
         readdata = cmdsc.ExecuteReader
         While readdata.Read()
-            If readdata.Item(0) = src_dev And (readdata.Item(1) <> "UA" Or readdata.Item(1) <> "") Then
+            If readdata.Item(0) = src_dev And (readdata.Item(1) <> "UA" And readdata.Item(1) <> "") Then
                 source_dev_int(j) = readdata.Item(1)
                 j = j + 1
             End If
