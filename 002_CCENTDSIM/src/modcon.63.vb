@@ -134,9 +134,9 @@ Partial Module modcon
                 found = True
 
             End If
-            ds.Close()
 
         End If
+        ds.Close()
         Return found
     End Function
     Private Function checkfordialermapexists() As Boolean
@@ -506,11 +506,12 @@ Partial Module modcon
                 ' column becomes the parent for the second level.
                 cmd = New OleDbCommand("SELECT * From tblsublabcmds WHERE command = ? and commandprompt = ? And ref = " & dev_used_ind & " ", con)
                 cmd.Parameters.AddWithValue("?", typed_starting_command & "")
-                cmd.Parameters.AddWithValue("?", prompt & "")
+                cmd.Parameters.AddWithValue("?", doprompt & "")
                 ds1 = cmd.ExecuteReader()
                 ds1.Read()
                 scmds(0) = ds1(3)
                 tblind(0) = ds1(0)
+                ds1.Close()
                 If typed_commands_count >= 0 Then
                     check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), typed_commands_count)
                 End If
@@ -530,9 +531,11 @@ Partial Module modcon
             ds.Read()
             scmds(0) = ds(3)
             tblind(0) = ds(0)
+            Dim nextlevel As Boolean = (ds(13) = True)
+            ds.Close()
             ' The line descends to the second level only when column 13 of the matched row is
             ' true. Otherwise only scmds(0) and tblind(0) are filled.
-            If ds(13) = True And typed_commands_count >= 0 Then
+            If nextlevel And typed_commands_count >= 0 Then
                 check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), typed_commands_count)
             End If
         End If
