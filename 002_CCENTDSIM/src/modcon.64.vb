@@ -56,6 +56,7 @@ Partial Module modcon
                     ' Item(7) True marks a row that takes further words. Descent also needs
                     ' cmdlevels >= 1, the only case in which cmdtypedsplit(2) is read.
                     If (reader4.Item(7) = True) And cmdlevels >= 1 Then
+                        reader4.Close()
                         check_commandin_thirdlevel((cmdtypedsplit(2)), cmdlevels)
                     End If
                     ' Rows come ordered by command, so the first placeholder that accepts the word
@@ -76,6 +77,7 @@ Partial Module modcon
                     reader2.Read()
                 scmds(1) = reader2.Item(1)
                 tblind(1) = reader2.Item(0)
+                reader2.Close()
                 If cmdlevels >= 1 Then
                     check_commandin_thirdlevel(cmdtypedsplit(2), cmdlevels)
                 End If
@@ -97,6 +99,7 @@ Partial Module modcon
             ' whether or not it takes more words. A row with Item(7) False and more words typed
             ' after it leaves cmd_left unchanged.
             If (reader1.Item(7) = True) And cmdlevels >= 1 Then
+                reader1.Close()
                 check_commandin_thirdlevel(cmdtypedsplit(2), cmdlevels)
             ElseIf (reader1.Item(7) = True) And cmdlevels >= 0 Then
                 cmd_left = command
@@ -152,6 +155,7 @@ Partial Module modcon
                 tblind(2) = CInt(reader1.Item(0))
                 If syntaxtblecheck(command, cmdtypedo) = True Then
                     If reader1.Item(7) = True And cmdlvl >= 2 Then
+                        reader1.Close()
                         check_commandin_fourthlevel((cmdtypedsplit(3)), cmdlvl)
                     End If
                     Exit Do
@@ -173,6 +177,7 @@ Partial Module modcon
             scmds(2) = reader.Item(1)
             tblind(2) = CInt(reader.Item(0))
             If (reader.Item(7) = True) And cmdlvl >= 2 Then
+                reader.Close()
                 check_commandin_fourthlevel((cmdtypedsplit(3)), cmdlvl)
             ElseIf reader.Item(7) = True And cmdlvl >= 1 Then
                 cmd_left = command
@@ -225,6 +230,7 @@ Partial Module modcon
                 tblind(3) = CInt(reader1.Item(0))
                 If syntaxtblecheck(command, cmdtypedo) = True Then
                     If reader1.Item(7) = True And cmdlvl >= 3 Then
+                        reader1.Close()
                         check_commandin_fifthlevel((cmdtypedsplit(4)), cmdlvl)
                     End If
                     Exit Do
@@ -245,6 +251,7 @@ Partial Module modcon
             tblind(3) = CInt(reader.Item(0))
             ' cmdlvl >= 3 is the only case that reads cmdtypedsplit(4).
             If reader.Item(7) = True And cmdlvl >= 3 Then
+                reader.Close()
                 check_commandin_fifthlevel((cmdtypedsplit(4)), cmdlvl)
             ElseIf (reader.Item(7) = True) And cmdlvl >= 2 Then
                 ' A row named "end_cmd" marks a complete command, so nothing is left pending.
@@ -303,6 +310,7 @@ Partial Module modcon
                 tblind(4) = CInt(reader1.Item(0))
                 If syntaxtblecheck(command, cmdtypedo) = True Then
                     If reader1.Item(7) = True And cmdlvl >= 4 Then
+                        reader1.Close()
                         check_commandin_sixthlevel((cmdtypedsplit(5)), cmdlvl)
                     End If
                     Exit Do
@@ -324,6 +332,7 @@ Partial Module modcon
             tblind(4) = CInt(reader.Item(0))
             ' cmdlvl >= 4 is the only case that reads cmdtypedsplit(5).
             If reader.Item(7) = True And cmdlvl >= 4 Then
+                reader.Close()
                 check_commandin_sixthlevel((cmdtypedsplit(5)), cmdlvl)
             ElseIf (reader.Item(7) = True) And cmdlvl >= 3 Then
                 If command = "end_cmd" Then
@@ -387,6 +396,7 @@ Partial Module modcon
                 tblind(5) = CInt(reader1.Item(0))
                 If syntaxtblecheck(command, cmdtypedo) = True Then
                     If reader1.Item(7) = True And cmdlvl >= 5 Then
+                        reader1.Close()
                         check_commandin_seventhlevel((cmdtypedsplit(6)), cmdlvl)
                     End If
                     Exit Do
@@ -408,6 +418,7 @@ Partial Module modcon
             scmds(5) = reader.Item(1)
             ' cmdlvl >= 5 is the only case that reads cmdtypedsplit(6).
             If reader.Item(7) = True And cmdlvl >= 5 Then
+                reader.Close()
                 check_commandin_seventhlevel((cmdtypedsplit(6)), cmdlvl)
             ElseIf (reader.Item(7) = True) And cmdlvl >= 4 Then
                 If command = "end_cmd" Then
