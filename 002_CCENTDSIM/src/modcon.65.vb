@@ -56,6 +56,7 @@ Partial Module modcon
                     ' With column 7 True and cmdlvl at least 6, the next level runs with word 7.
                     ' Either way, the first accepted row stops the loop.
                     If dr(7) = True And cmdlvl >= 6 Then
+                        dr.Close()
                         check_commandin_eigthlevel(cmdtypedsplit(7), cmdlvl)
                         Exit While
                     Else
@@ -83,6 +84,7 @@ Partial Module modcon
             ' this row's command becomes cmd_left whatever column 7 holds, and "end_cmd" maps to
             ' an empty cmd_left. Any other cmdlvl leaves cmd_left as it was.
             If dr(7) = True And cmdlvl >= 6 Then
+                dr.Close()
                 check_commandin_eigthlevel(cmdtypedsplit(7), cmdlvl)
             ElseIf dr(7) = True And cmdlvl >= 5 Then
                 If cmd6_6 = "end_cmd" Then
@@ -138,6 +140,7 @@ Partial Module modcon
                 tblind(7) = dr(0)
                 If syntaxtblecheck(cmd7_7, var7) = True Then
                     If dr(7) = True And cmdlvl >= 7 Then
+                        dr.Close()
                         check_commandin_ninthlevel(cmdtypedsplit(8), cmdlvl)
                         Exit While
                     Else
@@ -159,6 +162,7 @@ Partial Module modcon
             scmds(7) = dr(1)
             tblind(7) = dr(0)
             If dr(7) = True And cmdlvl >= 7 Then
+                dr.Close()
                 check_commandin_ninthlevel(cmdtypedsplit(8), cmdlvl)
             ElseIf dr(7) = True And cmdlvl >= 6 Then
                 If cmd7_7 = "end_cmd" Then
@@ -213,6 +217,7 @@ Partial Module modcon
                 tblind(8) = dr(0)
                 If syntaxtblecheck(cmd8_8, var8) = True Then
                     If dr(7) = True And cmdlvl >= 8 Then
+                        dr.Close()
                         check_commandin_tenthlevel(cmdtypedsplit(9), cmdlvl)
                         Exit While
                     Else
@@ -234,6 +239,7 @@ Partial Module modcon
             scmds(8) = dr(1)
             tblind(8) = dr(0)
             If dr(7) = True And cmdlvl >= 8 Then
+                dr.Close()
                 check_commandin_tenthlevel(cmdtypedsplit(9), cmdlvl)
             ElseIf dr(7) = True And cmdlvl >= 7 Then
                 If cmd8_8 = "end_cmd" Then
