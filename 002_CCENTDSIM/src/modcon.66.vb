@@ -226,6 +226,10 @@ Partial Module modcon
                 cmd = New OleDbCommand(query, con)
                 cmd.Parameters.AddWithValue("?", CStr(interface_type))
                 cmd.ExecuteNonQuery()
+                query = "UPDATE " + CStr(bgpiptbl) + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
+                cmd = New OleDbCommand(query, con)
+                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.ExecuteNonQuery()
             End If
         End If
 
@@ -346,9 +350,11 @@ Partial Module modcon
             dr = cmd.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
+                dr.Close()
                 response = "Address is already assigned to this interface through DHCP server,first remove that address using no ip address dhcp command"
                 Exit Sub
             End If
+            dr.Close()
             ' Condition for Updating the Ip Address and Mask GOES HERE
             Call rout_ipadd(ip_add, mask_add, deviceused, interface_type)
         End If
@@ -464,6 +470,7 @@ Partial Module modcon
                 ntintid_addmask = dataread(4)
             End If
             immdevname = dataread(0)
+            dataread.Close()
             ' dev_index is reused for the next-hop device. A neighbour with index 1 and a name
             ' other than 'UA' or 'NA' goes to insert_etheriplist_table; anything else goes to the
             ' non-router variant along with its name.
