@@ -36,6 +36,7 @@ Partial Module modcon
             cmd = New OleDb.OleDbCommand("SELECT dev_index FROM  device where Device_Name = ? ", con)
             cmd.Parameters.AddWithValue("@Device_Name", next_dev_name)
             rdr3 = cmd.ExecuteReader()
+            devind = 0
             If rdr3.HasRows Then
                 rdr3.Read()
                 devind = rdr3(0)
@@ -271,6 +272,8 @@ Partial Module modcon
 
                             ReDim Preserve next_devarray1(UBound(next_devarray1) + 1)
                         Loop
+                        rdr2.Close()
+                        ctr = UBound(next_devarray1)
 
                     End If
                 End If
@@ -392,7 +395,7 @@ Partial Module modcon
         ' rvblestble holds one row per Config_Variable and one column per device. The function
         ' returns the dev_name column of the first row read, or an empty string when no column has
         ' that name.
-        daT2 = New OleDbDataAdapter("SELECT * from " + rvblestble + " where Config_Variable = 'FastEthernet1_ip_address' or Config_Variable = 'FastEthernet1_dec_mask' ", con)
+        daT2 = New OleDbDataAdapter("SELECT * from " + rvblestble + " where Config_Variable = 'FastEthernet1_ip_address' ", con)
         daT2.Fill(dt20)
 
         For Each row As DataRow In dt20.Rows
@@ -489,7 +492,7 @@ label:
         Loop
         rdr2.Close()
 
-        If (counter_ctr = 1 Or counter_ip1 = True) Or counter_ip2 = True Then
+        If (counter_ctr >= 1 Or counter_ip1 = True) Or counter_ip2 = True Then
             check_iprepeat = True
         Else
             check_iprepeat = False
