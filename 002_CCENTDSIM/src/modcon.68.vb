@@ -283,7 +283,7 @@ Partial Module modcon
             update_confvariablefor_noswitchportsecurity(routvbles)
         ElseIf StrComp(strCmdTyped, "no ip routing", CompareMethod.Text) = 0 Or _
                 StrComp(strCmdTyped, "no ip domain-lookup", CompareMethod.Text) = 0 Or _
-                StrComp(strCmdTyped, "ipx routing", CompareMethod.Text) = 0 Or _
+                StrComp(strCmdTyped, "no ipx routing", CompareMethod.Text) = 0 Or _
                 StrComp(strCmdTyped, "no cdp run", CompareMethod.Text) = 0 Or _
                 StrComp(strCmdTyped, "no cdp run", CompareMethod.Text) = 0 And ifacetype = "loopback0" Then
             update_confvariable_noiproutingandothercommand(n, routvbles)
@@ -343,8 +343,9 @@ Partial Module modcon
                 t3 = ifacetype_range(u) & "_trunk_opmode"
                 da = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = ? ", con)
                 da.SelectCommand.Parameters.AddWithValue("?", t2)
-                ' Fill appends to dt across iterations. Only the column set is read, so rows kept
-                ' from earlier members do not change the result.
+                ' Rows from earlier members are cleared before each Fill, so only this member's
+                ' row can let the loop below run.
+                dt.Rows.Clear()
                 da.Fill(dt)
                 For Each dr As DataRow In dt.Rows
                     For Each col As DataColumn In dt.Columns
@@ -388,6 +389,7 @@ Partial Module modcon
                 t3 = ifacetype_range(u) & "_shutdown"
                 da = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = ? ", con)
                 da.SelectCommand.Parameters.AddWithValue("?", t1)
+                dt.Rows.Clear()
                 da.Fill(dt)
                 For Each dr As DataRow In dt.Rows
                     For Each col As DataColumn In dt.Columns
