@@ -76,6 +76,7 @@ multiplerecord:
                     Else
                         ' Fallback lookup by Device_Name. The first column of the row is taken as
                         ' the device number.
+                        daconf.Close()
                         cmdconf = New OleDbCommand("select * from " & "device" & " where Device_Name = ?", con)
                         cmdconf.Parameters.AddWithValue("@Device_Name", If(deviceused, ""))
                         daconf = cmdconf.ExecuteReader
@@ -96,6 +97,7 @@ multiplerecord:
                     Else
                         daconf.Read()
                         response = "This Vlan number doesn't exist,so you cant assign this no. to a port"
+                        daconf.Close()
 
                         Exit Sub
 
@@ -252,10 +254,12 @@ cond:
                 If strlen < k Then
                     condtocheck_password = False
                     response = "% Password too short – must be at least " & k & " characters. Password configuration failed"
+                    daconf.Close()
                     Exit Function
                 ElseIf strlen > k Then
                     condtocheck_password = False
                     response = "% Password too long – must be at least " & k & " characters. Password configuration failed"
+                    daconf.Close()
                     Exit Function
                 End If
             End If
@@ -404,8 +408,8 @@ multiplerecord:
 
     End Sub
     ''' <summary>
-    ''' Sets every listed variable to 'unassigned', then deletes the device's static routes whatever
-    ''' the command was.
+    ''' Sets every listed variable to 'unassigned', then deletes the device's static routes unless
+    ''' the command was no ip address or a banner command.
     ''' </summary>
     Private Sub update_confvariable_noiprouteandnobanner(ByVal routlen As Integer, ByVal routvbles() As String, ByVal strcmdtyped As String)
         Dim daconfvariable As OleDbDataAdapter
@@ -463,7 +467,9 @@ multiplerecord:
         Next
 
         'delete static route entries
-        static_route_remove(deviceused)
+        If StrComp(strcmdtyped, "no ip address", CompareMethod.Text) <> 0 And InStr(1, strcmdtyped, "banner", CompareMethod.Text) = 0 Then
+            static_route_remove(deviceused)
+        End If
 
     End Sub
     ''' <summary>
