@@ -272,6 +272,7 @@ Partial Module modcon
                 If rdcmd(7) = True Then
                     tblind(4) = rdcmd(0)
                     checkthecommand_insixthlevel(cmdtypedsplit(5), prompttemp)
+                    Exit While
                 End If
             End If
         End While
