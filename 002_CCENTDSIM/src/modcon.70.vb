@@ -311,6 +311,7 @@ Partial Module modcon
 
                 adpt = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = ? ", con)
                 adpt.SelectCommand.Parameters.AddWithValue("@Config_Variable", If(routvbles(q), ""))
+                dtableRVbles.Clear()
                 adpt.Fill(dtableRVbles)
 
                 For Each row As DataRow In dtableRVbles.Rows
@@ -490,11 +491,8 @@ Partial Module modcon
                         End If
 
                     Next
+                    Exit For
                 Next
-
-                ' Leaves the loop after the first non-empty entry once the command matches, so
-                ' only that interface's opmode is set.
-                Exit For
 
             End If
 
