@@ -153,6 +153,7 @@ Partial Module modcon
         If File.Exists(fname) Then
             Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
             objread = New StreamReader(fs)
+            Try
             Do While objread.Peek() <> -1
                 textLine = objread.ReadLine()
                 textLine = Trim(textLine)
@@ -222,7 +223,9 @@ Partial Module modcon
             Call insertdatato_riptablefromfile(fname)
             Call insertdatato_ospftablefromfile(fname)
             Call insertdatato_eigrptablefromfile(fname)
+            Finally
             objread.Close()
+            End Try
         End If
 
     End Sub
@@ -282,11 +285,13 @@ Partial Module modcon
 
             textLine = objread.ReadLine()
             textLine = Trim(textLine)
-            If textLine = "<ospf information>" And Trim(val1) <> "" Then
+            If textLine = "<ospf information>" Then
+                If Trim(val1) <> "" Then
                 val1 = Left(val1, Len(val1) - 1)
 
                 cmd = New OleDbCommand("insert into " & riptbl & "(" & str & ") values(" & val1 & ")", con)
                 cmd.ExecuteNonQuery()
+                End If
 
                 val1 = ""
                 x = 0
