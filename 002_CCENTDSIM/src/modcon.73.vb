@@ -137,11 +137,13 @@ Partial Module modcon
             line = Trim(line)
             ' Reaching "<eigrp information>" with a row pending writes that row and stops, so the
             ' shared reader is left just past the marker for the next section. If no row is
-            ' pending, the marker falls through and is handled as an ordinary tag line.
-            If line = "<eigrp information>" And (Trim(tempstore) <> "") Then
-                tempstore = Left(tempstore, Len(tempstore) - 1)
-                Cmd = New OleDbCommand("insert into " & osiptbl & "(" & flds & ") values(" & tempstore & ")", con)
-                Cmd.ExecuteNonQuery()
+            ' pending, the loop still stops at the marker without writing anything.
+            If line = "<eigrp information>" Then
+                If Trim(tempstore) <> "" Then
+                    tempstore = Left(tempstore, Len(tempstore) - 1)
+                    Cmd = New OleDbCommand("insert into " & osiptbl & "(" & flds & ") values(" & tempstore & ")", con)
+                    Cmd.ExecuteNonQuery()
+                End If
                 tempstore = ""
                 arrayctr = 0
                 Exit While
@@ -320,10 +322,12 @@ Partial Module modcon
             line = Trim(line)
             ' "<description>" ends the EIGRP section the same way "<eigrp information>" ends the
             ' OSPF section.
-            If line = "<description>" And (Trim(tempstore) <> "") Then
-                tempstore = Left(tempstore, Len(tempstore) - 1)
-                Cmd = New OleDbCommand("insert into " & eiiptbl & "(" & flds & ") values(" & tempstore & ")", con)
-                Cmd.ExecuteNonQuery()
+            If line = "<description>" Then
+                If Trim(tempstore) <> "" Then
+                    tempstore = Left(tempstore, Len(tempstore) - 1)
+                    Cmd = New OleDbCommand("insert into " & eiiptbl & "(" & flds & ") values(" & tempstore & ")", con)
+                    Cmd.ExecuteNonQuery()
+                End If
                 tempstore = ""
                 arrayctr = 0
                 Exit While
