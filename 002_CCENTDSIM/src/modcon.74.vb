@@ -39,10 +39,11 @@ Partial Module modcon
             rowcnt = 1
             rowsaffected = 0
 
-            ' This column exists only while the section is loaded. It is dropped at the end, so an
-            ' exception before then leaves it in the table and the next ADD COLUMN fails.
+            ' This column exists only while the section is loaded. It is dropped at the end, also
+            ' when an update throws, so the next ADD COLUMN does not find it still in the table.
             cmd = New OleDbCommand("ALTER TABLE " + frmaptble + " ADD COLUMN rec_index NUMBER ", con)
             cmd.ExecuteNonQuery()
+            Try
 
             cmd = New OleDbCommand("select * from " + frmaptble + " ", con)
 
@@ -82,6 +83,7 @@ Partial Module modcon
                     cmd.Parameters.AddWithValue("?", frm_stl)
                     rd = cmd.ExecuteReader()
 
+                    getref = 0
                     If rd.HasRows Then
                         rd.Read()
                         getref = rd.Item(0)
@@ -119,10 +121,13 @@ Partial Module modcon
                 End If
 
             Loop
-            dr.Close()
+            Finally
+            If rd IsNot Nothing Then rd.Close()
+            If dr IsNot Nothing Then dr.Close()
             sr.Close()
             cmd = New OleDbCommand("ALTER TABLE " + frmaptble + " DROP COLUMN rec_index ", con)
             cmd.ExecuteNonQuery()
+            End Try
 
         End If
 
@@ -591,6 +596,7 @@ Partial Module modcon
             cmd = New OleDbCommand("select * from device where Device_Name = ?", con)
             cmd.Parameters.AddWithValue("?", dev_name)
             dr1 = cmd.ExecuteReader()
+            ind = 0
             If dr1.HasRows Then
                 dr1.Read()
                 ind = dr1.Item(0)
