@@ -383,6 +383,7 @@ fg:
             'checks whether the index value is greater than or equal to 0
             While indx >= 0
                 temp_str = temp_dest_dev(indx)
+                ck_interface = l2_routechecking1(temp_str)
                 'checks whether the next ip is already used or not
                 For i = 0 To UBound(used_ip)
                     If temp_str = used_ip(i) Then
