@@ -24,18 +24,19 @@ Partial Module modcon
         For Iipaddress = k To UBound(ipaddress)
             ipread = ipaddress(Iipaddress)
             cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ?", con)
-            cmd.Parameters.AddWithValue("@ip", If(ipad_current, ""))
+            cmd.Parameters.AddWithValue("@ip", If(ipread, ""))
             oleread = cmd.ExecuteReader
             If oleread.HasRows = True Then
                 oleread.Read()
                 If uni_devname_ipcon <> oleread.Item(0) Then
                     uni_devname_ipload = oleread.Item(0)
+                    oleread.Close()
                     Exit For
                 End If
             End If
             oleread.Close()
         Next
-        uni_devno = oleread.Item(0)
+        uni_devno = uni_devname_ipload
         condtocheck_defgateway1 = condtocheck_defaultgateway1(used_ip, uni_devname_ipcon, uni_devno, uni_devname_ipload, nexthop_dev)
         If condtocheck_defgateway1 = True Then
             ' Cleared first so that only a success from this default_gateway1 call counts.
@@ -174,10 +175,14 @@ Partial Module modcon
             fetch_therecords_forsrc1_ip = fetch_therecords_for_otherip(connectiondev, ipad_protocol, nextstep_check, used_ip, ipaddress, k, ipaddressmask, uip_index, ipaddress_rtr)
         ElseIf connectiondev <> "UA" And connectiondev <> "" And connectiondev <> "NA" Then
             k = k - 1
-            ' Drops the last path entry. A path of one element becomes an empty array, and
-            ' path(UBound(path)) above then fails on the next call.
-            temp_pathindex = UBound(path) - 1 'This is for the my bad case in which the forward ip never exists with the earlier dev, in that case, to make the path values proper. we reduce it.
-            ReDim Preserve path(temp_pathindex)
+            ' Drops the last path entry. A path of one element keeps its single slot, which is
+            ' cleared so that path(UBound(path)) above finds it empty on the next call.
+            If UBound(path) > 0 Then
+                temp_pathindex = UBound(path) - 1 'This is for the my bad case in which the forward ip never exists with the earlier dev, in that case, to make the path values proper. we reduce it.
+                ReDim Preserve path(temp_pathindex)
+            Else
+                path(0) = ""
+            End If
         End If
     End Function
 End Module
