@@ -117,6 +117,7 @@ Partial Module modcon
             If (dr.Item(1) = des_ip) Then
                 tempstr = functoret_destipintname(des_ip)
                 If InStr(UCase(tempstr), "LOOPBACK") > 0 Then
+                    dr.Close()
                     calculatepath()
                     Exit Function
                 End If
@@ -129,6 +130,7 @@ Partial Module modcon
             ' entry address is the destination.
             If (((((dr.Item(1) = des_ip) And (dest_nat = False) And (src_nat = False)) Or ((dest_nat = True) And dest_nat_status) Or ((dr.Item(1) = des_ip) And out_glob_des = True)) And inc_route = True And inc_nat = True And l2_route = True) And _
               ((((nexthop_ip1 <> dr.Item(1)) And same_int_area = True) Or ((nexthop_ip1 = dr.Item(1)) And (nxt_int_area_num = int_area_num))) And (in_check = True Or nexthop_ip1 = des_ip) And (in_check1 = True Or nexthop_ip1 = des_ip) And (incheckforname = True Or nexthop_ip1 = des_ip) And no1 = no2)) Then
+                dr.Close()
                 calculatepath()
                 Exit Function
             End If
@@ -250,8 +252,8 @@ Partial Module modcon
         nodevno1 = ""
         strdevno = ""
         nodevno = ""
-        Dim iip As Integer
-        iip = CInt(ipaddress(k))
+        Dim iip As String
+        iip = ipaddress(k)
         cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & (CStr(iip)) + "'", con)
         dr = cmd.ExecuteReader()
         If dr.HasRows Then
@@ -261,12 +263,13 @@ Partial Module modcon
         dr.Close()
         For kcount As Integer = k To UBound(ipaddress)
             tempstr = ipaddress(kcount)
-            cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & (CStr(iip)) + "'", con)
+            cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & (CStr(tempstr)) + "'", con)
             dr = cmd.ExecuteReader()
             If dr.HasRows Then
                 dr.Read()
                 If strdevno <> dr.Item(0) Then
                     nodevno = dr.Item(0)
+                    dr.Close()
                     Exit For
                 End If
             End If
@@ -274,14 +277,18 @@ Partial Module modcon
         Next
         k = k - 1
         ' path is cut to the entries before the one equal to iip; if that is the first entry, path
-        ' becomes empty.
+        ' keeps one empty slot.
         For j As Integer = 0 To UBound(path)
-            If CDbl(path(j)) = iip Then
-                ReDim Preserve path(j - 1)
+            If CStr(path(j)) = iip Then
+                If j > 0 Then
+                    ReDim Preserve path(j - 1)
+                Else
+                    ReDim path(0)
+                End If
                 Exit For
             End If
         Next
-        cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & (CStr(iip)) + "'", con)
+        cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & (CStr(ipaddress(k))) + "'", con)
         dr = cmd.ExecuteReader()
         If dr.HasRows Then
             dr.Read()
