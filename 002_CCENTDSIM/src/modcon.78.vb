@@ -144,6 +144,7 @@ Partial Module modcon
                     End If
                 End If
             End If
+            rs.Close()
 
         ElseIf InStr(des_inter, "IsdnBri", CompareMethod.Binary) Then
             l = False
@@ -245,6 +246,7 @@ Partial Module modcon
                 End If
             End If
         End While
+        rs.Close()
 
         condfor_l_check1 = counter
     End Function
@@ -291,6 +293,7 @@ Partial Module modcon
                     End If
                 End If
             End If
+            rs.Close()
         ElseIf InStr(des_inter, "IsdnBri", CompareMethod.Binary) Then
             l2_routechecking2 = False
             If m = True Then
@@ -377,6 +380,7 @@ Partial Module modcon
                     End If
                 End If
             End If
+            rs.Close()
         ElseIf InStr(des_inter, "IsdnBri", CompareMethod.Binary) Then
             l2_routechecking1 = False
             If for_l2_types2 = True Then
