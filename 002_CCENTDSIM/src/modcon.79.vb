@@ -39,6 +39,7 @@ Partial Module modcon
                 nexthop_dev_intip = dr.Item(0)
                 nexthop_dev_intmask = dr.Item(1)
                 stnxthopip = dr.Item(2)
+                routeinthelist = False
                 'Responsible code to cover the loop senario'
                 For i = 0 To UBound(used_ip)
                     If stnxthopip = used_ip(i) Then
@@ -103,7 +104,7 @@ Partial Module modcon
                     End If
                 End While
                 dr1.Close()
-                If StrComp(stnxthopip, "UA", CompareMethod.Text) <> 0 And routeinthelist = False And def_dev <> current_dev And in_currentdev_check = False And in_sourcedev_check = False And ci_status = True And routeing_subnet_check = True And samesubnet_check = True Then
+                If StrComp(stnxthopip, "UA", CompareMethod.Text) <> 0 And routeinthelist = False And sta_dev <> current_dev And in_currentdev_check = False And in_sourcedev_check = False And ci_status = True And routeing_subnet_check = True And samesubnet_check = True Then
                     con_staticrouting = True
                     dr.Close()
                     Exit Do
@@ -150,9 +151,8 @@ Partial Module modcon
             firstsubnet2 = firstsubnet2 & "." & (CLng(nexthopip_ic_field(j)) And CLng(nexthopmask_ic_field(j)))
         Next
         destination_ip_dc_field = Split(dip, ".")
-        ' The destination side is masked with the module field nexthop_mask, not with stdmask, so
-        ' nexthop_mask must already hold a four-part dotted mask before this is called.
-        nexthopmask_ic_field = Split(nexthop_mask, ".")
+        ' The destination side is masked with the same mask stdmask as the route network.
+        nexthopmask_ic_field = Split(stdmask, ".")
         firstsubnet = CLng(destination_ip_dc_field(0)) And CLng(nexthopmask_ic_field(0))
         For j = 1 To 3
             firstsubnet = firstsubnet & "." & (CLng(destination_ip_dc_field(j)) And CLng(nexthopmask_ic_field(j)))
@@ -180,12 +180,15 @@ Partial Module modcon
 
         For Each drrow1 As DataRow In dt10.Rows
             For Each dc1 As DataColumn In dt10.Columns
-                ' The gateway address is taken only from the column named after nexthop_dev, but
-                ' the checks below run for every column, using the last stored defgateip_add.
+                ' The gateway address is taken only from the column named after nexthop_dev, and
+                ' the checks below run only for that column.
                 If dc1.ColumnName = nexthop_dev Then
                     defgateip_add = CStr(drrow1.Item(dc1))
                     con_defaultgateway = False
                     in_usedip_check = False
+                End If
+                If dc1.ColumnName <> nexthop_dev Then
+                    Continue For
                 End If
                 'Responsible code to cover the loop senario'
                 For i = 0 To UBound(used_ip)
