@@ -151,6 +151,7 @@ Partial Module modcon
                     tblind(5) = CInt(dbrd2.Item(0))
 
                     checkthecommand_inseventhlevel(cmdtypedsplit(6), prompttemp)
+                    Exit Do
                 End If
 
                 If dbrd2.Item(2) = True And (UBound(cmdtypedsplit) = 5) Then
@@ -165,7 +166,6 @@ Partial Module modcon
 
                     tblind(5) = CInt(dbrd2.Item(0))
 
-                    checkthecommand_inseventhlevel(cmdtypedsplit(6), prompttemp)
                 End If
             End If
 
@@ -273,6 +273,7 @@ Partial Module modcon
                     ' Descends with the eighth word, which exists because column 7 True with seven
                     ' or fewer words already exited above.
                     checkthecommand_ineighthlevel(cmdtypedsplit(7), prompttemp)
+                    Exit Do
                 End If
             End If
 
@@ -376,6 +377,7 @@ Partial Module modcon
                     ' Passes the ninth word on, after recording this level's index for the next
                     ' query in the chain.
                     checkthecommand_inninethlevel(cmdtypedsplit(8), prompttemp)
+                    Exit Do
                 End If
             End If
 
