@@ -70,6 +70,8 @@ Partial Module modcon
         cmd = New OleDbCommand(strsql, con)
         dr = cmd.ExecuteReader()
         While dr.Read()
+            routing_ok = False
+            int_up = False
             If dr(1) <> "" And dr(1) <> "UA" And dr(1) <> "NA" Then
                 nb_ip = dr(1)
                 ' This updates the module field, so it decides which branch the next call takes.
@@ -122,6 +124,7 @@ Partial Module modcon
                 ' A destination on a loopback interface ends the trace here and skips the routing,
                 ' interface, area, NAT and AS checks.
                 If InStr(UCase(intname), "LOOPBACK") > 0 Then
+                    dr.Close()
                     calculatepath()
                     found = True
                     Return found
@@ -132,6 +135,7 @@ Partial Module modcon
             ' hop does destination NAT, or it is des_ip with out_glob_des set. Every other check
             ' must also hold, including equal AS numbers.
             If ((dr(1) = des_ip And Not dest_nat And Not src_nat) Or (dest_nat And nat_ok) Or (dr(1) = des_ip And out_glob_des)) And routing_ok And int_up And area_ok And in_check And in_check1 And incheckforname And asnum = nxtdevasnum Then
+                dr.Close()
                 calculatepath()
                 found = True
                 Return found
@@ -240,6 +244,7 @@ Partial Module modcon
                         same = True
                         Exit While
                     End If
+                    dr3.Close()
                 End While
                 dr2.Close()
                 If same Then
@@ -290,7 +295,7 @@ Partial Module modcon
                 ipsubnet = ipsubnet & "." & CStr(CLng(ipparts(n)) And CLng(maskparts(n)))
             Next
 
-            If (dr(1) <> "" Or dr(2) <> "") And (dr(1) <> "UA" Or dr(2) <> "UA") And (dr(1) <> "NA" Or dr(2) <> "NA") Then
+            If dr(1) <> "" And dr(2) <> "" And dr(1) <> "UA" And dr(2) <> "UA" And dr(1) <> "NA" And dr(2) <> "NA" Then
                 nh_ip = dr(1)
                 nh_mask = dr(2)
                 nhparts = Split(nh_ip, ".")
