@@ -390,7 +390,7 @@ Partial Module modcon
                 If protocol = src_prot And Not (src_prot = "") Then
                     newbool = check_routing(protocol, intfip)   'goes to check_routing function where routing params are checked
                 End If
-                If rs1.Item(0) = src_dev And (Not rs1.Item(1) = "UA" Or Not rs1.Item(1) = "") And Not rs1.Item(1) = ip_current And Not rs1.Item(1) = ip_prev And rs1.Item(5) = True And newbool Then
+                If rs1.Item(0) = src_dev And (Not rs1.Item(1) = "UA" And Not rs1.Item(1) = "") And Not rs1.Item(1) = ip_current And Not rs1.Item(1) = ip_prev And rs1.Item(5) = True And newbool Then
                     rout_bool = False
                     ' Addresses already in all_paths are skipped only while still on the start
                     ' device. all_paths must not be Nothing, because UBound is taken on it.
