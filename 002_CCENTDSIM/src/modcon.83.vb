@@ -70,10 +70,10 @@ Partial Module modcon
                             Dim mask_acc_list_port As String
                             Dim iparrclnipstr_int As Integer
                             ipsline = Split(inside_natrange_ip, ".")
-                            mask_acc_list_port = ipsline(0)
+                            mask_acc_list_port = CInt(ipsline(0)).ToString("000")
 
                             For iparrclnipstr_int = 1 To 3
-                                mask_acc_list_port = mask_acc_list_port & ipsline(iparrclnipstr_int)
+                                mask_acc_list_port = mask_acc_list_port & CInt(ipsline(iparrclnipstr_int)).ToString("000")
                             Next
                             Dim chk_subnet As Boolean = True
                             ' This walks addresses upward from the first field. The first pass
@@ -83,11 +83,14 @@ Partial Module modcon
 
                                     Dim ipsline_1 As String()
                                     ipsline_1 = Split(src_prot, ".")
-                                    ' Only one octet changes per step: the lowest one that can
-                                    ' still be raised without going over 255.
+                                    ' Each step raises the lowest octet that can still be raised
+                                    ' without going over 255 and resets the octets below it to 0.
                                     If ipsline_1(3) + 1 > 255 Then
+                                        ipsline_1(3) = 0
                                         If ipsline_1(2) + 1 > 255 Then
+                                            ipsline_1(2) = 0
                                             If ipsline_1(1) + 1 > 255 Then
+                                                ipsline_1(1) = 0
                                                 ipsline_1(0) = ipsline_1(0) + 1
                                             Else
                                                 ipsline_1(1) = ipsline_1(1) + 1
@@ -99,10 +102,10 @@ Partial Module modcon
                                         ipsline_1(3) = ipsline_1(3) + 1
                                     End If
 
-                                    s1 = ipsline_1(0)
+                                    s1 = CInt(ipsline_1(0)).ToString("000")
                                     Dim iparrclnipstr_int1 As Integer
                                     For iparrclnipstr_int1 = 1 To 3
-                                        s1 = s1 & ipsline_1(iparrclnipstr_int1)
+                                        s1 = s1 & CInt(ipsline_1(iparrclnipstr_int1)).ToString("000")
                                     Next
                                     ' Walking stops once the stepped address, in the same dotless
                                     ' form, compares greater than the end bound.
@@ -137,6 +140,7 @@ Partial Module modcon
                                 ElseIf rdr1.Item(2) = inside_ispool_protocol And Not inside_ispool_protocol = "d" Then
                                     ips_of_loc_dev(UBound(ips_of_loc_dev)) = nat_outside_int_ip
                                     ReDim Preserve ips_of_loc_dev(UBound(ips_of_loc_dev) + 1)
+                                    Exit Do
                                 End If
                             Loop
                         Loop
@@ -280,6 +284,7 @@ Partial Module modcon
             If rdr1.HasRows = True Then
                 rdr1.Read()
                 bool = True
+                rdr1.Close()
                 Exit Do
             End If
             rdr1.Close()
@@ -350,6 +355,7 @@ Partial Module modcon
                 rdr2.Close()
 
             End If
+            rdr1.Close()
         Loop
         rdr.Close()
         Return source_dev_int1
@@ -401,6 +407,8 @@ Partial Module modcon
                     End If
                 End If
             Loop
+            rdr.Close()
+        Else
             rdr.Close()
         End If
         Return source_dev_int1
