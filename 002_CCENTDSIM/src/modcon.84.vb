@@ -8,7 +8,7 @@ Partial Module modcon
     ''' calculatepath. Otherwise it collects into ipaddress1 the interface addresses of def_dev1
     ''' that pass the status, protocol and area checks.
     ''' </summary>
-    Private Function default_gateway(ipaddress1() As String, current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, used_ip() As String, path() As String, def_dev1 As String, current_dev As String, k As Integer)
+    Private Function default_gateway(ByRef ipaddress1() As String, current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, used_ip() As String, ByRef path() As String, def_dev1 As String, current_dev As String, ByRef k As Integer)
         Dim ip_add_temp As String
         ip_add_temp = ""
         Dim current_device As String = current_dev
@@ -120,6 +120,7 @@ Partial Module modcon
                 End If
 
                 If dr.Item(1) = des_ip And dev_intstatus = True And area_match_point = True Then
+                    dr.Close()
                     ping_success = True
                     Call calculatepath()
                     Exit Do
@@ -176,6 +177,7 @@ Partial Module modcon
                 End If
 
             Loop
+            dr.Close()
 
             ' This runs on every iteration, even when candidates exist, and it always
             ' overwrites the module-level defgateip_add.
@@ -240,6 +242,14 @@ Partial Module modcon
             Else
                 If def_route_exist = True Then
                     current_device = current_dev
+                    ip_add_temp = defgateip_add
+                    cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
+                    cmd.Parameters.AddWithValue("?", If(ip_add_temp, ""))
+                    dr = cmd.ExecuteReader
+                    If dr.Read Then
+                        def_dev1 = dr.Item(0)
+                    End If
+                    dr.Close()
                     ip_add1 = ip_add_temp
                 Else
                     k = -1
