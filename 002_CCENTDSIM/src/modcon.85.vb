@@ -5,8 +5,8 @@ Partial Module modcon
     ''' records the path when des_ip is reached, and appends usable next interfaces to ipaddress1.
     ''' Otherwise it follows the default gateway, or leaves the function.
     ''' </summary>
-    Private Function default_gateway1(ipaddress1() As String, current_dev_int1() As String, ip_add1 As String, uip_index As Integer,
-                                             used_ip() As String, path() As String, def_dev1 As String, current_dev1 As String, ByVal k As Integer)
+    Private Function default_gateway1(ByRef ipaddress1() As String, current_dev_int1() As String, ip_add1 As String, uip_index As Integer,
+                                             used_ip() As String, ByRef path() As String, def_dev1 As String, current_dev1 As String, ByRef k As Integer)
         Dim uphop, uophop, uphop2 As Boolean
         Dim cmd As OleDbCommand
         Dim default_gateway_dev, temp_current_dev As String
@@ -107,6 +107,7 @@ Partial Module modcon
                     ' allowed by the area rule.
                     If rs.Item(1) = des_ip And uphop = True And uophop = True And uphop2 = True Then
 
+                        rs.Close()
                         ping_success = True
                         calculatepath()
                         Exit Function
@@ -209,15 +210,19 @@ Partial Module modcon
                         ip_add1 = default_gateway_dev
                     Else
                         ' When called from "all_int_down", the last collected address is popped.
-                        ' The path (the parameter, not the module field) is cut to end before that
-                        ' address. If the address is path(0), ReDim to -1 leaves an empty array.
+                        ' The caller's path (passed ByRef) is cut to end before that
+                        ' address. If the address is path(0), path keeps one empty slot.
                         If def_called_from = "all_int_down" Then
                             Dim val1 As String
                             val1 = ipaddress1(k)
                             k = k - 1
                             For i = 0 To UBound(path)
                                 If path(i) = val1 Then
-                                    ReDim Preserve path(i - 1)
+                                    If i > 0 Then
+                                        ReDim Preserve path(i - 1)
+                                    Else
+                                        ReDim path(0)
+                                    End If
                                     Exit For
                                 End If
                             Next
