@@ -593,9 +593,9 @@ Partial Module modcon
                     'then do the ip address checking code here so that device with higher ip address shoudl be active state and another should be in standby state
 
                     If strdevip <> "" And strdevip <> "UA" And strdevip1 <> "" And strdevip1 <> "UA" Then
-                        If strdevip.CompareTo(strdevip1) = 1 Then
+                        If String.CompareOrdinal(functo_convert_hexadecimalto_binary(strdevip), functo_convert_hexadecimalto_binary(strdevip1)) > 0 Then
                             strstate = "Active"
-                        ElseIf strdevip.CompareTo(strdevip1) = -1 Then
+                        ElseIf String.CompareOrdinal(functo_convert_hexadecimalto_binary(strdevip), functo_convert_hexadecimalto_binary(strdevip1)) < 0 Then
                             strstate = "Standby"
 
                         End If
@@ -728,7 +728,7 @@ Partial Module modcon
                 If tmpgrpno <> 0 And strvirtualipaddress <> "UA" Then 'output format
                     ' Space throws on a negative count. The interface name must be at most 28
                     ' characters, and the Active and Standby texts at most 22 characters each.
-                    str = str & vbCrLf & str6 & Space(28 - Len(str6)) & tmpgrpno & Space(3) & tmppriority & Space(3) & str3 & Space(13 - Len(str3)) & str4 & Space(22 - Len(str4)) & str1 & Space(22 - Len(str1)) & strvirtualipaddress
+                    str = str & vbCrLf & str6 & Space(28 - Len(str6)) & tmpgrpno & Space(3) & tmppriority & Space(3) & If(hsrppreempt, "P ", "  ") & strstate & Space(11 - Len(strstate)) & str4 & Space(22 - Len(str4)) & str1 & Space(22 - Len(str1)) & strvirtualipaddress
 
                 End If
 
