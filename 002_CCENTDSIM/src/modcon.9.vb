@@ -100,6 +100,7 @@ Partial Module modcon
                 If dr(7) = True Then
                     tblind(8) = dr(0)
                     checkthecommand_intenthlevel(cmdtypedsplit(9), prompttemp)
+                    Exit While
                 End If
 
 
@@ -198,6 +199,7 @@ Partial Module modcon
             '**********************************CHECKING THE COMMAND IS INCI_CMDS************************************************
             If dr(2) = True Then
 
+                varible_length = dr(3)
                 ReDim rvbles(varible_length - 1)
                 m = 4
                 n = 0
@@ -245,6 +247,7 @@ Partial Module modcon
         End If
 
 
+        dr.Close()
     End Sub
 
 End Module
