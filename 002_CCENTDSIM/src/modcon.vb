@@ -220,6 +220,7 @@ Partial Module modcon
 
             Else
                 cmdfnd = False
+                reader.Close()
                 Exit Sub
             End If
 
@@ -271,6 +272,7 @@ Partial Module modcon
                 tblind = reader(0)
                 cmdstatus = True
 
+                reader.Close()
                 checkcondfor_incompcommand(lastcmd, tblind)
                 Exit Sub
             End If
@@ -462,8 +464,6 @@ Partial Module modcon
         intpos = InStr(query_rec, " ")
 
 
-        query_rec = Replace(query_rec, "'", "''")
-        query_rec = Replace(query_rec, "[", "''")
         query_rec = query_rec & "%"
         cmdprompt = "#"
 
@@ -503,6 +503,7 @@ Partial Module modcon
             If reader(13) Then
                 incompcmd = True
                 tblind(0) = reader(0)
+                reader.Close()
                 Dim comand1 As OleDbCommand
                 comand1 = New OleDbCommand("SELECT * From tblsublabcmds1 WHERE tblsublabcmds1.command like '" & lastcmd & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like '" & tblind(0) & "' and tblsublabcmds.ref = " & dev_used_ind & ") ", con)
                 reader1 = comand1.ExecuteReader
@@ -575,8 +576,8 @@ Partial Module modcon
                     End If
 
                 End If
-                reader.Close()
             End If
+            reader.Close()
 
 
         End If
