@@ -44,7 +44,7 @@ Public Class Frmaddikepolicy
                 txtpriority.Focus()
                 Exit Sub
             Else
-                If condto_checkpriority(txtpriority.Text) = False Then
+                If Val(txtpriority.Text) > 65535 OrElse condto_checkpriority(txtpriority.Text) = False Then
                     MsgBox("Priority value must be between 1-65,535", MsgBoxStyle.OkOnly, "VPN configuration")
                     txtpriority.Focus()
                     Exit Sub
@@ -318,11 +318,11 @@ Public Class Frmaddikepolicy
         If cmdreader.HasRows Then
             cmdreader.Read()
             txtpriority.Text = strtmptext1
-            cboencryption.Text = cmdreader.Item(3)
-            cboauthentication.Text = cmdreader.Item(2)
-            cbohash.Text = cmdreader.Item(4)
-            cbodhgroup.Text = cmdreader.Item(5)
-            txtlifetime.Text = cmdreader.Item(6)
+            cboencryption.Text = cmdreader.Item(3).ToString()
+            cboauthentication.Text = cmdreader.Item(2).ToString()
+            cbohash.Text = cmdreader.Item(4).ToString()
+            cbodhgroup.Text = cmdreader.Item(5).ToString()
+            txtlifetime.Text = cmdreader.Item(6).ToString()
         End If
         cmdreader.Close()
     End Sub
