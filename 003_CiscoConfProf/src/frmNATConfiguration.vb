@@ -182,8 +182,10 @@ Public Class frmNATConfiguration
         cmd = New OleDbCommand("select int_name,nat_inside_int,nat_outside_int from " & riptbl & " where ref=" & devindex, con)
         natdr = cmd.ExecuteReader
         ' Each row overwrites a label, so only the last inside and the last outside interface are
-        ' shown. A row flagged as both counts as inside. The labels are not cleared here, so with
-        ' no rows they keep their earlier text.
+        ' shown. A row flagged as both counts as inside. The labels are cleared first, so with
+        ' no rows they stay empty.
+        lblinsideinterface.Text = ""
+        lbloutsideinterface.Text = ""
         If natdr.HasRows Then
             Do While natdr.Read
                 strwaninterface = natdr(0)
