@@ -488,6 +488,9 @@ End Sub
             End If
             If next_hostsrc = "0.0.0.0" And next_hostsrc_constr = "255.255.255.255" And tempstr = "0.0.0.0" And next_host_const = "255.255.255.255" Then
                 tempval = "access-list " & extaclnumber & " " & exttmpval & " " & ext_prota & " " & "any" & " " & "any"
+                If extcondval <> "UA" Then
+                    tempval = tempval & " " & extcondval & " " & extport1
+                End If
                 lstruleentry.Items.Add(tempval)
             ElseIf next_hostsrc = "0.0.0.0" And next_hostsrc_constr = "255.255.255.255" And next_host_const = "0.0.0.0" Then
                 If extcondval <> "UA" Then
@@ -521,7 +524,7 @@ End Sub
                         tempval = "access-list " & extaclnumber & " " & exttmpval & " " & ext_prota & " " & "host " & next_hostsrc & " " & tempstr & " " & next_host_const & " " & extcondval & " " & extport1
                         lstruleentry.Items.Add(tempval)
                     Else
-                        tempval = "access-list " & extaclnumber & " " & exttmpval & " " & ext_prota & " " & next_hostsrc & " " & next_hostsrc_constr & " " & tempstr & " " & next_host_const
+                        tempval = "access-list " & extaclnumber & " " & exttmpval & " " & ext_prota & " " & next_hostsrc & " " & next_hostsrc_constr & " " & tempstr & " " & next_host_const & " " & extcondval & " " & extport1
                         lstruleentry.Items.Add(tempval)
                     End If
                 ElseIf extcondval = "UA" Then
