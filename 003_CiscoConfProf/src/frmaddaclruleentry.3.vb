@@ -282,6 +282,17 @@ Partial Public Class frmaddaclruleentry
             grpdestipadd.Visible = False
             lbldestwildmask.Visible = False
             grpdwmask.Visible = False
+            If UBound(arrstring) > 5 Then
+                If Trim(arrstring(6)) <> "" Then
+                    proctoassign_portnumtype(arrstring(6))
+                End If
+            End If
+            If UBound(arrstring) > 6 Then
+                If Trim(arrstring(7)) <> "" Then
+                    intdportno = arrstring(7)
+                    proctoassign_portname(intdportno)
+                End If
+            End If
         ElseIf ipaddtemp1 > 0 And arrstring(5) = "any" Then
             ipaddwithmask = ipaddwithmask
             ipaddwithdmask = "0.0.0.0"
@@ -373,9 +384,11 @@ Partial Public Class frmaddaclruleentry
             ipaddwithdmask = "255.255.255.255"
             destnamenum = arrstring(6)
             destwildmaskstr = "0.0.0.0"
-            acldesttemp = arrstring(7)
-            proctoassign_portnumtype(acldesttemp)
-            sportnum = arrstring(8)
+            If UBound(arrstring) > 7 Then
+                acldesttemp = arrstring(7)
+                proctoassign_portnumtype(acldesttemp)
+                sportnum = arrstring(8)
+            End If
             cbosourcetype.Text = "Any IP Address"
             lblsourceipadd.Visible = False
             grpsourceipadd.Visible = False
@@ -385,7 +398,9 @@ Partial Public Class frmaddaclruleentry
             lbldestipadd.Visible = True
             grpdestipadd.Visible = True
             assign_destipadd(destnamenum)
-            proctoassign_portname(sportnum)
+            If UBound(arrstring) > 7 Then
+                proctoassign_portname(sportnum)
+            End If
         ElseIf UBound(arrstring) >= 7 And ipaddtemp1 > 0 And _
           arrstring(6) <> "host" And arrstring(5) <> "host" Then
 
@@ -413,6 +428,11 @@ Partial Public Class frmaddaclruleentry
             grpdwmask.Visible = True
             assign_destipadd(destnamenum)
             assign_destmask(destwildmaskstr)
+            If UBound(arrstring) > 8 Then
+                proctoassign_portnumtype(arrstring(8))
+                intdportno = arrstring(9)
+                proctoassign_portname(intdportno)
+            End If
 
         ElseIf arrstring(4) = "host" And arrstring(6) = "any" Then
             ipaddwithmask = arrstring(5)
