@@ -38,23 +38,7 @@ Partial Public Class frmaddaclruleentry
             MsgBox("Select the destination type", MsgBoxStyle.OkOnly, "CYDEVEX")
             condfor_namedaclnumber = False
         Else
-            ' Edit mode removes the stored copy of the rule first. The replacement sent below
-            ' should not leave the old entry in the table.
-            If strtexttype = "e" Then
-                proctoedit_namedacl()
-            End If
-
-            ' The list header goes out under the (config)# prompt before any rule line. Rule lines
-            ' then use the (config-ext-acl)# prompt.
-            prompt = "(config)#"
-            query_rec = "ip access-list extended " & straclnum
-            multicmdlevelcheck2()
-
-            prompt = "(config-ext-acl)#"
-            strprottype = funtoret_prottype()
             If cboaction.Text = "deny" Then
-                stractioncond = "deny"
-                strprottype = strprottype & " host"
                 If grpsourceipadd.Visible = True Then
                     If txtsipadd1.Text = "" And txtsipadd2.Text = "" And txtsipadd3.Text = "" And _
                          txtsipadd4.Text = "" Then
@@ -81,6 +65,24 @@ Partial Public Class frmaddaclruleentry
                         Exit Function
                     End If
                 End If
+            End If
+            ' Edit mode removes the stored copy of the rule first. The replacement sent below
+            ' should not leave the old entry in the table.
+            If strtexttype = "e" Then
+                proctoedit_namedacl()
+            End If
+
+            ' The list header goes out under the (config)# prompt before any rule line. Rule lines
+            ' then use the (config-ext-acl)# prompt.
+            prompt = "(config)#"
+            query_rec = "ip access-list extended " & straclnum
+            multicmdlevelcheck2()
+
+            prompt = "(config-ext-acl)#"
+            strprottype = funtoret_prottype()
+            If cboaction.Text = "deny" Then
+                stractioncond = "deny"
+                strprottype = strprottype & " host"
                 ' An octet left blank still keeps its dot, for example "10..0.1". The checks above
                 ' only reject a group when all four boxes are empty.
                 strsourceip = txtsipadd1.Text & "." & txtsipadd2.Text & "." & txtsipadd3.Text & "." & txtsipadd4.Text
