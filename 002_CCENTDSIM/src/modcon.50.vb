@@ -316,8 +316,8 @@ Partial Module modcon
                 int_ind = int_ind + 1
             End If
 
-            straddr = straddr & ":0000:FEFF:FE00:000" & int_ind
-            intid = "0000:FEFF:FE00:000" & int_ind
+            straddr = straddr & ":0000:FEFF:FE00:" & int_ind.ToString("D4")
+            intid = "0000:FEFF:FE00:" & int_ind.ToString("D4")
             reader.Close()
         ElseIf UBound(entityrec) > 0 And UBound(entityrec) = 7 Then
             intid = "UA"
