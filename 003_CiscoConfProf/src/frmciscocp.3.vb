@@ -75,7 +75,7 @@ Partial Public Class frmciscocp
             Next
         Else
 
-            For looper = 2 To fieldcount Step 2
+            For looper = 2 To fieldcount - 1 Step 2
                 cbocomumember.Items.Add(dr(looper))
             Next
         End If
@@ -673,7 +673,7 @@ Partial Public Class frmciscocp
             Next
         Else
 
-            For cnt = 2 To fieldcount Step 2
+            For cnt = 2 To fieldcount - 1 Step 2
                 cmd = New OleDbCommand("select * from " & rvblestble & "", con)
                 dr = cmd.ExecuteReader
                 dr.Read()
