@@ -243,10 +243,13 @@ Partial Public Class frmaddaclruleentry
             swcmask = "255.255.255.255"
             daddr = strsplitd(6)
             dwcmask = "0.0.0.0"
-            doptr = strsplitd(7)
-            ' Tokens 7 and 8 are read without a length check, and the port is converted to
+            doptr = "UA"
+            ' Tokens 7 and 8 are read only when nine tokens exist, and the port is converted to
             ' Integer.
-            dportno = strsplitd(8)
+            If UBound(strsplitd) > 7 Then
+                doptr = strsplitd(7)
+                dportno = strsplitd(8)
+            End If
 
             Dim extacc As New OleDb.OleDbCommand("delete from Ext_Aclist where acl_num=" & acl_num & " and acl_pmt=" & acl_pmt & " and acl_deny=" & acl_deny & " and prot_type=? and saddr=? and swcmask=? and daddr=? and dwcmask=? and doptr=? and dportno=" & dportno & " and ref_device=" & dev_num & "", con)
             extacc.Parameters.AddWithValue("@prot_type", prot_type)
