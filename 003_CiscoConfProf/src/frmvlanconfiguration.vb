@@ -314,7 +314,7 @@ ifsuccnum:
         odracvlaninfo.Close()
         If blnvlandetexists = True Then
             'Delete if record is there already
-            ocmdvlaninfo = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & intvlannum, con)
+            ocmdvlaninfo = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & intvlannum & " and ref_dev=" & functoret_devindex(), con)
             ocmdvlaninfo.ExecuteNonQuery()
         End If
 
