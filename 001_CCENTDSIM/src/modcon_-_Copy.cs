@@ -55,15 +55,13 @@ namespace CCENTDSIM {
                 if (Operators.CompareString(strntpserv_ip, "", false) != 0 && Operators.CompareString(strntpserv_ip, "UA", false) != 0) {
                     ping_success = route_ping(strntpserv_ip);
                     if (ping_success) {
-                        // The legend text is appended after each printed peer, so it appears once
-                        // per reachable server, not once per table. The reference clock is padded
-                        // to 18 characters and the stratum to 5.
-                        buffer2 = buffer2 + "*~" + strntpserv_ip + Strings.Space(checked(20 - intlen)) + strnxtout + Strings.Space(checked(18 - Strings.Len(strnxtout))) + Conversions.ToString(stratum_num) + Strings.Space(checked(5 - Strings.Len(Conversions.ToString(stratum_num)))) + "-     -     -      -      -       -\r\n* master (synced)   # master (unsynced)";
+                        // The reference clock is padded to 18 characters and the stratum to 5.
+                        buffer2 = buffer2 + "*~" + strntpserv_ip + Strings.Space(checked(20 - intlen)) + strnxtout + Strings.Space(checked(18 - Strings.Len(strnxtout))) + Conversions.ToString(stratum_num) + Strings.Space(checked(5 - Strings.Len(Conversions.ToString(stratum_num)))) + "-     -     -      -      -       -\r\n";
                     }
                 }
             }
             dr.Close();
-            buffer1 = strheader + buffer2 + "\r\n";
+            buffer1 = strheader + buffer2 + (buffer2 != "" ? "* master (synced)   # master (unsynced)" : "") + "\r\n";
 
         }
         /// <summary>
