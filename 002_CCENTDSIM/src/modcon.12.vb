@@ -141,7 +141,7 @@ Partial Module modcon
                 objdtrdr = objdbcmd.ExecuteReader
                 Do While objdtrdr.Read
                     If value(1) <> "" Then
-                        If StrComp(objdtrdr(1), interface_type, vbTextCompare) = 0 And (value(1) >= 1 And value(1) <= 429497293) Then
+                        If StrComp(objdtrdr(1), interface_type, vbTextCompare) = 0 AndAlso condtocheck_numeric(value(1)) AndAlso (value(1) >= 1 And value(1) <= 429497293) Then
                             result = True
                             int_num = value(0)
                             subint_num = value(1)
