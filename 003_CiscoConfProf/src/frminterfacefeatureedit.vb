@@ -742,6 +742,8 @@ Public Class frminterfacefeatureedit
                             validateipaddandmask = False
                             Exit For
                         End If
+                    Else
+                        Exit For
                     End If
                 Next
             End If

@@ -277,6 +277,8 @@ Public Class frmipv6configuration
                                         stripv6 = stripv6 & strtemp1 & ":"
                                     End If
                                 Next
+                            Else
+                                blnstr = False
                             End If
                         ElseIf UBound(arrstr2) = 0 Then
                             intlength1 = Len(stripv6_1)

@@ -241,7 +241,7 @@ Public Class frmtestconnectivity
                     If UBound(strarray) > 0 And UBound(strarray) = 7 Then
                         intsqbracket = Len(strarray(0))
                         str1 = Strings.Left(strarray(0), 1)
-                        retval = str1 Like "[2-9 a-e A-E]"
+                        retval = (str1 Like "[2-9 a-e A-E]") And intsqbracket = 4
                         If retval = True And intsqbracket = 4 Then
                             For incr = 0 To UBound(strarray)
                                 strv11 = strarray(incr)
@@ -257,6 +257,9 @@ Public Class frmtestconnectivity
                                             Exit For
                                         End If
                                     Next
+                                    If retval = False Then
+                                        Exit For
+                                    End If
                                 Else
                                     retval = False
                                     Exit For
