@@ -330,15 +330,15 @@ namespace CCENTDSIM
 											}
 											else if (Operators.CompareString(strrefip, "", false) != 0 & Operators.CompareString(strrefip, "UA", false) != 0 & Operators.CompareString(strpeerrefip, "", false) != 0 & Operators.CompareString(strpeerrefip, "UA", false) != 0)
 											{
-												// The IPs are compared as strings rather than
-												// numerically. If the strings are equal, neither
+												// The IPs are compared octet by octet, as
+												// numbers. If the addresses are equal, neither
 												// branch runs and result stays null.
-												if (strrefip.CompareTo(strpeerrefip) == 1)
+												if (string.CompareOrdinal(functo_convert_hexadecimalto_binary(strrefip), functo_convert_hexadecimalto_binary(strpeerrefip)) > 0)
 												{
 													strdevname = modcon.functoret_devnamefrom_routerdevtable(tmpdevno);
 													result = strdevname;
 												}
-												else if (strrefip.CompareTo(strpeerrefip) == -1)
+												else if (string.CompareOrdinal(functo_convert_hexadecimalto_binary(strrefip), functo_convert_hexadecimalto_binary(strpeerrefip)) < 0)
 												{
 													strdevname = modcon.functoret_devnamefrom_routerdevtable(peerdevno);
 													result = strdevname;
