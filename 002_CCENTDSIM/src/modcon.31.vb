@@ -329,11 +329,13 @@ Partial Module modcon
                 End If
 
                 ipv6_entaddr = CStr(reader.Item(3))
-                ipv6_det = Split(ipv6_entaddr, ":")
                 ' This keeps group 0 and groups 4 to 7, so link_localaddr needs eight
                 ' colon-separated groups. For example, FE80:0:0:0:20C:29FF:FE12:3456 becomes
-                ' FE80::20C:29FF:FE12:3456. A "UA" value here fails the indexing.
-                ipv6_entaddr = ipv6_det(0) & "::" & ipv6_det(4) & ":" & ipv6_det(5) & ":" & ipv6_det(6) & ":" & ipv6_det(7)
+                ' FE80::20C:29FF:FE12:3456. An unassigned link_localaddr is shown as "UA".
+                If ipv6_entaddr <> "UA" Then
+                    ipv6_det = Split(ipv6_entaddr, ":")
+                    ipv6_entaddr = ipv6_det(0) & "::" & ipv6_det(4) & ":" & ipv6_det(5) & ":" & ipv6_det(6) & ":" & ipv6_det(7)
+                End If
 
                 ipv6_enab = "up"
                 ipv6_linadd = int_addname & " is " & ipv6_enab & "," & " line protocol is " & ipv6_enab & vbNewLine & ipv6_desc & "," & " link local address is " & ipv6_entaddr & vbNewLine & "Global unicast address(es): " & reader.Item(0) & "," & vbNewLine & "Subnet is " & ipv6_op & vbNewLine & ipv6_det_adm & vbNewLine & "! Lines omitted for brevity"
