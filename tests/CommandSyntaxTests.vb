@@ -170,6 +170,10 @@ Public Class CommandSyntaxTests
         Assert.Equal("(config-subif)#", prompt)
         Lines("exit", "interface loopback 0", "ip address 1.1.1.1 255.255.255.255")
         Assert.Equal("1.1.1.1", IntDet("ip_address", "loopback0"))
+        ' A subinterface number that is not a number is refused.
+        Lines("exit")
+        Typed("interface fastethernet 0/0.x")
+        Assert.Equal("(config)#", prompt)
     End Sub
 
     ' 6 Switch ports: mode, access VLAN, port security, duplex and speed, ranges, static MAC entries.
@@ -192,6 +196,9 @@ Public Class CommandSyntaxTests
         Assert.Equal("0/2", Sql("SELECT ports FROM mac_addr"))
         Lines("end", "show port-security interface fastethernet 0/1")
         Assert.Matches("Port Security +: Enabled\r\n(.*\r\n)*Violation Mode +: restrict\r\n(.*\r\n)*Maximum MAC Addresses +: 2\r\n", buffer1)
+        ' A second port's options leave the first port's row as it was.
+        Lines("configure terminal", "interface fa0/2", "switchport port-security", "switchport port-security violation protect")
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM port_security WHERE violation_mode = 'restrict'")))
     End Sub
 
     ' 7 VLANs in vlan database and in configuration mode, VTP.
@@ -210,6 +217,10 @@ Public Class CommandSyntaxTests
         Assert.Contains("SALES", buffer1)
         Lines("show vtp status")
         Assert.Contains("LAB", buffer1)
+        ' Removing a VLAN on this switch leaves the same number on another device (ref_dev 999).
+        Sql("INSERT INTO vlan_info (vlan_num, vlan_name, ref_dev) VALUES (40, 'X', 999), (50, 'Y', 999)")
+        Lines("configure terminal", "vlan 40", "exit", "no vlan 40", "end", "vlan database", "vlan 50", "no vlan 50", "exit")
+        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM vlan_info WHERE ref_dev = 999")))
     End Sub
 
     ' 8 Spanning tree of VLAN 1 and of a port.
@@ -233,11 +244,16 @@ Public Class CommandSyntaxTests
               "ip route 192.168.5.0 255.255.255.0 10.0.0.2", "do show ip route")
         Assert.Equal("192.168.5.0", Sql("SELECT dest_ipadd FROM staticroutedet"))
         Assert.Contains("Gateway of last resort is 10.0.0.2 to network 192.168.5.0", buffer1)
+        Lines("no banner motd")
+        Assert.Equal(1L, Rows("staticroutedet"))
         Lines("no ip route 192.168.5.0 255.255.255.0 10.0.0.2")
         Assert.Equal(0L, Rows("staticroutedet"))
         Lines("router rip", "version 2", "network 10.0.0.0", "network 192.168.1.0", "redistribute static metric 2", "end")
         Assert.Equal("r", RouteIp("nw_protocol", "WAN Slot 0/Serial0"))
         Assert.Equal(1L, Rows("redist_tbl"))
+        Lines("show ip route")
+        Assert.Contains("C    192.168.1.0 is directly connected, FastEthernet0/0", buffer1)
+        Assert.Contains("10.0.0.0 is directly connected, Serial0/0", buffer1)
         ' R2, across the serial line, learns R1's LAN from RIP.
         Console("R2")
         Lines("enable", "configure terminal", "interface serial 0/0", "no shutdown", "exit", "router rip", "network 10.0.0.0", "end",
@@ -311,6 +327,10 @@ Public Class CommandSyntaxTests
         Lines("access-list 101 permit tcp any any eq telnet", "access-list 101 deny ip host 192.168.1.10 192.168.2.0 0.0.0.255",
               "access-list 101 permit tcp 192.168.1.0 0.0.0.255 any eq 80")
         Assert.Equal(3L, Rows("Ext_Aclist"))
+        Lines("access-list 102 permit ip any host 192.168.2.5", "access-list 102 permit ip host 192.168.1.10 host 192.168.2.5",
+              "access-list 102 permit tcp 192.168.1.0 0.0.0.255 192.168.2.0 0.0.0.255 eq 80")
+        Assert.Equal("192.168.2.5", Sql("SELECT daddr FROM Ext_Aclist WHERE acl_num = 102 AND saddr = '192.168.1.10'"))
+        Assert.Equal(80, Sql("SELECT dportno FROM Ext_Aclist WHERE acl_num = 102 AND prot_type = 'tcp'"))
         Lines("ip access-list extended A1", "permit ip any any", "exit")
         Assert.Equal("A1", Sql("SELECT acl_name FROM Namd_Aclist"))
         Assert.Equal(1L, Rows("Namd_Aclist_Det"))
@@ -369,6 +389,8 @@ Public Class CommandSyntaxTests
         Console("R1")
         Lines("enable", "configure terminal", "ipv6 unicast-routing", "interface fa0/0", "ipv6 address 2001:db8::1/64",
               "ipv6 enable", "ipv6 rip R1 enable", "ipv6 ospf 1 area 0", "ipv6 eigrp 10", "exit")
+        Typed("ipv6 route")
+        Assert.True(cmdfnd And incompcmd And Not ambcmd, "ipv6 route")
         Assert.Equal("enable", Variable("unicast_routing"))
         Assert.Equal("2001:0db8:0000:0000:0000:0000:0000:0001", Sql("SELECT ip_fulladd FROM IPV_Info INNER JOIN " & rdevtble & " ON dev_no = ref WHERE dev_name = ? AND int_name = 'FastEthernet0/0'", deviceused))
         Lines("ipv6 router rip R1", "maximum-paths 4", "timers 10 30 30 60", "exit", "ipv6 router ospf 1", "router-id 1.1.1.1",
@@ -412,7 +434,10 @@ Public Class CommandSyntaxTests
               "crypto map MAP1 10 ipsec-isakmp", "set peer 10.0.0.2", "set transform-set TS", "match address 101", "end")
         Assert.Equal("aes", Sql("SELECT crypto_encryption FROM tbl_vpninfo"))
         Assert.Equal("10.0.0.2", Sql("SELECT peer_add FROM tbl_vpncryptomap_info WHERE map_name = 'MAP1'"))
-        Lines("show crypto map", "show standby brief", "show tacacs")
+        Lines("show crypto map", "show standby brief")
+        ' Alone in group 1 and not set to preempt: no P flag, and the state is Active.
+        Assert.Contains("1   110     Active     Local", buffer1)
+        Lines("show tacacs")
     End Sub
 
     ' 27, 28, 29, 30, 31 Host names, password rules, syslog, NTP, clearing the ARP cache and debug.
