@@ -40,7 +40,7 @@ Partial Module modcon
                     tmpstring2 = tmpdesnetport(tmpint1)
                     tmpuint1 = functo_retportpriority(tmprootswitch, tmpstring2)
                     tmpint6 = CInt(CStr(tmpuint1))
-                    tmpint6 = Len(CStr(tmpuint1))
+                    tmpint6 = Len(CStr(tmpint6))
                     tmpstring1 = tmpstring2 & Space(2) & "Desg    FWD   19    " & tmpuint1 & Space(10 - tmpint6) & "P2p"
                     buffer1 = buffer1 & vbNewLine & tmpstring1 & vbNewLine
                 Next

@@ -476,8 +476,6 @@ Partial Module modcon
         Dim bintrip, binsubnet As String
         Dim strstdesip As String
         Dim check4ipsubnet As Integer
-        Dim strsubmask As String
-        strsubmask = "64"
 
         bintrip = converttobinary(des_ip)
         rtwmask = stdesmask

@@ -636,7 +636,6 @@ Partial Module modcon
 
         Dim str2, strActiveVirtMacAddress, strLocalVirtMacAddress, str7, str6, str5 As String
         Dim str1 As String = ""
-        Dim str3 As String = ""
         Dim str4 As String = ""
         Dim strhsrppri As String
         Dim strvirtualipaddress As String
@@ -669,14 +668,6 @@ Partial Module modcon
 
                 'fetch preemption
                 hsrppreempt = dr(4)
-
-                If hsrppreempt = True Then
-                    str3 = "Active"
-
-                ElseIf hsrppreempt = False Then
-
-                    str3 = "Standby"
-                End If
 
 
                 'fetch grp no
