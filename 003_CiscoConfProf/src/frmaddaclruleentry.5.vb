@@ -23,7 +23,7 @@ Partial Public Class frmaddaclruleentry
         End If
 
         ' This test comes first, so with all four groups shown, the "Any IP Address" text and the
-        ' port boxes are never looked at.
+        ' source port boxes are never looked at; a destination port is added in this branch.
         If grpsourceipadd.Visible = True And grpdestipadd.Visible = True And grpswmask.Visible = True And grpdwmask.Visible = True Then
             strsipadd = txtsipadd1.Text + "." + txtsipadd2.Text + "." + txtsipadd3.Text + "." + txtsipadd4.Text
             strswmask = txtswmask1.Text + "." + txtswmask2.Text + "." + txtswmask3.Text + "." + txtswmask4.Text
@@ -31,11 +31,14 @@ Partial Public Class frmaddaclruleentry
             strdwmask = txtdwmask1.Text + "." + txtdwmask2.Text + "." + txtdwmask3.Text + "." + txtdwmask4.Text
 
             strcmdtoexe = straclmain + strsipadd + " " + strswmask + " " + strdipadd + " " + strdwmask
+            If cbodestportnum.Text <> "" And cbodestporttype.Text <> "" Then
+                strcmdtoexe = strcmdtoexe + " " + fetch_destination_operator() + " " + cbodestporttype.Text
+            End If
         ElseIf cbosourcetype.Text = "Any IP Address" And cbodesttype.Text = "Any IP Address" Then
             strcmdtoexe = straclmain + "any any"
         ElseIf grpsourceipadd.Visible = True And grpswmask.Visible = False And cbodesttype.Text = "Any IP Address" And cbosourceportnum.Text = "" And cbosourceporttype.Text = "" And cbodestportnum.Text = "" And cbodestporttype.Text = "" Then
             strsipadd = txtsipadd1.Text + "." + txtsipadd2.Text + "." + txtsipadd3.Text + "." + txtsipadd4.Text
-            strcmdtoexe = straclmain + strsipadd + " " + "any"
+            strcmdtoexe = straclmain + "host" + " " + strsipadd + " " + "any"
         ElseIf grpsourceipadd.Visible = True And grpswmask.Visible = False And cbodesttype.Text = "Any IP Address" And cbosourceportnum.Text <> "" And cbosourceporttype.Text <> "" And cbodestportnum.Text = "" And cbodestporttype.Text = "" Then
             strsourceprottype = fetch_source_operator()
 
