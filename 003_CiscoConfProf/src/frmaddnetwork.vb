@@ -30,6 +30,7 @@ Public Class frmaddnetwork
         Dim strnetadd As String = ""
         Dim strwildmask As String = ""
         Dim strcmdtyped As String
+        gblnlabsuccess = False
         If txtipadd1.Text = "" Then
             txtipadd1.Focus()
             MsgBox("invalid network address,please check", MsgBoxStyle.OkOnly, "CYDEVEX")
@@ -144,8 +145,7 @@ Public Class frmaddnetwork
         End If
 
         ' This text is built separately from the commands issued above. RIP and EIGRP add "no
-        ' auto-summary", which was never checked. BGP has no branch, so strcmddeldet keeps its
-        ' earlier value.
+        ' auto-summary", which was never checked. BGP gets only the router and network lines.
         If strprotsel = "RIP" Then
             If intversno = 2 Then
                 strcmddeldet = "router rip" & vbCrLf & "version 2" & vbCrLf & "no auto-summary" & vbCrLf & "network " & strnetadd
@@ -161,13 +161,15 @@ Public Class frmaddnetwork
             strcmddeldet = "router eigrp " & intversno & vbCrLf & "no auto-summary" & vbCrLf & "network " & strnetadd
         ElseIf strprotsel = "OSPF" Then
             strcmddeldet = "router ospf " & intversno & vbCrLf & "network " & strnetadd & " " & strwildmask & " area " & txtospfarea.Text
+        ElseIf strprotsel = "BGP" Then
+            strcmddeldet = "router bgp " & intversno & vbCrLf & "network " & strnetadd
         End If
         Me.Close()
     End Sub
     ''' <summary>
     ''' Marks the matching expected answer as done for this lab and device. If every answer for the
-    ''' device is then done, it records the lab as completed. gblnlabsuccess is reset first, so it
-    ''' is True afterwards only if this call completed the lab.
+    ''' device is then done, it records the lab as completed. gblnlabsuccess is reset once per OK
+    ''' click, so it is True afterwards if any call in that click completed the lab.
     ''' </summary>
     Private Sub checkfor_userans(ByVal strcmdtyped As String)
         Dim cmd As OleDbCommand
@@ -175,7 +177,6 @@ Public Class frmaddnetwork
         Dim dr As OleDbDataReader
         Dim strdevname As String
         Dim strcorans As String
-        gblnlabsuccess = False
         cmd = New OleDbCommand("select * from LabGUI_CorAnswers where labind=" & gintlabind & " and devname=?", con)
         ' Concatenating with "" turns a Nothing device name into "", so the parameter is never
         ' null.
