@@ -123,6 +123,7 @@ Public Class frmbgpaddneighbor
     ''' </summary>
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
         Dim tmpuservalue, tmpneighboraddress As String
+        gblnlabsuccess = False
         tmpneighboraddress = ""
         ' The address is built as soon as any octet is filled, so empty octets yield text such as
         ' "10..1.". CheckValidate then judges that text.
@@ -319,15 +320,14 @@ Public Class frmbgpaddneighbor
     End Sub
     ''' <summary>
     ''' Marks every answer row for this lab and device whose stored command equals the key, ignoring
-    ''' case. gblnlabsuccess is reset first, so it is True afterwards only if this call completed
-    ''' the lab.
+    ''' case. gblnlabsuccess is reset once per OK click, so it is True afterwards if any call in that
+    ''' click completed the lab.
     ''' </summary>
     Private Sub checkfor_userans(ByVal tmpuservalue As String)
         Dim tmpcmd As OleDbCommand
         Dim tmprd As OleDbDataReader
 
         Dim strqry As String
-        gblnlabsuccess = False
 
         tmpcmd = New OleDbCommand("select * from LabGUI_CorAnswers where labind=? and devname=?", con)
         tmpcmd.Parameters.AddWithValue("@labind", gintlabind)
@@ -491,7 +491,7 @@ Public Class frmbgpaddneighbor
 
         ' The upper bound is 2^32 - 1. Double keeps values above the Int32 range comparable
         ' without overflow.
-        If CDbl(cmndvalue) >= 0 And CDbl(cmndvalue) <= 4294967295 Then
+        If IsNumeric(cmndvalue) AndAlso (CDbl(cmndvalue) >= 0 And CDbl(cmndvalue) <= 4294967295) Then
             blnret = True
         End If
         Return blnret
@@ -500,7 +500,7 @@ Public Class frmbgpaddneighbor
     Private Function check_bgplocalpreference(ByVal cmndvalue As String) As Boolean
         Dim blnret As Boolean
         blnret = False
-        If CDbl(cmndvalue) >= 0 And CDbl(cmndvalue) <= 4294967295 Then
+        If IsNumeric(cmndvalue) AndAlso (CDbl(cmndvalue) >= 0 And CDbl(cmndvalue) <= 4294967295) Then
             blnret = True
         End If
         Return blnret
@@ -510,7 +510,7 @@ Public Class frmbgpaddneighbor
         Dim blnret As Boolean
         blnret = False
         ' Weight is accepted from 0 to 65535.
-        If CDbl(cmndvalue) >= 0 And CDbl(cmndvalue) <= 65535 Then
+        If IsNumeric(cmndvalue) AndAlso (CDbl(cmndvalue) >= 0 And CDbl(cmndvalue) <= 65535) Then
             blnret = True
         End If
         Return blnret
@@ -520,7 +520,7 @@ Public Class frmbgpaddneighbor
         Dim blnret As Boolean
         blnret = False
         ' Remote AS is accepted from 1 to 64511. Zero and values from 64512 up are rejected.
-        If CDbl(cmndvalue) >= 1 And CDbl(cmndvalue) <= 64511 Then
+        If IsNumeric(cmndvalue) AndAlso (CDbl(cmndvalue) >= 1 And CDbl(cmndvalue) <= 64511) Then
             blnret = True
         End If
         Return blnret
