@@ -370,7 +370,7 @@ Partial Public Class frmciscocp
     End Sub
     Private Sub bgptableinfo_fromfile(ByVal fname As String)
         Dim cmd As OleDbCommand
-        Dim readerport As OleDbDataReader
+        Dim readerport As OleDbDataReader = Nothing
         Dim int_pos, cntr As Integer
         Dim indarr() As String
         Dim jcntr, intcur As Integer
@@ -383,6 +383,7 @@ Partial Public Class frmciscocp
         If File.Exists(fname) Then
             Dim reader As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim writer As New StreamReader(reader)
+            Try
 
 
             Do While writer.Peek() <> -1
@@ -417,10 +418,12 @@ Partial Public Class frmciscocp
                 readstr = writer.ReadLine()
                 readstr = Trim(readstr)
                 'Checking for the start of SWITCH MAC ADDR Info in the file
-                If readstr = "<switchmacaddress>" And Trim(devval) <> "" Then
-                    devval = Strings.Left(devval, Len(devval) - 1)
-                    cmd = New OleDbCommand("insert into " & bgpiptbl & "(" & fieldnames & ") values(" & devval & ")", con)
-                    cmd.ExecuteNonQuery()
+                If readstr = "<switchmacaddress>" Then
+                    If Trim(devval) <> "" Then
+                        devval = Strings.Left(devval, Len(devval) - 1)
+                        cmd = New OleDbCommand("insert into " & bgpiptbl & "(" & fieldnames & ") values(" & devval & ")", con)
+                        cmd.ExecuteNonQuery()
+                    End If
                     devval = ""
                     intcur = 0
                     Exit Do
@@ -474,7 +477,10 @@ Partial Public Class frmciscocp
 
                 End If
             Loop
-            writer.Close()
+            Finally
+                If readerport IsNot Nothing Then readerport.Close()
+                writer.Close()
+            End Try
         End If
 
         procto_addnexthopdet()
