@@ -26,6 +26,7 @@ Partial Public Class frmciscocp
        If File.Exists(fname) Then
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -89,7 +90,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
@@ -110,6 +113,7 @@ Partial Public Class frmciscocp
        If File.Exists(fname) Then
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -156,7 +160,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
@@ -175,6 +181,7 @@ Partial Public Class frmciscocp
            Dim t_line As String
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -260,7 +267,9 @@ Partial Public Class frmciscocp
                End If
            Loop
            dr.Close()
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
 #End Region
@@ -280,6 +289,7 @@ Partial Public Class frmciscocp
            Dim t_line As String
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -353,7 +363,9 @@ Partial Public Class frmciscocp
                End If
            Loop
            dr.Close()
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
@@ -370,6 +382,7 @@ Partial Public Class frmciscocp
            Dim t_line As String
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -387,6 +400,7 @@ Partial Public Class frmciscocp
            ' throws.
            cmd = New OleDbCommand("ALTER TABLE " & tbl_nat_inout & " ADD COLUMN rec_index NUMBER ", con)
            i = cmd.ExecuteNonQuery
+           Try
            pos = pos + 1
            ' A blank row numbered pos is created before any values are read. Every EOR creates
            ' the next one.
@@ -427,12 +441,22 @@ Partial Public Class frmciscocp
                    End If
                End If
            Loop
+           Catch
+               If dr IsNot Nothing Then dr.Close()
+               cmd = New OleDbCommand("DELETE * from " & tbl_nat_inout & " where rec_index IS NOT NULL", con)
+               i = cmd.ExecuteNonQuery
+               cmd = New OleDbCommand("ALTER TABLE " & tbl_nat_inout & " DROP COLUMN rec_index ", con)
+               i = cmd.ExecuteNonQuery
+               Throw
+           End Try
            ' The last record's EOR has already inserted one more blank row, numbered pos, and the
            ' delete below removes it. Example: three records, each ending in EOR, create rows 1
            ' to 4, and row 4 is removed. If the last record has no EOR, its own filled row is the
            ' one deleted.
            dr.Close()
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
            'end of insert on nat mapping
            cmd = New OleDbCommand("DELETE * from " & tbl_nat_inout & " where rec_index = " & pos, con)
            i = cmd.ExecuteNonQuery
@@ -458,6 +482,7 @@ Partial Public Class frmciscocp
 
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -505,7 +530,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
@@ -525,6 +552,7 @@ Partial Public Class frmciscocp
        If File.Exists(fname) Then
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -571,7 +599,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
@@ -591,6 +621,7 @@ Partial Public Class frmciscocp
        If File.Exists(fname) Then
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -637,7 +668,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
@@ -657,6 +690,7 @@ Partial Public Class frmciscocp
        If File.Exists(fname) Then
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -703,7 +737,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
 #End Region
@@ -725,6 +761,7 @@ Partial Public Class frmciscocp
        If File.Exists(fname) Then
            Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
            Dim sr As New StreamReader(fs)
+           Try
            ' Read lines from the file until the end of 
            ' the file is reached.
            Do While sr.Peek() <> -1
@@ -771,7 +808,9 @@ Partial Public Class frmciscocp
                    j += 1
                End If
            Loop
-           sr.Close()
+           Finally
+               sr.Close()
+           End Try
        End If
    End Sub
    ''' <summary>
