@@ -284,6 +284,9 @@ Partial Public Class frmciscocp
                 If checkfor_labcompletion() = True Then
                     If gintlabcomplete = 1 Then
                         ProgressBar1.Value = ProgressBar1.Maximum
+                        For l As Integer = 0 To UBound(txtincsteps) - 1 Step 1
+                            txtincsteps(l).Width = 5
+                        Next
                         procto_increment_labprogresstext_forlabsuccess()
                         gblnlabsuccess = False
                         save_labcompleted()
