@@ -37,8 +37,7 @@ Public Class frmdeliverconftorouter
 
         Select Case e.CloseReason
             Case CloseReason.UserClosing
-                Me.Dispose()
-                Me.Dispose(False)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Dispose))
             Case Else
 
         End Select
