@@ -19,7 +19,7 @@ Public Class frmdeviceinformation
         For Each rows As DataRow In sources.Rows
             For Each column As DataColumn In sources.Columns
                 If StrComp(column.ColumnName, deviceused, vbTextCompare) = 0 Then
-                    fetch_devicehostname = rows(column)
+                    fetch_devicehostname = If(IsDBNull(rows(column)), "", rows(column))
                     Exit For
                 End If
             Next
@@ -42,14 +42,15 @@ Public Class frmdeviceinformation
         ' con must already be open here, because ExecuteReader does not open it as Fill does
         ' above.
         sdr_devplatform = cmd.ExecuteReader()
+        Try
+            If sdr_devplatform.HasRows Then
+                sdr_devplatform.Read()
+                devplatform = If(IsDBNull(sdr_devplatform(0)), "", sdr_devplatform(0))
 
-        If sdr_devplatform.HasRows Then
-            sdr_devplatform.Read()
-            devplatform = sdr_devplatform(0)
-
-        End If
-
-        sdr_devplatform.Close()
+            End If
+        Finally
+            sdr_devplatform.Close()
+        End Try
         Return devplatform
     End Function
 
