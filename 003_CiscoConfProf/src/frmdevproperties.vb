@@ -148,7 +148,7 @@ Public Class frmdevproperties
         End If
     End Sub
     ''' <summary>
-    ''' Reads query_rec as it stands at the call, not cmndvalue. Words from the third on are
+    ''' Reads cmndvalue placed after "banner motd ". Words from the third on are
     ''' rejoined as the banner, and its first character is taken as the delimiter. True means that
     ''' character appears again later. For "banner motd #Hi#" the delimiter is "#", the rest is
     ''' "Hi#", and "#" is found at 3, so the result is True.
@@ -165,7 +165,7 @@ Public Class frmdevproperties
         tmpeachword = ""
         tebannertext = ""
         tmplen = Len(cmndvalue)
-        tmparraytxt = Split(query_rec, " ")
+        tmparraytxt = Split("banner motd " & cmndvalue, " ")
         ' Fewer than three words leaves tmpeachword empty, so tmppos stays 0 and the result is
         ' False.
         If UBound(tmparraytxt) > 0 Then
@@ -244,7 +244,7 @@ Public Class frmdevproperties
         '****************************This is a eventhandler to save the commands for secret password setup********************************
         ifacetype = "nill"
         prompt = "(config)#"
-        ' All checks sit under the non-empty username test. User names and passwords go through
+        ' An empty username is refused. User names and passwords go through
         ' the hostname rule of 1 to 40 letters or digits.
         If txtusername.Text <> "" Then
             If validate_hostname(txtusername.Text) = False Then
@@ -253,8 +253,8 @@ Public Class frmdevproperties
                 txtusername.Focus()
                 Exit Sub
             Else
-                ' An empty new password is refused here only when the stored password reads
-                ' "nill".
+                ' An empty new password is refused: with "Please enter the password" when the stored
+                ' password reads "nill", else as an invalid password.
                 If txtnewpassword.Text = "" And lblpassword.Text = "nill" Then
                     MsgBox("Please enter the password", 0, "CYDEVEX")
                     txtnewpassword.Focus()
@@ -263,6 +263,7 @@ Public Class frmdevproperties
                     MsgBox("Enter valid password")
                     txtnewpassword.Text = ""
                     txtnewpassword.Focus()
+                    Exit Sub
                 End If
 
                 If txtnewpassword.Text <> "" And txtconfirmpassword.Text = "" Then
@@ -281,6 +282,10 @@ Public Class frmdevproperties
                     Exit Sub
                 End If
             End If
+        Else
+            MsgBox("Enter the username", 0, "CYDEVEX")
+            txtusername.Focus()
+            Exit Sub
         End If
 
         ' Two commands are sent. User "lab1" at level "15" with password "pw1" gives "username
@@ -439,6 +444,7 @@ Public Class frmdevproperties
             checkfor_useranswers1(tmpipcefval)
         End If
         If chkenmplsprot.Checked Then
+            prompt = "(config)#"
             query_rec = "mpls label protocol LDP"
             multicmdlevelcheck2()
             Dim tmpprotval As String
@@ -540,6 +546,7 @@ Public Class frmdevproperties
             multicmdlevelcheck2()
         End If
         If chkenmplsprot.Checked Then
+            prompt = "(config)#"
             query_rec = "mpls label protocol LDP"
             multicmdlevelcheck2()
         End If
@@ -606,8 +613,8 @@ Public Class frmdevproperties
                 txtbanner.Focus()
                 Exit Sub
             Else
-                ' The banner is sent as typed here, without the "#" wrapping that Save applies.
-                query_rec = "banner motd " & txtbanner.Text
+                ' The banner gets the same "#" wrapping that Save applies when no closing delimiter is found.
+                query_rec = "banner motd " & If(condfor_bannercommand(txtbanner.Text), txtbanner.Text, "#" & txtbanner.Text & "#")
                 multicmdlevelcheck2()
             End If
         End If
