@@ -195,14 +195,14 @@ Public Class frmdhcpbindings
         rs = cmd.ExecuteReader()
         If rs.HasRows Then
             rs.Read()
-            ' The values are written to row 0. Column 14 of dhcp_info_tbl fills the IP Address
+            ' The values are written to the newly added row. Column 14 of dhcp_info_tbl fills the IP Address
             ' cell and column 13 fills the Mac Address cell.
-            dgclientip.Rows.Add()
+            Dim rowidx As Integer = dgclientip.Rows.Add()
             Dim hostname As String
             hostname = fetchhostname(valref)
-            dgclientip.Rows(0).Cells(0).Value = hostname
-            dgclientip.Rows(0).Cells(1).Value = rs.Item(14)
-            dgclientip.Rows(0).Cells(2).Value = rs.Item(13)
+            dgclientip.Rows(rowidx).Cells(0).Value = hostname
+            dgclientip.Rows(rowidx).Cells(1).Value = rs.Item(14)
+            dgclientip.Rows(rowidx).Cells(2).Value = rs.Item(13)
         End If
         rs.Close()
     End Sub
