@@ -108,8 +108,19 @@ Public Class frmdhcppools
     End Sub
 
     Private Sub butdelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butdelete.Click
-        Dim cmd As New OleDb.OleDbCommand("delete * from dhcp_info_tbl", con)
+        Dim rid_EIGRP As Integer
+        Dim cmd As New OleDb.OleDbCommand("SELECT * from " & rdevtble & " where dev_name = ? ", con)
+        cmd.Parameters.AddWithValue("@dev_name", deviceused)
+        Dim dr As OleDb.OleDbDataReader = cmd.ExecuteReader
+        If dr.HasRows Then
+            dr.Read()
+            rid_EIGRP = dr(0)
+        End If
+        dr.Close()
+
+        cmd = New OleDb.OleDbCommand("delete * from dhcp_info_tbl where ref=" & rid_EIGRP & " and next_hop_dev<>'UA'", con)
         cmd.ExecuteNonQuery()
+        fetch_dhcp_details()
 
     End Sub
 
