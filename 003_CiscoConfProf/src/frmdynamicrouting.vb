@@ -49,8 +49,6 @@ Public Class frmdynamicrouting
     End Sub
 
     Private Sub frmdynamicrouting_Activated(sender As Object, e As EventArgs) Handles Me.Activated
-        Dim ripsumm As String
-        Dim finstring() As String
         ' Activated also fires when focus comes back from the editor, so the buttons and grid are
         ' refreshed on each return.
         If (blnbutendis = False) Then
@@ -58,60 +56,8 @@ Public Class frmdynamicrouting
             butclose.Enabled = True
         End If
 
-        ' strprotsel holds the protocol picked by the last edit click. Only that protocol's
-        ' networks are reloaded here. Every other protocol is shown as "Disabled".
-        If (strprotsel = "RIP") Then
-            ripsumm = fetch_ripprotocolsdet()
-            If (ripsumm <> "") Then
-                dgdynamicrouting.Rows.Clear()
-                dgdynamicrouting.Rows.Add()
-                ' The first line must stay the bare protocol name, because the edit click takes it
-                ' as the selected protocol. The label lines match the value lines in the next cell
-                ' one for one.
-                dgdynamicrouting.Rows(0).Cells(0).Value = "RIP" & vbCrLf & "RIP Version" & vbCrLf & "Network" & vbCrLf & "Passive Interface"
-                dgdynamicrouting.Rows(0).Cells(1).Value = "Enabled" & vbCrLf & versno & vbCrLf & ripsumm & vbCrLf & "None"
-                dgdynamicrouting.Rows(0).Height = dgdynamicrouting.RowTemplate.Height
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(1).Cells(0).Value = "OSPF"
-                dgdynamicrouting.Rows(1).Cells(1).Value = "Disabled"
-            Else
-                dgdynamicrouting.Rows.Clear()
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(0).Cells(0).Value = "RIP"
-                dgdynamicrouting.Rows(0).Cells(1).Value = "Disabled"
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(1).Cells(0).Value = "OSPF"
-                dgdynamicrouting.Rows(1).Cells(1).Value = "Disabled"
-            End If
-        ElseIf (strprotsel = "OSPF") Then
-            ripsumm = fetch_networklist_forospf()
-            If (ripsumm <> "") Then
-                dgdynamicrouting.Rows.Clear()
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(0).Cells(0).Value = "OSPF" & vbCrLf & "Process ID" & vbCrLf & "Network" & vbCrLf & "Passive Interface"
-                dgdynamicrouting.Rows(0).Cells(1).Value = "Enabled" & vbCrLf & versno & vbCrLf & ripsumm & vbCrLf & "None"
-                dgdynamicrouting.Rows(0).Height = dgdynamicrouting.RowTemplate.Height
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(1).Cells(0).Value = "RIP"
-                dgdynamicrouting.Rows(1).Cells(1).Value = "Disabled"
-            Else
-                dgdynamicrouting.Rows.Clear()
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(0).Cells(0).Value = "RIP"
-                dgdynamicrouting.Rows(0).Cells(1).Value = "Disabled"
-                dgdynamicrouting.Rows.Add()
-                dgdynamicrouting.Rows(1).Cells(0).Value = "OSPF"
-                dgdynamicrouting.Rows(1).Cells(1).Value = "Disabled"
-            End If
-        Else
-            dgdynamicrouting.Rows.Clear()
-            dgdynamicrouting.Rows.Add()
-            dgdynamicrouting.Rows(0).Cells(0).Value = "RIP"
-            dgdynamicrouting.Rows(0).Cells(1).Value = "Disabled"
-            dgdynamicrouting.Rows.Add()
-            dgdynamicrouting.Rows(1).Cells(0).Value = "OSPF"
-            dgdynamicrouting.Rows(1).Cells(1).Value = "Disabled"
-        End If
+        ' The grid is rebuilt as Load builds it, with all four protocols.
+        frmdynamicrouting_Load(sender, e)
 
     End Sub
     Private Function fetch_ripprotocolsdet() As String
