@@ -116,7 +116,6 @@ Partial Class frmeditaddresstranslationrule
         'cbointerface
         '
         Me.cbointerface.FormattingEnabled = True
-        Me.cbointerface.Items.AddRange(New Object() {"Address Pool", "Interface"})
         Me.cbointerface.Location = New System.Drawing.Point(157, 84)
         Me.cbointerface.Name = "cbointerface"
         Me.cbointerface.Size = New System.Drawing.Size(146, 24)
