@@ -156,6 +156,11 @@ Public Class frmframerelayconf
                             txtdlcino.Focus()
                             Exit Sub
                         End If
+                    Else
+                        MsgBox("Enter valid DLCI number", MsgBoxStyle.OkOnly, "Frame-Relay Configuration")
+                        txtdlcino.Text = ""
+                        txtdlcino.Focus()
+                        Exit Sub
                     End If
                     query_rec = "frame-relay interface-dlci " & txtdlcino.Text
                     multicmdlevelcheck2()
