@@ -554,17 +554,17 @@ Public Class frminterfacefeatureedit
                     MsgBox("invalid loopback mask address", vbOKOnly, "CYDEVEX")
                     Exit Sub
                 End If
-                ' "interface loopback 0" is sent at "(config)#"; the address then follows at
-                ' "(config-if)#".
-                prompt = "(config)#"
-                query_rec = "interface loopback 0"
-                Call multicmdlevelcheck2()
-                ' The duplicate test runs after the loopback interface command and before its
+                ' The duplicate test runs before the loopback interface command and its
                 ' address command.
                 If check_iprepeatfuncfor_loopbackaddress(loopbackaddstr) Then
                     MsgBox("This loopback address is already assigned to some othe device or interface,choose another address", vbOKOnly, "CYDEVEX")
                     Exit Sub
                 End If
+                ' "interface loopback 0" is sent at "(config)#"; the address then follows at
+                ' "(config-if)#".
+                prompt = "(config)#"
+                query_rec = "interface loopback 0"
+                Call multicmdlevelcheck2()
                 query_rec = "ip address" & " " & loopbackaddstr & " " & loopbacksubmask
                 prompt = "(config-if)#"
                 Call multicmdlevelcheck2()
@@ -773,7 +773,7 @@ Public Class frminterfacefeatureedit
     End Function
 
     ''' <summary>
-    ''' Returns True when the loopback address is taken in one of three places: exactly one IP-table
+    ''' Returns True when the loopback address is taken in one of three places: any IP-table
     ''' row of another device, the first row of the FastEthernet1_ip_address variable under another
     ''' device's column, or any subinterface address.
     ''' </summary>
@@ -824,7 +824,7 @@ Public Class frminterfacefeatureedit
             End If
         End While
         reader.Close()
-        If countval = 1 Or boolldipaddre Or blneipadd Then
+        If countval >= 1 Or boolldipaddre Or blneipadd Then
             Return True
         Else
             Return False
