@@ -394,7 +394,7 @@ Public Class frmintstaticipaddress
             Exit Sub
         End If
         ''Automatic focus the subnetmask default value 255.0.0.0 for the classA ipaddress
-        If txtipadd4.Text <> "" Then
+        If txtipadd4.Text <> "" And txtsubnetmask1.Text = "" And txtsubnetmask2.Text = "" And txtsubnetmask3.Text = "" And txtsubnetmask4.Text = "" Then
 
             Dim str As String = txtipadd1.Text, arrstring() As String
             arrstring = Split(str, ".")
