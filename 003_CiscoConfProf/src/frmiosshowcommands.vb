@@ -251,7 +251,7 @@ Public Class frmiosshowcommands
 
             If cboshowcmd.SelectedItem = "show interfaces serial" Or cboshowcmd.SelectedItem = "show interfaces ethernet" Or _
                 cboshowcmd.SelectedItem = "show frame-relay pvc" Or cboshowcmd.SelectedItem = "show ipv6 interface serial" Or _
-                cboshowcmd.SelectedItem = "show interfaces fastethernet" Or cboshowcmd.SelectedItem = "show ipv6 interface ethernet" Or _
+                (cboshowcmd.SelectedItem = "show interfaces fastethernet" And dev_used_ind = 1) Or cboshowcmd.SelectedItem = "show ipv6 interface ethernet" Or _
                 cboshowcmd.SelectedItem = "show ipv6 interface fastethernet" Then
 
                 ' Only device 1 gets the free-text port box. The switch list uses cbointport
