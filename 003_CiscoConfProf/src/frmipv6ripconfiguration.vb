@@ -237,7 +237,7 @@ Public Class frmipv6ripconfiguration
     Private Function condtochecktimervalue(ByVal cmdval As String) As Boolean
         Dim valid As Boolean = False
         ' Any value below 3600 passes, including 0.
-        If CDbl(cmdval) < 3600 Then
+        If IsNumeric(cmdval) AndAlso CDbl(cmdval) < 3600 Then
             valid = True
         End If
         Return valid
@@ -245,7 +245,7 @@ Public Class frmipv6ripconfiguration
     Private Function condtocheckmaximumpaths(ByVal cmdval As String) As Boolean
         Dim valid As Boolean = False
         ' The accepted range is 1 to 64 inclusive.
-        If (CInt(cmdval) >= 1) And (CInt(cmdval) <= 64) Then
+        If IsNumeric(cmdval) AndAlso (CDbl(cmdval) >= 1 And CDbl(cmdval) <= 64) Then
             valid = True
         End If
         Return valid
