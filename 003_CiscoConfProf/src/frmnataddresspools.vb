@@ -18,7 +18,7 @@ Public Class frmnataddresspools
             End If
             For r = 0 To dgnatpooldet.Rows.Count - 1
                 If dgnatpooldet.Rows(r).Selected = True Then
-                    a = dgnatpooldet.CurrentRow.Index
+                    a = r
                     ln = r
                     pn = dgnatpooldet.Rows(a).Cells(0).Value
                     str5 = dgnatpooldet.Rows(a).Cells(1).Value
@@ -36,7 +36,7 @@ Public Class frmnataddresspools
                     multicmdlevelcheck2()
                     ' Only one row is handled per click, because the loop exits after the first
                     ' selected row.
-                    dgnatpooldet.Rows.Remove(dgnatpooldet.CurrentRow)
+                    dgnatpooldet.Rows.RemoveAt(a)
                     Exit For
                 End If
             Next
