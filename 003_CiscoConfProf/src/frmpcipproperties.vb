@@ -553,6 +553,7 @@ Public Class frmpcipproperties
         ' inserted.
         If pcre.HasRows Then
             Dim updpccmd As OleDbCommand
+            pcre.Close()
             updpccmd = New OleDbCommand("update pcipv4prop set interfacetype=?,ipadd=?,maskadd=?,defgateway=?,macaddr=?,ipautomatic=? where hostname=?", con)
             updpccmd.Parameters.AddWithValue("@interfacetype", inter)
             updpccmd.Parameters.AddWithValue("@ipadd", ipadd)
@@ -564,6 +565,7 @@ Public Class frmpcipproperties
             updpccmd.ExecuteNonQuery()
         Else
             Dim insercmd As OleDbCommand
+            pcre.Close()
             ' The column order here differs from the update above, with hostname fifth instead of
             ' last. Keep each parameter list in step with its own statement.
             insercmd = New OleDbCommand("insert into pcipv4prop(interfacetype,ipadd,maskadd,defgateway,hostname,macaddr,ipautomatic) values(?,?,?,?,?,?,?)", con)
@@ -624,6 +626,7 @@ Public Class frmpcipproperties
         pcre = pcobj.ExecuteReader
         If pcre.HasRows Then
             Dim updpccmd As OleDbCommand
+            pcre.Close()
             ' Only the DNS and interface columns are touched, so a stored IP, mask and gateway
             ' survive a DNS save.
             updpccmd = New OleDbCommand("update pcipv4prop set interfacetype=?,pref_dns=?,alt_dns=?,dnsautomatic=? where hostname=?", con)
@@ -635,6 +638,7 @@ Public Class frmpcipproperties
             updpccmd.ExecuteNonQuery()
         Else
             Dim insercmd As OleDbCommand
+            pcre.Close()
             ' A row created by this path carries no IP columns. They stay unset until the
             ' manual-address save fills them.
             insercmd = New OleDbCommand("insert into pcipv4prop(interfacetype,pref_dns,alt_dns,hostname,dnsautomatic) values(?,?,?,?,?)", con)
@@ -713,11 +717,11 @@ Public Class frmpcipproperties
             ' Columns are read by ordinal: 2 IP, 3 mask, 4 gateway, 5 preferred DNS, 6 alternate
             ' DNS, 7 ipautomatic, 8 dnsautomatic. Reordering the table's columns changes which
             ' value lands in which variable.
-            pcipadd = pcre.Item(2)
-            maskadd = pcre.Item(3)
-            defgate = pcre.Item(4)
-            prefdns = pcre.Item(5)
-            altdns = pcre.Item(6)
+            pcipadd = pcre.Item(2).ToString()
+            maskadd = pcre.Item(3).ToString()
+            defgate = pcre.Item(4).ToString()
+            prefdns = pcre.Item(5).ToString()
+            altdns = pcre.Item(6).ToString()
             ipautomatic = pcre.Item(7)
             dnsautomatic = pcre.Item(8)
         End If
@@ -979,11 +983,13 @@ Public Class frmpcipproperties
     ''' <summary>
     ''' Unlike the other octet boxes, this one has no 0-255 check and no auto-advance. Every change
     ''' re-derives the class default mask from the first octet, using the same ranges as
-    ''' txtsubnetmask1_GotFocus. Clearing the box shows the message and keeps focus here.
+    ''' txtsubnetmask1_GotFocus. While the box is enabled, a blank octet in any of the four boxes
+    ''' shows the message and keeps focus here.
     ''' </summary>
     Private Sub txtstartipadd4_TextChanged(sender As Object, e As System.EventArgs) Handles txtstartipadd4.TextChanged
         Dim modstr As String
-        If txtstartipadd4.Text = "" Or txtstartipadd4.Text = "" Or txtstartipadd4.Text = "" Or txtstartipadd4.Text = "" Then
+        If Not txtstartipadd4.Enabled Then
+        ElseIf txtstartipadd1.Text = "" Or txtstartipadd2.Text = "" Or txtstartipadd3.Text = "" Or txtstartipadd4.Text = "" Then
             MsgBox("invalid ip address,please check")
             txtstartipadd4.Focus()
         Else
