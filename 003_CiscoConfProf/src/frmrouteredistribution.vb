@@ -321,7 +321,7 @@ Public Class frmrouteredistribution
 
     Private Function condfor_ospf_protocol() As Boolean
         Dim flag As Boolean = True
-        Dim metric_value As Integer
+        Dim metric_value As Long
         Dim cmnds As String
 
         If txtasnumber.Text = "" Then
@@ -362,7 +362,7 @@ Public Class frmrouteredistribution
                                 txtmetric.Focus()
                                 Exit Function
                             Else
-                                ' The text is converted to Integer here, so the command and the
+                                ' The text is converted to Long here, so the command and the
                                 ' answer key carry the numeric form: "0050" becomes 50 and the key
                                 ' reads "rip#1#50#subnets". The RIP and EIGRP paths use the raw
                                 ' text instead.
