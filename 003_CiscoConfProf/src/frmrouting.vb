@@ -237,6 +237,10 @@ Public Class frmrouting
         If str1in > 0 Then
             st = New frmipstaticroute("e", dgstaticrouting.Rows(indexselected).Cells(0).Value, dgstaticrouting.Rows(indexselected).Cells(1).Value, dgstaticrouting.Rows(indexselected).Cells(2).Value)
             st.Show()
+        Else
+            blnbutendis = False
+            butadd.Enabled = True
+            Me.butedit.Enabled = True
         End If
 
 
