@@ -9,6 +9,7 @@ Public Class frmstpconfiguration
     End Sub
     Private Sub butok_Click(sender As System.Object, e As System.EventArgs) Handles butok.Click
         If dev_used_ind = 2 Then
+            gblnlabsuccess = False
             Dim Tmpuservalue As String
             If chkrootswitch.Checked = True Then
                 prompt = "(config)#"
@@ -117,8 +118,8 @@ Public Class frmstpconfiguration
     End Sub
     Private Sub checkfor_userans(ByVal tmpuservalue As String)
 
-        ' This is cleared on every graded entry. Only update_labanswerstable sets it back to True.
-        gblnlabsuccess = False
+        ' gblnlabsuccess is cleared once per OK click in butok_Click. Only update_labanswerstable
+        ' sets it to True.
         Dim cmd2, cmd4 As OleDbCommand
         Dim MyReader2 As OleDbDataReader
         Dim devtext, dev_name, commndvalue, cmndans As String
@@ -256,7 +257,7 @@ Public Class frmstpconfiguration
     ''' </summary>
     Private Function condfor_portpriority(ByVal cmndvalue As String) As Boolean
         condfor_portpriority = False
-        If cmndvalue >= 0 And cmndvalue <= 255 Then
+        If IsNumeric(cmndvalue) AndAlso (cmndvalue >= 0 And cmndvalue <= 255) Then
             condfor_portpriority = True
         End If
     End Function
