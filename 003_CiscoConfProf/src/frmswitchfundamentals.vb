@@ -142,7 +142,7 @@ Public Class frmswitchfundamentals
             MsgBox("invalid ip address,please check", MsgBoxStyle.OkOnly, "CYDEVEX")
             Exit Sub
         End If
-        If txtipadd4.Text <> "" Then
+        If txtipadd4.Text <> "" And txtsubnetmask1.Text = "" And txtsubnetmask2.Text = "" And txtsubnetmask3.Text = "" And txtsubnetmask4.Text = "" Then
             Dim strintadd As String
             strintadd = txtipadd1.Text
             Dim strtmpstring() As String
@@ -371,6 +371,7 @@ Public Class frmswitchfundamentals
                     prompt = "(config)#"
                     query_rec = "interface " & strintfname
                     multicmdlevelcheck2()
+                    prompt = "(config-if)#"
                     ' Only the two list items "Enable" and "Disable" issue a command, and each
                     ' answer string uses the same word.
                     If cbointstatus.Text = "Enable" Then
@@ -380,7 +381,7 @@ Public Class frmswitchfundamentals
                         checkfor_userans(strcontentstring)
                     ElseIf cbointstatus.Text = "Disable" Then
                         query_rec = "shutdown"
-                        commandcheck1()
+                        multicmdlevelcheck2()
                         strcontentstring = strintfname & "#Disable"
                         checkfor_userans(strcontentstring)
                     End If
