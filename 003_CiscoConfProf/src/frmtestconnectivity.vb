@@ -119,7 +119,7 @@ Public Class frmtestconnectivity
                         Else
                             ' Only 2-9 or a-e (either case) may start the first group. A leading
                             ' 0, 1 or f fails here and never reaches the hex check.
-                            If strleadb4colon Like "[2-9 a-e A-E]" Then
+                            If strleadb4colon Like "[2-9a-eA-E]" Then
                                 retbool = checkforipv6_hexenry(straddr)
                                 Exit For
                             Else
@@ -150,7 +150,7 @@ Public Class frmtestconnectivity
         ' A string with no colon leaves retval False.
         If UBound(strarrayv6) > 0 Then
             str1 = Strings.Left(strarrayv6(0), 1)
-            retval = str1 Like "[2-9 a-e A-E]"
+            retval = str1 Like "[2-9a-eA-E]"
             If retval = True Then
                 For incr = 0 To UBound(strarrayv6)
                     Dim Strv1 As String = strarrayv6(incr)
@@ -158,7 +158,7 @@ Public Class frmtestconnectivity
                     If intlen > 0 And intlen <= 4 Then
                         For incr2 = 1 To intlen
                             str1 = Strings.Left(Strv1, 1)
-                            retval = str1 Like "[0-9 a-f A-F]"
+                            retval = str1 Like "[0-9a-fA-F]"
                             If retval = True Then
                                 Strv1 = Strings.Right(Strv1, (Len(Strv1) - 1))
                             Else
@@ -241,7 +241,7 @@ Public Class frmtestconnectivity
                     If UBound(strarray) > 0 And UBound(strarray) = 7 Then
                         intsqbracket = Len(strarray(0))
                         str1 = Strings.Left(strarray(0), 1)
-                        retval = (str1 Like "[2-9 a-e A-E]") And intsqbracket = 4
+                        retval = (str1 Like "[2-9a-eA-E]") And intsqbracket = 4
                         If retval = True And intsqbracket = 4 Then
                             For incr = 0 To UBound(strarray)
                                 strv11 = strarray(incr)
@@ -249,7 +249,7 @@ Public Class frmtestconnectivity
                                 If intlen > 0 And intlen <= 4 Then
                                     For incr2 = 1 To intlen
                                         str1 = Strings.Left(strv11, 1)
-                                        retval = str1 Like "[a-f 0-9 A-F]"
+                                        retval = str1 Like "[a-f0-9A-F]"
                                         If retval = True Then
                                             strv11 = Strings.Right(strv11, (Len(strv11) - 1))
                                         Else
