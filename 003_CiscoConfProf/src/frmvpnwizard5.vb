@@ -78,7 +78,7 @@ Public Class frmvpnwizard5
              & Space(5) & "-----------------------------------------------------" & vbCrLf _
              & Space(5) & "Hash   DH Group  Authentication      Encryption     " & vbCrLf _
              & Space(5) & "-----------------------------------------------------" & vbCrLf _
-             & Space(5) & ikepol & Space(7 - Len(ikepol)) & dhg & Space(10 - Len(dhg)) & enc & Space(20 - Len(enc)) & vpntranfsetespenc & vbCrLf & vbCrLf _
+             & Space(5) & ikepol & Space(7 - Len(ikepol)) & dhg & Space(10 - Len(dhg)) & enc & Space(20 - Len(enc)) & hsh & vbCrLf & vbCrLf _
              & "Transform Sets     " & vbCrLf _
              & "Name                : " & vpntranfsetnm & vbCrLf _
              & "ESP Encryption      : " & vpntranfsetespenc & vbCrLf _
