@@ -35,7 +35,7 @@ Module ModNwDes
             con.Open()
         Catch ex As Exception
 
-            Exit Sub
+            Throw
 
         End Try
 
