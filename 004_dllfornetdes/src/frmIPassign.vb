@@ -109,6 +109,7 @@ Public Class frmIPassign
         ' load.
         If lstintname.Items.Count > 0 Then
             If lstintname.SelectedItems.Count > 0 Then
+                lblintname.Text = lstintname.Text
                 list_sel_index = lstintname.SelectedIndex 'Index of selected Item in list box.
             Else
                 list_sel_index = 0
