@@ -35,7 +35,7 @@ Public Class frmSwdevicestats
             txtmaskadd.Text = "unassigned"
         End If
         rd.Close()
-        cmd = New OleDb.OleDbCommand("select * from ip where hostname = ? and interfacetype <> 'FastEthernet1' and interfacetype <> 'Ethernet0' ", con)
+        cmd = New OleDb.OleDbCommand("select * from ip where hostname = ? and interfacetype <> 'FastEthernet1' and interfacetype <> 'Ethernet0' and interfacetype <> 'GigabitEthernet1' ", con)
         cmd.Parameters.AddWithValue("hostname", If(devicenet, ""))
         rd = cmd.ExecuteReader()
 
