@@ -519,6 +519,8 @@ Partial Public Class frmdesmain
         nodeclick = False
     End Sub
 
+    Private dragfeedbackcursor As Cursor
+
     Private Sub treDevices_GiveFeedback(ByVal sender As Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs) Handles treDevices.GiveFeedback
         Try
             Dim NdCurs As Cursor
@@ -526,11 +528,13 @@ Partial Public Class frmdesmain
             If ((e.Effect And DragDropEffects.Move) = DragDropEffects.Move) Then
                 ' strico is set in MouseDown before the drag starts. Both branches load the same
                 ' cursor file.
-                NdCurs = New Cursor(strico)
+                If dragfeedbackcursor Is Nothing Then dragfeedbackcursor = New Cursor(strico)
+                NdCurs = dragfeedbackcursor
                 Cursor.Current = NdCurs
 
             Else
-                NdCurs = New Cursor(strico)
+                If dragfeedbackcursor Is Nothing Then dragfeedbackcursor = New Cursor(strico)
+                NdCurs = dragfeedbackcursor
                 Cursor.Current = NdCurs
 
             End If
@@ -581,10 +585,16 @@ Partial Public Class frmdesmain
                     strico = gstrpath & "/serial.ico"
 
                 End If
-                Dim bmp1 As New Bitmap(strico)
-                ' DoDragDrop blocks until the drop ends. The dragged data is a Bitmap of the icon,
-                ' with Copy as the effect.
-                treForm.DoDragDrop(bmp1, DragDropEffects.Copy)
+                Using bmp1 As New Bitmap(strico)
+                    ' DoDragDrop blocks until the drop ends. The dragged data is a Bitmap of the icon,
+                    ' with Copy as the effect.
+                    treForm.DoDragDrop(bmp1, DragDropEffects.Copy)
+                End Using
+                If dragfeedbackcursor IsNot Nothing Then
+                    Cursor.Current = Cursors.Default
+                    dragfeedbackcursor.Dispose()
+                    dragfeedbackcursor = Nothing
+                End If
             End If
 
         Catch ex As Exception
@@ -717,7 +727,7 @@ Partial Public Class frmdesmain
                 strsaveextension = Path.GetExtension(sgfilename)
                 ' The extension is forced to .exp. For example "lab1.txt" becomes "lab1.exp".
                 If strsaveextension <> ".exp" Then
-                    strsgfilename = sgfilename.Replace(strsaveextension, ".exp")
+                    strsgfilename = Path.ChangeExtension(sgfilename, ".exp")
                 Else
                     strsgfilename = sgfilename
                 End If
