@@ -331,7 +331,7 @@ Partial Public Class frmdesmain
                     linewithoutpara = str1
                     checkfornetlable(linewithoutpara)
                 End If
-                While True
+                While str1 <> "<connectors>"
                     str1 = sr.ReadLine
                     str1 = Trim(str1)
                     If str1 = "<connectors>" Then
@@ -426,6 +426,7 @@ Partial Public Class frmdesmain
         ' table is then cleared and nothing is inserted.
         fs = New FileStream(strfilename, FileMode.Open, FileAccess.Read)
         Dim sr As StreamReader = New StreamReader(fs)
+        Try
         While sr.Peek <> -1
             str1 = sr.ReadLine
             str1 = Trim(str1)
@@ -484,7 +485,9 @@ Partial Public Class frmdesmain
                 co = co + 1
             End If
         End While
+        Finally
         sr.Close()
+        End Try
     End Sub
 
     Private Function fieldvalue_fortype(ByVal strval As String, ByVal strtype As String) As Object
