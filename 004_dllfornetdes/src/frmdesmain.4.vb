@@ -24,6 +24,7 @@ Partial Public Class frmdesmain
 
         fo = New FileStream(strfilename, FileMode.Open, FileAccess.Read)
         sr = New StreamReader(fo)
+        Try
 
         Do While sr.Peek <> -1
             str = sr.ReadLine()
@@ -84,7 +85,9 @@ Partial Public Class frmdesmain
             End If
         Loop
 
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
     Private Function linefieldvalue(ByVal strval As String, ByVal strtype As String) As Object
@@ -106,6 +109,7 @@ Partial Public Class frmdesmain
         Dim str As String
         Dim sr As StreamReader
         sr = New StreamReader(fo)
+        Try
 
         Do While sr.Peek <> -1
             strend = sr.ReadLine()
@@ -163,7 +167,9 @@ Partial Public Class frmdesmain
 
 
         Loop
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
     Private Sub insert_iptable(ByRef objread As StreamReader, ByVal devname As String, ByVal itype As String)
@@ -262,7 +268,9 @@ Partial Public Class frmdesmain
         picnetwork.BorderStyle = BorderStyle.None
         Dim bit As New Bitmap(picnetwork.Width, picnetwork.Height)
         picnetwork.DrawToBitmap(bit, picnetwork.ClientRectangle)
+        Dim oldimg As System.Drawing.Image = picnetwork.Image
         picnetwork.Image = bit
+        If oldimg IsNot Nothing Then oldimg.Dispose()
         picnetwork.Image.Save(st, System.Drawing.Imaging.ImageFormat.Jpeg)
         picnetwork.Refresh()
 
@@ -400,7 +408,7 @@ Partial Public Class frmdesmain
     End Sub
     Private Sub save_netdestofile(ByVal sw As StreamWriter)
         sw.WriteLine("<description>")
-        If txtnetdes.Text = "Enter the Lab Title here" Or txtnetdes.Text = "" Then
+        If txtnetdes.Text = "Please enter the description of the lab here" Or txtnetdes.Text = "" Then
             If txtnetlabel.Text <> "" And txtnetlabel.Text <> "Enter the Lab Title here" Then
                 sw.WriteLine(" " & "#" & txtnetlabel.Text)
             Else : sw.WriteLine(" ")
