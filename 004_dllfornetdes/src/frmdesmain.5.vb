@@ -620,7 +620,7 @@ Partial Public Class frmdesmain
             ' Forces the .dgm extension, so "map.txt" becomes "map.dgm".
             If strext <> ".dgm" Then
 
-                strfilepath = filename.Replace(strext, ".dgm")
+                strfilepath = System.IO.Path.ChangeExtension(filename, ".dgm")
             Else
                 strfilepath = filename
             End If
@@ -768,6 +768,7 @@ Partial Public Class frmdesmain
         rsfindint = New OleDbCommand("UPDATE ip SET label_x = " & labx & " ,label_y = " & laby & " where interfacetype = ? and lineno = " & line_num, con)
         rsfindint.Parameters.AddWithValue("@interfacetype", If(interface_name, ""))
         rsfindint.ExecuteNonQuery()
+        draw_interface_text(strlable, labx, laby)
 
         ' Read is not checked, so a row for this host and interface must exist. Column 6 then
         ' replaces interface_name with the interface at the other end of the link.
@@ -841,8 +842,16 @@ Partial Public Class frmdesmain
         Loop
 
 
-        labx = picnetwork.Left
-        laby = picnetwork.Top
+        If startX > endX Then
+            labx = startX + intdistx
+        Else
+            labx = startX - intdistx
+        End If
+        If startY > endY Then
+            laby = startY + intdisty
+        Else
+            laby = startY - intdisty
+        End If
 
         rsfindint = New OleDbCommand("UPDATE ip SET label_x = " & labx & " ,label_y = " & laby & " where interfacetype = ? and lineno = " & line_num, con)
         rsfindint.Parameters.AddWithValue("@interfacetype", interface_name)
