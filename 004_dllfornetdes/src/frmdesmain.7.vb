@@ -58,6 +58,7 @@ Partial Public Class frmdesmain
                     strbindevconnect = Reader.Item(6)
                     Reader.Close()
                 Else
+                    Reader.Close()
                     cmd = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = " & count + 1 & " and  [ip].hostname = ? ", con)
                     cmd.Parameters.AddWithValue("@hostname", If(strgethostname, ""))
                     Reader = cmd.ExecuteReader
@@ -105,6 +106,7 @@ Partial Public Class frmdesmain
                     strbindevconnect = Reader.Item(6)
                     Reader.Close()
                 Else
+                    Reader.Close()
                     cmd = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = " & count + 1 & " and  [ip].hostname = ? ", con)
                     cmd.Parameters.AddWithValue("@hostname", If(strgethostname, ""))
                     Reader = cmd.ExecuteReader
@@ -114,8 +116,8 @@ Partial Public Class frmdesmain
                         strgetinttype = Reader.Item(0)
                         strgetinterfaceconnected = Reader.Item(14)
                         strbindevconnect = Reader.Item(15)
-                        Reader.Close()
                     End If
+                    Reader.Close()
                 End If
                 ' The far device has not moved, so its label is drawn at its stored position.
                 gaterix = useddev(0, i)
@@ -147,6 +149,7 @@ Partial Public Class frmdesmain
                     strbindevconnect = Reader.Item(6)
                     Reader.Close()
                 Else
+                    Reader.Close()
                     cmd = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = " & count + 1 & " and  [ip].hostname = ? ", con)
                     cmd.Parameters.AddWithValue("@hostname", If(strgethostname, ""))
                     Reader = cmd.ExecuteReader
@@ -155,8 +158,8 @@ Partial Public Class frmdesmain
                         strgetinttype = Reader.Item(0)
                         strgetinterfaceconnected = Reader.Item(14)
                         strbindevconnect = Reader.Item(15)
-                        Reader.Close()
                     End If
+                    Reader.Close()
                 End If
 
 
@@ -188,6 +191,7 @@ Partial Public Class frmdesmain
                     strbindevconnect = Reader.Item(6)
                     Reader.Close()
                 Else
+                    Reader.Close()
                     cmd = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = " & count + 1 & " and  [ip].hostname = ? ", con)
                     cmd.Parameters.AddWithValue("@hostname", If(strgethostname, ""))
                     Reader = cmd.ExecuteReader
@@ -196,8 +200,8 @@ Partial Public Class frmdesmain
                         strgetinttype = Reader.Item(0)
                         strgetinterfaceconnected = Reader.Item(14)
                         strbindevconnect = Reader.Item(15)
-                        Reader.Close()
                     End If
+                    Reader.Close()
 
                 End If
                 gaterix = useddev(0, i)
