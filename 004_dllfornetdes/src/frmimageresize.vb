@@ -18,6 +18,7 @@ Public Class frmimageresize
         Dim bm As New Bitmap(img, Convert.ToInt32((img.Width * size.Width)), Convert.ToInt32((img.Height * size.Height)))
         Dim gr As Graphics = Graphics.FromImage(bm)
         gr.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+        gr.Dispose()
         Return bm
     End Function
 
@@ -28,13 +29,17 @@ Public Class frmimageresize
             picBox.BackgroundImageLayout = ImageLayout.Stretch
             ' Always scaled from imgOriginal, so repeated Ctrl+keypad plus stays at double size
             ' instead of compounding.
+            Dim oldZoomIn As Image = picBox.Image
             picBox.Image = PictureBoxZoom(imgOriginal, New Size(2, 2))
+            If oldZoomIn IsNot Nothing AndAlso oldZoomIn IsNot imgOriginal Then oldZoomIn.Dispose()
             Return
         ElseIf (mousePB) AndAlso (e.KeyCode = Keys.Subtract) And e.Modifiers = Keys.Control Then
             picBox.SizeMode = PictureBoxSizeMode.AutoSize
             picBox.BackgroundImageLayout = ImageLayout.None
             ' Factor 1 returns the image to its original size.
+            Dim oldReset As Image = picBox.Image
             picBox.Image = PictureBoxZoom(imgOriginal, New Size(1, 1))
+            If oldReset IsNot Nothing AndAlso oldReset IsNot imgOriginal Then oldReset.Dispose()
             Return
         End If
     End Sub
@@ -59,6 +64,20 @@ Public Class frmimageresize
 
     Private Sub Panel1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.MouseEnter
         mousePB = True
+    End Sub
+
+    Private Sub Panel1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.MouseLeave
+        mousePB = False
+    End Sub
+
+    Private Sub frmimageresize_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Dim shown As Image = picBox.Image
+        picBox.Image = Nothing
+        If shown IsNot Nothing AndAlso shown IsNot imgOriginal Then shown.Dispose()
+        If imgOriginal IsNot Nothing Then
+            imgOriginal.Dispose()
+            imgOriginal = Nothing
+        End If
     End Sub
    
 End Class
