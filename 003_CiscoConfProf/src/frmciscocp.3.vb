@@ -498,12 +498,14 @@ Partial Public Class frmciscocp
         dr.Close()
         cmd = New OleDbCommand("SELECT * from " & rdevtble, con)
         dr = cmd.ExecuteReader()
+        Try
         While dr.Read
             intref = CInt(dr(0))
             cmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & riptbl & " where ref=" & intref, con)
             ' This inner reader is opened while dr is still open on the same connection, so the
             ' provider must allow both readers at once.
             dr2 = cmd.ExecuteReader
+            Try
             While dr2.Read()
 
                 ' CStr throws on DBNull, so a null in any of these seven columns stops the copy
@@ -528,9 +530,13 @@ Partial Public Class frmciscocp
                 cmd.Parameters.AddWithValue("?", intref)
                 cmd.ExecuteNonQuery()
             End While
+            Finally
             dr2.Close()
+            End Try
         End While
+        Finally
         dr.Close()
+        End Try
 
 
     End Sub
@@ -643,6 +649,7 @@ Partial Public Class frmciscocp
             ' device the file gets "<device id>", then "[column name]", then one "variable:value"
             ' line per table row.
             For cnt = 1 To fieldcount - 1
+                deviceidname = ""
                 ' The reader is reopened for each column only to read its name, and it is closed
                 ' before the full rescan below.
                 cmd = New OleDbCommand("select * from " & rvblestble & "", con)
@@ -674,6 +681,7 @@ Partial Public Class frmciscocp
         Else
 
             For cnt = 2 To fieldcount - 1 Step 2
+                deviceidname = ""
                 cmd = New OleDbCommand("select * from " & rvblestble & "", con)
                 dr = cmd.ExecuteReader
                 dr.Read()
