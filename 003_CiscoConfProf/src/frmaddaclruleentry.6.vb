@@ -524,7 +524,7 @@ Partial Public Class frmaddaclruleentry
                 ElseIf UBound(strsplitd) = 4 Then
 
                     cboaction.Text = strsplitd(2)
-
+                    acl_pmt = UCase(strsplitd(2)) <> "PERMIT"
 
                     If strsplitd(3) = "host" Then
 
