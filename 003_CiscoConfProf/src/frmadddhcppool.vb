@@ -167,7 +167,7 @@ Public Class frmadddhcppool
     Private Sub txtnet4_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtnet4.TextChanged
         If Len(txtnet4.Text) >= 3 Then
             If Val(txtnet4.Text) >= 0 And Val(txtnet4.Text) <= 255 Then
-                ' Moving into txtsubmask1 triggers its GotFocus handler, which overwrites the mask
+                ' Moving into txtsubmask1 triggers its GotFocus handler, which fills an empty mask
                 ' with the class default.
                 txtsubmask1.Focus()
             Else
@@ -180,8 +180,8 @@ Public Class frmadddhcppool
     End Sub
     ''' <summary>
     ''' Runs every time focus enters the first mask field, whether by Right arrow, by mouse or by
-    ''' auto-advance from txtnet4. It replaces any typed or loaded mask with the class default. If a
-    ''' network octet is blank, focus goes back to that octet instead.
+    ''' auto-advance from txtnet4. It fills an empty mask with the class default and keeps a typed
+    ''' or loaded one. If a network octet is blank, focus goes back to that octet instead.
     ''' </summary>
     Private Sub txtsubmask1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtsubmask1.GotFocus
         Dim strarrserverip() As String
@@ -199,7 +199,7 @@ Public Class frmadddhcppool
             txtnet4.Focus()
             MsgBox("invalid ip address,please check", , "CYDEVEX")
         Else
-            If txtnet1.Text <> "" Then
+            If txtnet1.Text <> "" And txtsubmask1.Text = "" And txtsubmask2.Text = "" And txtsubmask3.Text = "" And txtsubmask4.Text = "" Then
                 stripadd = txtnet1.Text
                 strarrserverip = Split(stripadd, ".")
                 If strarrserverip(0) >= 0 And strarrserverip(0) <= 127 Then
