@@ -161,6 +161,42 @@ Public Class GuiTests
         Assert.False(blnbutendis)
         Raise(rule, "OnActivated", EventArgs.Empty)
         Assert.True(rule.butadd.Enabled)
+        ' An extended rule between two networks keeps its destination port.
+        Dim entry As frmaddaclruleentry = Nothing
+        Dim octets = Sub(box As String, address As String)
+                         For i = 1 To 4
+                             entry.Controls.Find(box & i, True)(0).Text = address.Split("."c)(i - 1)
+                         Next
+                     End Sub
+        rule.cboacltype.SelectedItem = "Extended Rule"
+        rule.txtaclnumname.Text = "110"
+        rule.butadd.PerformClick()
+        entry = Open(Of frmaddaclruleentry)()
+        entry.cboaction.SelectedItem = "permit"
+        entry.rdotcp.Checked = True
+        entry.cbosourcetype.SelectedItem = "A Network"
+        entry.cbodesttype.SelectedItem = "A Network"
+        octets("txtsipadd", "192.168.1.0") : octets("txtswmask", "0.0.0.255")
+        octets("txtdipadd", "192.168.2.0") : octets("txtdwmask", "0.0.0.255")
+        entry.cbodestportnum.SelectedItem = "="
+        entry.cbodestporttype.SelectedItem = "telnet"
+        Answering(Sub() entry.butok.PerformClick())
+        Assert.Equal(23, Sql("select dportno from Ext_Aclist where acl_num=110"))
+        ' A standard deny rule with a wildcard, edited, leaves only the edited rule.
+        Raise(rule, "OnActivated", EventArgs.Empty)
+        rule.cboacltype.SelectedItem = "Standard Rule"
+        rule.txtaclnumname.Text = "10"
+        For Each mask In {"255", "127"}
+            If mask = "255" Then rule.butadd.PerformClick() Else rule.butedit.PerformClick()
+            entry = Open(Of frmaddaclruleentry)()
+            entry.cboaction.SelectedItem = "deny"
+            entry.cbosourcetype.SelectedItem = "A Network"
+            octets("txtsipadd", "192.168.3.0") : octets("txtswmask", "0.0.0." & mask)
+            Answering(Sub() entry.butok.PerformClick())
+            Raise(rule, "OnActivated", EventArgs.Empty)
+            rule.lstruleentry.SelectedItem = "access-list 10 deny 192.168.3.0 0.0.0." & mask
+        Next
+        Assert.Equal(1L, Sql("select count(*) from access_list where ip='192.168.3.0'"))
         Assert.Empty(errors)
     End Sub
 
