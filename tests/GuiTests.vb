@@ -256,6 +256,8 @@ Public Class GuiTests
         ' Dynamic Routing: RIP on 192.168.1.0, which leaves its commands for a summary.
         ClickNode(main, "Dynamic Routing")
         Dim dynamic = Open(Of frmdynamicrouting)()
+        Raise(dynamic, "OnActivated", EventArgs.Empty)
+        Assert.Equal({"RIP", "EIGRP", "OSPF", "BGP"}, dynamic.dgdynamicrouting.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
         dynamic.dgdynamicrouting.Rows(0).Selected = True
         dynamic.buteditdynamic.PerformClick()
         Open(Of frmeditdynamicrouting)().butripadd.PerformClick()
