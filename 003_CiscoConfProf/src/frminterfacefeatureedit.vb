@@ -1071,13 +1071,12 @@ Public Class frminterfacefeatureedit
             MsgBox("invalid ip address,please check", vbOKOnly, "CYDEVEX")
             Exit Sub
         End If
-        If Not txtipadd4.Text = "" Then
+        If Not txtipadd4.Text = "" And txtsubnetmask1.Text = "" And txtsubnetmask2.Text = "" And txtsubnetmask3.Text = "" And txtsubnetmask4.Text = "" Then
             subipadd = txtipadd1.Text
             subnetmaskpart = Split(subipadd, ".")
 
-            ' This overwrites any mask already in the boxes, including one loaded from the
-            ' database, each time the first mask box gains focus. Example: first octet 172 gives
-            ' 255.255.0.0.
+            ' Only empty mask boxes are filled, so a typed or loaded mask stays. Example: first
+            ' octet 172 gives 255.255.0.0.
             If subnetmaskpart(0) >= 0 And subnetmaskpart(0) <= 127 Then
                 txtsubnetmask1.Text = 255
                 txtsubnetmask2.Text = 0
@@ -1509,12 +1508,12 @@ Public Class frminterfacefeatureedit
             MsgBox("invalid loopback address,please check", vbOKOnly, "CYDEVEX")
             Exit Sub
         End If
-        If Not txtloopback4.Text = "" Then
+        If Not txtloopback4.Text = "" And txtloopbacksubmask1.Text = "" And txtloopbacksubmask2.Text = "" And txtloopbacksubmask3.Text = "" And txtloopbacksubmask4.Text = "" Then
             subipadd = txtloopback1.Text
             loopbacksubnetmaskpart = Split(subipadd, ".")
 
-            ' Same classful rule as the interface mask, e.g. 10 gives 255.0.0.0. Any loopback mask
-            ' already shown is overwritten.
+            ' Same classful rule as the interface mask, e.g. 10 gives 255.0.0.0, for empty
+            ' loopback mask boxes.
             If loopbacksubnetmaskpart(0) >= 0 And loopbacksubnetmaskpart(0) <= 127 Then
                 txtloopbacksubmask1.Text = 255
                 txtloopbacksubmask2.Text = 0

@@ -108,7 +108,7 @@ Public Class frmpcipproperties
             txtstartipadd4.Focus()
             MsgBox("invalid ip address,please check")
         Else
-            If txtstartipadd4.Text <> "" Then
+            If txtstartipadd4.Text <> "" And txtsubnetmask1.Text = "" And txtsubnetmask2.Text = "" And txtsubnetmask3.Text = "" And txtsubnetmask4.Text = "" Then
                 Dim modstr, strarr() As String
                 modstr = txtstartipadd1.Text
                 strarr = Split(modstr, ".")
