@@ -393,6 +393,7 @@ Partial Public Class frmdesmain
 
             rsdev_today.Close()
         Else
+            rsdev_today.Close()
 
             rsdev = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = " & line_num & " and  [ip].hostname = ? ", con)
             rsdev.Parameters.AddWithValue("@hostname", If(h_name, ""))
@@ -462,6 +463,7 @@ Partial Public Class frmdesmain
 
             rsdev_today.Close()
         Else
+            rsdev_today.Close()
 
             rsdev = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = " & line_num & " and  [ip].hostname = ? ", con)
             rsdev.Parameters.AddWithValue("@hostname", str_h)
