@@ -201,6 +201,7 @@ Partial Public Class frmdesmain
             subnetfromdb = readerobj(6)
             readerobj.Close()
         Else
+            readerobj.Close()
             cmdread = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = ? and  [ip].hostname = ? ", con)
             cmdread.Parameters.AddWithValue("@lineno", line_no)
             cmdread.Parameters.AddWithValue("@hostname", If(host_name, ""))
@@ -241,6 +242,7 @@ Partial Public Class frmdesmain
             subnetfromdb = readerobj(6)
             readerobj.Close()
         Else
+            readerobj.Close()
             cmdread = New OleDbCommand("SELECT * FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [sub_int_det].[lineno] = ? and  [ip].hostname = ? ", con)
             cmdread.Parameters.AddWithValue("@lineno", line_no)
             cmdread.Parameters.AddWithValue("@hostname", If(host_name, ""))
@@ -251,8 +253,8 @@ Partial Public Class frmdesmain
                 ipindex = readerobj(0)
                 ipfromdb = readerobj(14)
                 subnetfromdb = readerobj(15)
-                readerobj.Close()
             End If
+            readerobj.Close()
         End If
         drawfrompos = useddev(0, p)
         drawendpos = useddev(1, p)
