@@ -40,12 +40,12 @@ Partial Module modcon
     Public Sub procto_accdatabase()
         Try
             ' Opens commandsbackup.mdb from the application folder through Jet 4.0. Every lookup
-            ' in this module uses con, so this must run first; an error while opening is caught
-            ' and ignored.
+            ' in this module uses con, so this must run first; an error while opening is passed
+            ' on to the caller.
             con = New OleDbConnection("provider=microsoft.jet.oledb.4.0;Data Source=" & App_path() & "\commandsbackup.mdb;Persist Security Info=True;Jet OLEDB:Database Password=YOUR_DB_PASSWORD")
             con.Open()
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public query_rec As String
