@@ -566,6 +566,19 @@ Public Class DesignerTests
         Address("10.0.0.5", "255.0.0.0")
         Popup(70, 70, f.mnuconfdev)
         Assert.Equal({"Ethernet0|10.0.0.5"}, Rows("select interfacetype,ipadd from ip where hostname='R1' and ipadd <> ''"))
+        ' A row chosen with the arrow keys (no Click) is the one that gets the address.
+        Dim chosen As String = ""
+        Answer(Sub(dlg)
+                   Dim frm = CType(dlg, des.frmIPassign)
+                   frm.lstintname.SelectedIndex = 1
+                   chosen = frm.lstintname.Text
+                   frm.txtipaddress.Text = "11.0.0.1"
+                   frm.txtmaskaddress.Text = "255.0.0.0"
+                   frm.cmdipassign.PerformClick()
+                   frm.cmdclose.PerformClick()
+               End Sub)
+        Popup(70, 70, f.mnuconfdev)
+        Assert.Equal({chosen & "|11.0.0.1"}, Rows("select interfacetype,ipadd from ip where hostname='R1' and ipadd = '11.0.0.1'"))
         Using icon As New Bitmap(Path.Combine(folder, "router.ico"))
             Assert.Equal(icon.GetPixel(10, 10).ToArgb(), Shown(70, 70).ToArgb())
         End Using
