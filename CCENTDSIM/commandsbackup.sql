@@ -690,7 +690,7 @@ CREATE TABLE linestart_endx (
 
 -- Per-device settings and their initial values ('nill' = not set).
 -- linevty_pass comes before hostname, and hostname before telnetsession_id: the telnet login
--- (modcon.44.vb condtocheckfor_vtypassword) and resume (modcon.40.vb) read these rows in this order.
+-- (modcon.TelnetSessionVtyLogin.vb condtocheckfor_vtypassword) and resume (modcon.TelnetResumeAndPing.vb) read these rows in this order.
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('linevty_pass', 'nill');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('hostname', 'Router');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('startup-config', 'fncopy');
@@ -862,7 +862,7 @@ INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthern
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_dtype', 'auto');
 INSERT INTO config_template (Config_Variable, default_value) VALUES ('FastEthernet0/12_shutdown', 'up');
 
--- The designer's palette (frmdesmain.2.vb). Configurable models offer WAN slots beside the
+-- The designer's palette (frmdesmain.CloseSaveNetMapDeviceTree.vb). Configurable models offer WAN slots beside the
 -- default slot. image_path: a picture in the program folder.
 INSERT INTO device_models (device_index, device_name, device_model, configure, description, image_path) VALUES (1, 'Router', '805', 0, 'Serial router: 1 Ethernet, 1 Serial', 'router.png');
 INSERT INTO device_models (device_index, device_name, device_model, configure, description, image_path) VALUES (2, 'Router', '806', 0, 'Broadband router: 2 Ethernet', 'router.png');

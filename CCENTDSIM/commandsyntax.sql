@@ -1,11 +1,11 @@
--- Command syntax of the engine (002_CCENTDSIM, module modcon): the tables it matches a typed line
+-- Command syntax of the engine (CCENTDSIM, module modcon): the tables it matches a typed line
 -- against, with one row for each word of each command it carries out. Loaded after
 -- commandsbackup.sql into commandsbackup.mdb by the build.
 --
 -- tblsublabcmds holds the first word of a command for one prompt (commandprompt) and one device
 -- kind (ref: 1 router, 2 switch, 3 PC); tblsublabcmds1 .. tblsublabcmds9 hold the second to tenth
 -- words, each row under its parent through ref = the parent's tbl_index. The engine reads these
--- columns by position (modcon.vb commandcheck1, modcon.2.vb .. modcon.9.vb, modcon.71.vb), so their
+-- columns by position (modcon.vb commandcheck1, the pieces that match each level's word and argument, modcon.SwitchRipListAndHelpLevels.vb), so their
 -- order is fixed:
 --   tblsublabcmds: 3 command, 4 prompt after the command, 5 valid, 6 stores values, 9 how many,
 --     10-12 and 7 (17 on the "do" path) the names they are stored under, 13 more words needed,
