@@ -186,7 +186,7 @@ Partial Module modcon
         Dim encom As String = "end_cmd"
         Dim i, l, j As Integer
         Dim denom As Integer
-        Dim y As String
+        Dim cmdtoexe As String
         strsql = "SELECT * From tblsublabcmds2 WHERE tblsublabcmds2.command like '" & encom & "' and ref in(SELECT tblsublabcmds1.tbl_index  From tblsublabcmds1 WHERE tblsublabcmds1.tbl_index like '" & tblind(1) & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like '" & tblind(0) & "' and tblsublabcmds.ref = " & dev_used_ind & " )) "
         con20cmd = New OleDbCommand(strsql, modcon.con)
         con20rec = con20cmd.ExecuteReader
@@ -208,11 +208,11 @@ Partial Module modcon
                         i = i + 1
                     End If
                 Next
-                y = scmds(0) & " " & scmds(1) & "" & scmds(2)
+                cmdtoexe = scmds(0) & " " & scmds(1) & "" & scmds(2)
                 If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
-                    Call add_int_details(rvbles, y)
+                    Call add_int_details(rvbles, cmdtoexe)
                 Else
-                    Call ConfigureDevice(rvbles, y)
+                    Call ConfigureDevice(rvbles, cmdtoexe)
                 End If
             End If
             prompt = prompttemp
@@ -228,7 +228,7 @@ Partial Module modcon
         con20rec.Close()
     End Sub
     Private Sub ConfigureDevice_inseclevel(ByVal strtmpsql As String, ByVal prompttemp As String)
-        Dim y As String
+        Dim cmdtoexe As String
         Dim rec1cmd As OleDbCommand
         Dim rec1rec As OleDbDataReader
         Dim denom, i, l As Integer
@@ -250,11 +250,11 @@ Partial Module modcon
                 i = i + 1
             End If
         Next
-        y = scmds(0) & " " & scmds(1)
+        cmdtoexe = scmds(0) & " " & scmds(1)
         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
-            Call add_int_details(rvbles, y)
+            Call add_int_details(rvbles, cmdtoexe)
         Else
-            Call ConfigureDevice(rvbles, y)
+            Call ConfigureDevice(rvbles, cmdtoexe)
         End If
         rec1rec.Close()
     End Sub
@@ -362,7 +362,7 @@ Partial Module modcon
         Dim encom As String = "end_cmd"
         Dim i, l, j As Integer
         Dim denom As Integer
-        Dim y As String
+        Dim cmdtoexe As String
         strsql = "SELECT * From tblsublabcmds3 WHERE tblsublabcmds3.command like '" & encom & "' and ref in(SELECT tblsublabcmds2.tbl_index From tblsublabcmds2 WHERE tblsublabcmds2.tbl_index  like '" & tblind(2) & "' and ref in(SELECT tblsublabcmds1.tbl_index  From tblsublabcmds1 WHERE tblsublabcmds1.tbl_index like '" & tblind(1) & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like '" & tblind(0) & "' and tblsublabcmds.ref = " & dev_used_ind & "  ))) "
         con40cmd = New OleDbCommand(strsql, modcon.con)
         'check if there are no records for this command with this ending command
@@ -386,11 +386,11 @@ Partial Module modcon
 
                     End If
                 Next
-                y = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3)
+                cmdtoexe = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3)
                 If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
-                    Call add_int_details(rvbles, y)
+                    Call add_int_details(rvbles, cmdtoexe)
                 Else
-                    Call ConfigureDevice(rvbles, y)
+                    Call ConfigureDevice(rvbles, cmdtoexe)
                 End If
             End If
             prompt = prompttemp
