@@ -328,8 +328,8 @@ Partial Module modcon
     ''' exist. If no _trunk_admode row exists for a member, neither variable is updated.
     ''' </summary>
     Private Sub updateconfvariablefor_switchportmodeaccess_intrange(ByVal strcmdtyped As String)
-        Dim t2 As String
-        Dim t3 As String
+        Dim stradmodevble As String
+        Dim stropmodevble As String
         Dim u As Integer
         Dim lname As String
         Dim mycom As OleDbCommand
@@ -339,10 +339,10 @@ Partial Module modcon
         ' ifacetype_range must cover the whole range.
         For u = ts2 To ts3
             If ifacetype_range(u) <> "" And StrComp(strcmdtyped, "switchport mode access", CompareMethod.Text) = 0 Then
-                t2 = ifacetype_range(u) & "_trunk_admode"
-                t3 = ifacetype_range(u) & "_trunk_opmode"
+                stradmodevble = ifacetype_range(u) & "_trunk_admode"
+                stropmodevble = ifacetype_range(u) & "_trunk_opmode"
                 da = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = ? ", con)
-                da.SelectCommand.Parameters.AddWithValue("?", t2)
+                da.SelectCommand.Parameters.AddWithValue("?", stradmodevble)
                 ' Rows from earlier members are cleared before each Fill, so only this member's
                 ' row can let the loop below run.
                 dt.Rows.Clear()
@@ -354,10 +354,10 @@ Partial Module modcon
                         If StrComp(col.ColumnName, deviceused, CompareMethod.Text) = 0 Then
                             lname = col.ColumnName
                             mycom = New OleDbCommand("UPDATE  " & rvblestble & " SET " & lname & " = 'access' where Config_Variable = ? ", con)
-                            mycom.Parameters.AddWithValue("?", t2)
+                            mycom.Parameters.AddWithValue("?", stradmodevble)
                             mycom.ExecuteNonQuery()
                             mycom = New OleDbCommand("UPDATE  " & rvblestble & " SET " & lname & " = 'access' where Config_Variable = ? ", con)
-                            mycom.Parameters.AddWithValue("?", t3)
+                            mycom.Parameters.AddWithValue("?", stropmodevble)
                             mycom.ExecuteNonQuery()
                             Exit For
                         End If
@@ -374,9 +374,9 @@ Partial Module modcon
     ''' </summary>
     Private Sub updateconfvariablefor_switchportshutdown_intrange(ByVal strcmdtyped As String)
         Dim rname As String
-        Dim t1 As String
-        Dim t2 As String
-        Dim t3 As String
+        Dim strlinevble As String
+        Dim strprotvble As String
+        Dim strshutdownvble As String
         Dim u As Integer
         Dim lname As String
         Dim mycom As OleDbCommand
@@ -384,11 +384,11 @@ Partial Module modcon
         Dim dt As DataTable = New DataTable()
         For u = ts2 To ts3
             If ifacetype_range(u) <> "" And StrComp(strcmdtyped, "no shutdown", CompareMethod.Text) = 0 Then
-                t1 = ifacetype_range(u) & "_line"
-                t2 = ifacetype_range(u) & "_prot"
-                t3 = ifacetype_range(u) & "_shutdown"
+                strlinevble = ifacetype_range(u) & "_line"
+                strprotvble = ifacetype_range(u) & "_prot"
+                strshutdownvble = ifacetype_range(u) & "_shutdown"
                 da = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = ? ", con)
-                da.SelectCommand.Parameters.AddWithValue("?", t1)
+                da.SelectCommand.Parameters.AddWithValue("?", strlinevble)
                 dt.Rows.Clear()
                 da.Fill(dt)
                 For Each dr As DataRow In dt.Rows
@@ -396,13 +396,13 @@ Partial Module modcon
                         If StrComp(col.ColumnName, deviceused, CompareMethod.Text) = 0 Then
                             lname = col.ColumnName
                             mycom = New OleDbCommand("UPDATE  " & rvblestble & " SET " & lname & " = 'up' where Config_Variable = ? ", con)
-                            mycom.Parameters.AddWithValue("?", t1)
+                            mycom.Parameters.AddWithValue("?", strlinevble)
                             mycom.ExecuteNonQuery()
                             mycom = New OleDbCommand("UPDATE  " & rvblestble & " SET " & lname & " = 'up' where Config_Variable = ? ", con)
-                            mycom.Parameters.AddWithValue("?", t2)
+                            mycom.Parameters.AddWithValue("?", strprotvble)
                             mycom.ExecuteNonQuery()
                             mycom = New OleDbCommand("UPDATE  " & rvblestble & " SET " & lname & " = 'up' where Config_Variable = ? ", con)
-                            mycom.Parameters.AddWithValue("?", t3)
+                            mycom.Parameters.AddWithValue("?", strshutdownvble)
                             mycom.ExecuteNonQuery()
                             Exit For
                         End If
