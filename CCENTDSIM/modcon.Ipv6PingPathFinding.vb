@@ -215,8 +215,8 @@ Partial Module modcon
         Dim strroutemode As String
         Dim nwprot As String
         Dim route_match_index As Boolean
-        Dim strint11 As String
-        Dim strint12 As String
+        Dim strnxtiface As String
+        Dim striface As String
         Dim findpath As Boolean
         Dim ripcondition As Boolean
         ripcondition = True
@@ -228,8 +228,8 @@ Partial Module modcon
         Dim level, i As Integer
 
         nexthop_dev = ""
-        strint11 = ""
-        strint12 = ""
+        strnxtiface = ""
+        striface = ""
         strroutemode = ""
 
         cmd = New OleDbCommand("SELECT nw_protocol from IPV_Info where ip_fulladd = ?", con)
@@ -254,9 +254,9 @@ Partial Module modcon
                 nexthop_dev = rdr.Item(3)
                 nexthop_mask = rdr.Item(5)
 
-                strint11 = rdr.Item(4)
+                strnxtiface = rdr.Item(4)
                 devname = rdr.Item(0)
-                strint12 = rdr.Item(6)
+                striface = rdr.Item(6)
             End If
             rdr.Close()
             findpath = False
@@ -271,11 +271,11 @@ Partial Module modcon
             Next
 
             If nwprot = "r" Then
-                ripcondition = rip_cond_check(srcint_ip, nexthop_ip, strint12, strint11)
+                ripcondition = rip_cond_check(srcint_ip, nexthop_ip, striface, strnxtiface)
             ElseIf nwprot = "e" Then
-                eigrpcondition = eigrp_cond_check(srcint_ip, nexthop_ip, strint12, strint11)
+                eigrpcondition = eigrp_cond_check(srcint_ip, nexthop_ip, striface, strnxtiface)
             ElseIf nwprot = "o" Then
-                ospfcondition = ospf_cond_check(srcint_ip, nexthop_ip, strint12, strint11)
+                ospfcondition = ospf_cond_check(srcint_ip, nexthop_ip, striface, strnxtiface)
             End If
 
         ElseIf dev_used_ind <> 1 Then
