@@ -251,12 +251,12 @@ Partial Module modcon
         recedited = ""
         Dim reader As OleDbDataReader
 
-        Dim paramcount, OSPFspace, p As Integer
+        Dim paramcount, paramcol, p As Integer
         Dim lastcmd As String
         lastcmd = "end_cmd"
         Dim paramnofroml2 As Integer
         paramnofroml2 = 0
-        OSPFspace = 0
+        paramcol = 0
         p = 0
 
         comand = New OleDbCommand("SELECT * From tblsublabcmds WHERE command like '" & query_rec & "' and commandprompt = '" & prompt & "' And ref = " & dev_used_ind, con)
@@ -296,19 +296,19 @@ Partial Module modcon
                     ' A parameter count of 0 gives an upper bound of -1, which VB treats as an
                     ' empty array, so the loop below does not run.
                     Dim retvaluesforcmd(paramnofroml2 - 1) As String
-                    OSPFspace = 10
+                    paramcol = 10
                     p = 0
                     ' Parameters come from columns 10, 11 and 12 in turn; a fourth slot, if the
                     ' count is more than three, is taken from column 7 and the loop stops, so a
                     ' count of 4 reads columns 10, 11, 12, 7.
                     For i As Integer = 0 To paramnofroml2 - 1
-                        If OSPFspace > 12 Then
+                        If paramcol > 12 Then
                             retvaluesforcmd(p) = (reader(7))
                             Exit For
                         End If
-                        retvaluesforcmd(p) = (reader(OSPFspace))
+                        retvaluesforcmd(p) = (reader(paramcol))
                         p = p + 1
-                        OSPFspace = OSPFspace + 1
+                        paramcol = paramcol + 1
                     Next
 
                     ' Interface and subinterface prompts go to add_int_details, except when
@@ -334,7 +334,7 @@ Partial Module modcon
         Dim comand As OleDbCommand
         Dim recedited As String
         Dim reader As OleDbDataReader
-        Dim OSPFspace, p As Integer
+        Dim paramcol, p As Integer
 
 
         ' Rows in tblsublabcmds1 point to their parent through ref = tbl_index, and the "end_cmd"
@@ -348,18 +348,18 @@ Partial Module modcon
             If reader(2) = True Then
                 paramnofroml2 = reader(3)
                 Dim retvaluesforcmd(paramnofroml2 - 1) As String
-                OSPFspace = 4
+                paramcol = 4
                 p = 0
                 ' Here parameters come from columns 4, 5 and 6, then column 11 for a fourth; a
                 ' count of 4 reads columns 4, 5, 6, 11.
                 For i As Integer = 0 To paramnofroml2 - 1
-                    If OSPFspace > 6 Then
+                    If paramcol > 6 Then
                         retvaluesforcmd(p) = reader(11)
                         Exit For
                     End If
-                    retvaluesforcmd(p) = reader(OSPFspace)
+                    retvaluesforcmd(p) = reader(paramcol)
                     p = p + 1
-                    OSPFspace = OSPFspace + 1
+                    paramcol = paramcol + 1
                 Next
                 ' recedited is taken from scmds(0), so the caller must have stored the matched
                 ' command there first.
@@ -449,13 +449,13 @@ Partial Module modcon
         cmdstatus = False
         incompcmd = False
         Dim recedited As String
-        Dim paramcount, OSPFspace, p As Integer
+        Dim paramcount, paramcol, p As Integer
         Dim lastcmd As String
         lastcmd = "end_cmd"
         Dim paramnofroml2 As Integer
         paramnofroml2 = 0
         Dim cmdprompt As String
-        OSPFspace = 0
+        paramcol = 0
         p = 0
 
         recedited = ""
@@ -513,16 +513,16 @@ Partial Module modcon
                     If reader1(2) = True Then
                         paramnofroml2 = reader1(3)
                         Dim retvaluesforcmd(paramnofroml2 - 1) As String
-                        OSPFspace = 4
+                        paramcol = 4
                         p = 0
                         For i As Integer = 0 To paramnofroml2 - 1
-                            If OSPFspace > 6 Then
+                            If paramcol > 6 Then
                                 retvaluesforcmd(p) = reader1(11)
                                 Exit For
                             End If
-                            retvaluesforcmd(p) = reader1(OSPFspace)
+                            retvaluesforcmd(p) = reader1(paramcol)
                             p = p + 1
-                            OSPFspace = OSPFspace + 1
+                            paramcol = paramcol + 1
                         Next
                         recedited = scmds(0)
                         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
@@ -556,18 +556,18 @@ Partial Module modcon
                     recedited = reader(3)
                     paramnofroml2 = reader(9)
                     Dim retvaluesforcmd(paramnofroml2 - 1) As String
-                    OSPFspace = 10
+                    paramcol = 10
                     p = 0
                     ' Same layout as the other first-level lookup, but the fourth parameter is
                     ' read from column 17, not column 7.
                     For i As Integer = 0 To paramnofroml2 - 1
-                        If OSPFspace > 12 Then
+                        If paramcol > 12 Then
                             retvaluesforcmd(p) = (reader(17))
                             Exit For
                         End If
-                        retvaluesforcmd(p) = (reader(OSPFspace))
+                        retvaluesforcmd(p) = (reader(paramcol))
                         p = p + 1
-                        OSPFspace = OSPFspace + 1
+                        paramcol = paramcol + 1
                     Next
                     If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
                         add_int_details(retvaluesforcmd, recedited)
