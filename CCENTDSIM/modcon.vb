@@ -392,7 +392,6 @@ Partial Module modcon
     ''' while two or more matches return just "sh".
     ''' </summary>
     Private Function condtocheck_docommand(ByVal qrec As String) As String
-        Dim qrec_Rval As String
         Dim comand As OleDbCommand
         Dim reader As OleDbDataReader
         Dim tcount As Integer
@@ -429,8 +428,7 @@ Partial Module modcon
         If paramst = "" Then
             paramst = qtsplit(1)
         End If
-        qrec_Rval = paramst
-        Return qrec_Rval
+        Return paramst
 
     End Function
 
