@@ -371,7 +371,6 @@ Partial Module modcon
         Dim rout_bool As Boolean
         Dim newbool As Boolean
         Dim k As Integer
-        Dim result() As String
         '*************************************************************************************
 
         com = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip], [" & riptbl & "].[next_hopip]," _
@@ -424,8 +423,7 @@ Partial Module modcon
         Loop
         rs1.Close()
         '*************************************************************************************
-        result = src_interfaceip
-        Return result
+        Return src_interfaceip
     End Function
 
     ''' <summary>
