@@ -102,10 +102,10 @@ Partial Module modcon
                     paramvble = routvbles(i)
                     ' Column names cannot be passed as OleDb parameters, so each routvbles entry
                     ' is joined into the SQL text and must be a valid int_det column name.
-                    strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = ? where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                    strquery = "UPDATE int_det SET " + paramvble + "  = ? where (int_name= ? and ref = " + CStr(dev_index) + ") "
                     cmd = New OleDbCommand(strquery, con)
-                    cmd.Parameters.AddWithValue("?", CStr(routvalues(vblc)))
-                    cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                    cmd.Parameters.AddWithValue("?", routvalues(vblc))
+                    cmd.Parameters.AddWithValue("?", interface_type)
                     cmd.ExecuteNonQuery()
                     vblc = vblc + 1
                 End If
@@ -115,10 +115,10 @@ Partial Module modcon
             For i = 0 To routlen
                 If routvalues(vblc) <> "" Then
                     paramvble = routvbles(i)
-                    strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = ? where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                    strquery = "UPDATE int_det SET " + paramvble + "  = ? where (int_name= ? and ref = " + CStr(dev_index) + ") "
                     cmd = New OleDbCommand(strquery, con)
-                    cmd.Parameters.AddWithValue("?", CStr(routvalues(vblc)))
-                    cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                    cmd.Parameters.AddWithValue("?", routvalues(vblc))
+                    cmd.Parameters.AddWithValue("?", interface_type)
                     cmd.ExecuteNonQuery()
                     vblc = vblc + 1
                 End If
@@ -128,10 +128,10 @@ Partial Module modcon
             For i = 0 To routlen
                 If routvalues(vblc) <> "" Then
                     paramvble = routvbles(i)
-                    strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = ? where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                    strquery = "UPDATE int_det SET " + paramvble + "  = ? where (int_name= ? and ref = " + CStr(dev_index) + ") "
                     cmd = New OleDbCommand(strquery, con)
-                    cmd.Parameters.AddWithValue("?", CStr(routvalues(vblc)))
-                    cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                    cmd.Parameters.AddWithValue("?", routvalues(vblc))
+                    cmd.Parameters.AddWithValue("?", interface_type)
                     cmd.ExecuteNonQuery()
                     vblc = vblc + 1
                 End If
@@ -150,9 +150,9 @@ Partial Module modcon
             For i = routlen To 0 Step -1
                 paramvble = routvbles(i)
                 Dim strquery As String
-                strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'Not Set' where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                strquery = "UPDATE int_det SET " + paramvble + "  = 'Not Set' where (int_name= ? and ref = " + CStr(dev_index) + ") "
                 cmd = New OleDbCommand(strquery, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             Next
         End If
@@ -175,9 +175,9 @@ Partial Module modcon
             For i = routlen To 0 Step -1
                 paramvble = routvbles(i)
                 Dim strquery As String
-                strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'enabled' where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                strquery = "UPDATE int_det SET " + paramvble + "  = 'enabled' where (int_name= ? and ref = " + CStr(dev_index) + ") "
                 cmd = New OleDbCommand(strquery, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             Next
         End If
@@ -185,9 +185,9 @@ Partial Module modcon
             For i = routlen To 0 Step -1
                 paramvble = routvbles(i)
                 Dim strquery As String
-                strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'disabled' where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                strquery = "UPDATE int_det SET " + paramvble + "  = 'disabled' where (int_name= ? and ref = " + CStr(dev_index) + ") "
                 cmd = New OleDbCommand(strquery, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             Next
         End If
@@ -203,9 +203,9 @@ Partial Module modcon
                 Dim strquery As String
                 ' when interface type is loopback0 we are not changing the status command settings
                 If interface_type <> "loopback0" Then
-                    strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'down' where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                    strquery = "UPDATE int_det SET " + paramvble + "  = 'down' where (int_name= ? and ref = " + CStr(dev_index) + ") "
                     cmd = New OleDbCommand(strquery, con)
-                    cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                    cmd.Parameters.AddWithValue("?", interface_type)
                     cmd.ExecuteNonQuery()
                 End If
             Next
@@ -214,21 +214,21 @@ Partial Module modcon
                 Dim query As String
                 ' int_status 0 marks the interface down in each routing table, matching the 'down'
                 ' written to int_det.
-                query = "UPDATE " + CStr(riptbl) + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
+                query = "UPDATE " + riptbl + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
                 cmd = New OleDbCommand(query, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
-                query = "UPDATE " + CStr(osiptbl) + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
+                query = "UPDATE " + osiptbl + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
                 cmd = New OleDbCommand(query, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
-                query = "UPDATE " + CStr(eiiptbl) + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
+                query = "UPDATE " + eiiptbl + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
                 cmd = New OleDbCommand(query, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
-                query = "UPDATE " + CStr(bgpiptbl) + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
+                query = "UPDATE " + bgpiptbl + " SET int_status = 0  where int_name = ? and ref = " + CStr(dev_index) + " "
                 cmd = New OleDbCommand(query, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             End If
         End If
@@ -237,29 +237,29 @@ Partial Module modcon
             For i = routlen To 0 Step -1
                 paramvble = routvbles(i)
                 Dim strquery As String
-                strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'up'" + " where (int_name= ? and ref = " + CStr(dev_index) + ") "
+                strquery = "UPDATE int_det SET " + paramvble + "  = 'up'" + " where (int_name= ? and ref = " + CStr(dev_index) + ") "
                 cmd = New OleDbCommand(strquery, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             Next
             ' Echoes the command into the saved console text as a new CRLF-separated line.
             modsave.strconsoleres1 = modsave.strconsoleres1 + Chr(13) + Chr(10) + deviceused + prompt + interface_type + "#no shutdown"
             Dim query As String
-            query = "UPDATE " + CStr(riptbl) + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
+            query = "UPDATE " + riptbl + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
             cmd = New OleDbCommand(query, con)
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", interface_type)
             cmd.ExecuteNonQuery()
-            query = "UPDATE " + CStr(osiptbl) + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
+            query = "UPDATE " + osiptbl + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
             cmd = New OleDbCommand(query, con)
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", interface_type)
             cmd.ExecuteNonQuery()
-            query = "UPDATE " + CStr(eiiptbl) + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
+            query = "UPDATE " + eiiptbl + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
             cmd = New OleDbCommand(query, con)
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", interface_type)
             cmd.ExecuteNonQuery()
-            query = "UPDATE " + CStr(bgpiptbl) + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
+            query = "UPDATE " + bgpiptbl + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
             cmd = New OleDbCommand(query, con)
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", interface_type)
             cmd.ExecuteNonQuery()
         End If
     End Sub
@@ -275,24 +275,24 @@ Partial Module modcon
             ' encapsulation and the second gets its type, so routvbles needs at least two entries.
             paramvble = routvbles(paramind)
             Dim strquery As String
-            strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'framerelay' where (int_name= ? and ref = " + CStr(dev_ind) + ") "
+            strquery = "UPDATE int_det SET " + paramvble + "  = 'framerelay' where (int_name= ? and ref = " + CStr(dev_ind) + ") "
             cmd = New OleDbCommand(strquery, con)
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", interface_type)
             cmd.ExecuteNonQuery()
             ' Without a word after "frame-relay" the type column is set to 'cisco'. Otherwise the
             ' third word is stored as typed.
             If scmds(2) = "" Then
                 paramvble = routvbles(paramind + 1)
-                strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = 'cisco' where (int_name= ? and ref = " + CStr(dev_ind) + ") "
+                strquery = "UPDATE int_det SET " + paramvble + "  = 'cisco' where (int_name= ? and ref = " + CStr(dev_ind) + ") "
                 cmd = New OleDbCommand(strquery, con)
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             ElseIf scmds(2) <> "" Then
                 paramvble = routvbles(paramind + 1)
-                strquery = "UPDATE int_det SET " + CStr(paramvble) + "  = ? where (int_name= ? and ref = " + CStr(dev_ind) + ") "
+                strquery = "UPDATE int_det SET " + paramvble + "  = ? where (int_name= ? and ref = " + CStr(dev_ind) + ") "
                 cmd = New OleDbCommand(strquery, con)
-                cmd.Parameters.AddWithValue("?", CStr(scmds(2)))
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", scmds(2))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
             End If
 
@@ -322,8 +322,8 @@ Partial Module modcon
                 ' adding_ipmaskto_routingtable excludes.
                 query = "UPDATE sw_riplist SET mast_ip = 'UA' where mast_dev = ? and mast_int = ? "
                 cmd = New OleDbCommand(query, con)
-                cmd.Parameters.AddWithValue("?", CStr(deviceused))
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", deviceused)
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
 
             End If
@@ -346,7 +346,7 @@ Partial Module modcon
             ' comes from the routing device table, not from the dev_index used for int_det.
             query = "select ip_add from dhcp_info_tbl where ref=" + CStr(rparamind) + " and int_name=? and ip_add<>'UA'"
             cmd = New OleDbCommand(query, con)
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", interface_type)
             dr = cmd.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
@@ -366,18 +366,18 @@ Partial Module modcon
             ' records the new address against this device and interface.
             query = "UPDATE sw_riplist SET mast_ip = ? where mast_dev = ? and mast_int = ? "
             cmd = New OleDbCommand(query, con)
-            cmd.Parameters.AddWithValue("?", CStr(ip_add))
-            cmd.Parameters.AddWithValue("?", CStr(deviceused))
-            cmd.Parameters.AddWithValue("?", CStr(interface_type))
+            cmd.Parameters.AddWithValue("?", ip_add)
+            cmd.Parameters.AddWithValue("?", deviceused)
+            cmd.Parameters.AddWithValue("?", interface_type)
             cmd.ExecuteNonQuery()
         End If
         For i = 0 To routlen
             If routvalues(vblc) <> "" Then
                 paramvble = routvbles(i)
-                query = "UPDATE int_det SET " + CStr(paramvble) + " = ? where int_name = ? and ref = " + CStr(dev_index) + ""
+                query = "UPDATE int_det SET " + paramvble + " = ? where int_name = ? and ref = " + CStr(dev_index) + ""
                 cmd = New OleDbCommand(query, con)
-                cmd.Parameters.AddWithValue("?", CStr(routvalues(vblc)))
-                cmd.Parameters.AddWithValue("?", CStr(interface_type))
+                cmd.Parameters.AddWithValue("?", routvalues(vblc))
+                cmd.Parameters.AddWithValue("?", interface_type)
                 cmd.ExecuteNonQuery()
                 vblc = vblc + 1
             End If
@@ -402,8 +402,8 @@ Partial Module modcon
         Dim t_int() As String
         ReDim t_dev(0)
         ReDim t_int(0)
-        strquery = "SELECT [" + CStr(rdevtble) + "].[dev_name], [" + CStr(riptbl) + "].[int_name],[" + CStr(riptbl) + "].[ip], [" + CStr(riptbl) + "].[mask] FROM " + CStr(rdevtble) + " INNER JOIN " _
-                   + CStr(riptbl) + " ON [" + CStr(rdevtble) + "].[dev_no]=[" + CStr(riptbl) + "].[ref]"
+        strquery = "SELECT [" + rdevtble + "].[dev_name], [" + riptbl + "].[int_name],[" + riptbl + "].[ip], [" + riptbl + "].[mask] FROM " + rdevtble + " INNER JOIN " _
+                   + riptbl + " ON [" + rdevtble + "].[dev_no]=[" + riptbl + "].[ref]"
         cmd = New OleDbCommand(strquery, con)
         dataread = cmd.ExecuteReader()
         Dim z As Integer
@@ -421,7 +421,7 @@ Partial Module modcon
         While dataread.Read()
             t_device = dataread(0)
             cmd = New OleDbCommand("SELECT dev_index FROM device where Device_Name = ? ", con)
-            cmd.Parameters.AddWithValue("?", CStr(t_device))
+            cmd.Parameters.AddWithValue("?", t_device)
             dataread1 = cmd.ExecuteReader()
             If dataread1.HasRows Then
                 dataread1.Read()
@@ -441,7 +441,7 @@ Partial Module modcon
             dev_name = vintip(0, j)
             int_name = vintip(1, j)
             cmd = New OleDbCommand("SELECT dev_index FROM  device where Device_Name = ? ", con)
-            cmd.Parameters.AddWithValue("?", CStr(dev_name))
+            cmd.Parameters.AddWithValue("?", dev_name)
             dataread = cmd.ExecuteReader()
             If dataread.HasRows Then
                 dataread.Read()
@@ -454,11 +454,11 @@ Partial Module modcon
                 ntintid_ipadd = fetch_ipaddressfor_devind2(dev_name)
                 ntintid_addmask = fetch_subnetmaskfor_devind2(dev_name)
             End If
-            strquery = "SELECT [" + CStr(riptbl) + "].[next_hop_devname],[" + CStr(riptbl) + "].[ip],[" + CStr(riptbl) + "].[next_hopip],[" + CStr(riptbl) + "].[next_hopmask],[" + CStr(riptbl) + "].[mask] FROM " + CStr(rdevtble) + " INNER JOIN " _
-                   + CStr(riptbl) + " ON [" + CStr(rdevtble) + "].[dev_no]=[" + CStr(riptbl) + "].[ref] where dev_name = ? and int_name = ? "
+            strquery = "SELECT [" + riptbl + "].[next_hop_devname],[" + riptbl + "].[ip],[" + riptbl + "].[next_hopip],[" + riptbl + "].[next_hopmask],[" + riptbl + "].[mask] FROM " + rdevtble + " INNER JOIN " _
+                   + riptbl + " ON [" + rdevtble + "].[dev_no]=[" + riptbl + "].[ref] where dev_name = ? and int_name = ? "
             cmd = New OleDbCommand(strquery, con)
-            cmd.Parameters.AddWithValue("?", CStr(dev_name))
-            cmd.Parameters.AddWithValue("?", CStr(int_name))
+            cmd.Parameters.AddWithValue("?", dev_name)
+            cmd.Parameters.AddWithValue("?", int_name)
             dataread = cmd.ExecuteReader
             ' The device and interface pair came from the same join in the first pass, so a row is
             ' expected here.
