@@ -243,7 +243,7 @@ Partial Module modcon
                 cmd.ExecuteNonQuery()
             Next
             ' Echoes the command into the saved console text as a new CRLF-separated line.
-            modsave.strconsoleres1 = modsave.strconsoleres1 + Chr(13) + Chr(10) + deviceused + prompt + interface_type + "#no shutdown"
+            modsave.strconsoleres1 = modsave.strconsoleres1 + vbCrLf + deviceused + prompt + interface_type + "#no shutdown"
             Dim query As String
             query = "UPDATE " + riptbl + " SET int_status = 1  where int_name = ? and ref = " + CStr(dev_index)
             cmd = New OleDbCommand(query, con)
