@@ -13,8 +13,8 @@ Partial Module modcon
         Dim j, i As Integer
         Dim t, t2 As String()
         Dim tempstr, intname As String
-        Dim primaryntwrk, nxtipadd, nxthopint As String
-        Dim ipadd, intnames, mask2 As String()
+        Dim nxthopintname, nxthopdev, nxthopip As String
+        Dim ipadd, intnames, via_ip As String()
         Dim mymask, resolveflag As String()
         mainstr = ""
         tempstr = ""
@@ -25,7 +25,7 @@ Partial Module modcon
         ' The four arrays run in step: each row fills the last slot and then grows all four by
         ' one, so the final slot is always left empty.
         ReDim Preserve ipadd(0)
-        ReDim Preserve mask2(0)
+        ReDim Preserve via_ip(0)
         ReDim Preserve intnames(0)
         ReDim Preserve resolveflag(0)
         While r1.Read
@@ -40,11 +40,11 @@ Partial Module modcon
             ipadd(UBound(ipadd)) = tempstr
             ' "NA" marks a directly connected network; learned rows store the next-hop value in
             ' this slot instead.
-            mask2(UBound(mask2)) = "NA"
+            via_ip(UBound(via_ip)) = "NA"
             intnames(UBound(intnames)) = r1.Item(0)
             resolveflag(UBound(resolveflag)) = "N"
             ReDim Preserve ipadd(UBound(ipadd) + 1)
-            ReDim Preserve mask2(UBound(mask2) + 1)
+            ReDim Preserve via_ip(UBound(via_ip) + 1)
             ReDim Preserve intnames(UBound(intnames) + 1)
             ReDim Preserve resolveflag(UBound(resolveflag) + 1)
         End While
@@ -55,18 +55,18 @@ Partial Module modcon
         r1 = cmd.ExecuteReader
         While r1.Read
             intname = r1.Item(0)
-            nxtipadd = r1.Item(1)
-            primaryntwrk = r1.Item(2)
-            nxthopint = r1.Item(3)
+            nxthopdev = r1.Item(1)
+            nxthopintname = r1.Item(2)
+            nxthopip = r1.Item(3)
             ' The neighbour's networks are added only when interfaceup_check returns True for this
             ' row's next-hop value.
-            If interfaceup_check(nxthopint) = True Then
+            If interfaceup_check(nxthopip) = True Then
                 ' This lists the neighbour's active RIP interfaces except those whose next hop is
                 ' this device.
                 cmd = New OleDbCommand("SELECT [" + riptbl + "].[int_name],[" + riptbl + "].[ip],[" + riptbl + "].[mask]" + " FROM " + rdevtble + " INNER JOIN " + riptbl + " ON [" + rdevtble + "].[dev_no]=[" + riptbl + "].[ref] where [" + rdevtble + "].[dev_name] = ? and [" + riptbl + "].[nw_protocol] = 'r' and [" + riptbl + "].[next_hop_devname] <> ? and [" + riptbl + "].[int_status] = yes", con)
                 ' OLE DB parameters are positional, so the neighbour name must be added first for
                 ' dev_name and deviceused second for next_hop_devname.
-                cmd.Parameters.AddWithValue("?", nxtipadd)
+                cmd.Parameters.AddWithValue("?", nxthopdev)
                 cmd.Parameters.AddWithValue("?", deviceused)
                 r2 = cmd.ExecuteReader
                 While r2.Read
@@ -77,11 +77,11 @@ Partial Module modcon
                         tempstr = tempstr + "." + CStr(CLng(t(j)) And CLng(t2(j)))
                     Next
                     ipadd(UBound(ipadd)) = tempstr
-                    mask2(UBound(mask2)) = nxthopint
+                    via_ip(UBound(via_ip)) = nxthopip
                     intnames(UBound(intnames)) = intname
                     resolveflag(UBound(resolveflag)) = "N"
                     ReDim Preserve ipadd(UBound(ipadd) + 1)
-                    ReDim Preserve mask2(UBound(mask2) + 1)
+                    ReDim Preserve via_ip(UBound(via_ip) + 1)
                     ReDim Preserve intnames(UBound(intnames) + 1)
                     ReDim Preserve resolveflag(UBound(resolveflag) + 1)
                 End While
@@ -100,13 +100,13 @@ Partial Module modcon
                 ' The first octet picks the class: 1 to 127 is A, 128 to 191 is B, 192 to 223 is
                 ' C; 0 and 224 or more add nothing.
                 If class3 > 0 And class3 < 128 Then
-                    mainstr = mainstr + vbCrLf + condfor_classAipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classAipadd(ipadd, resolveflag, intnames, via_ip, class3, strtmp)
                 ElseIf class3 > 127 And class3 < 192 Then
                     class3 = mymask(0) + "." + mymask(1)
-                    mainstr = mainstr + vbCrLf + condfor_classBipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classBipadd(ipadd, resolveflag, intnames, via_ip, class3, strtmp)
                 ElseIf class3 > 191 And class3 < 224 Then
                     class3 = mymask(0) + "." + mymask(1) + "." + mymask(2)
-                    mainstr = mainstr + vbCrLf + condfor_classCipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classCipadd(ipadd, resolveflag, intnames, via_ip, class3, strtmp)
                 End If
             End If
         Next
@@ -129,8 +129,8 @@ Partial Module modcon
         Dim i, j As Integer
         Dim t, t2 As String()
         Dim tempstr, intname As String
-        Dim primaryntwrk, nxtipadd, nxthopint As String
-        Dim ipadd, intnames, mask2 As String()
+        Dim nxthopintname, nxthopdev, nxthopip As String
+        Dim ipadd, intnames, via_ip As String()
         Dim mymask, resolveflag As String()
         mainstr = ""
         tempstr = ""
@@ -139,7 +139,7 @@ Partial Module modcon
         cmd.Parameters.AddWithValue("?", deviceused)
         r1 = cmd.ExecuteReader
         ReDim Preserve ipadd(0)
-        ReDim Preserve mask2(0)
+        ReDim Preserve via_ip(0)
         ReDim Preserve intnames(0)
         ReDim Preserve resolveflag(0)
         While r1.Read
@@ -150,11 +150,11 @@ Partial Module modcon
                 tempstr = tempstr + "." + CStr(CLng(t(j)) And CLng(t2(j)))
             Next
             ipadd(UBound(ipadd)) = tempstr
-            mask2(UBound(mask2)) = "NA"
+            via_ip(UBound(via_ip)) = "NA"
             intnames(UBound(intnames)) = r1.Item(0)
             resolveflag(UBound(resolveflag)) = "N"
             ReDim Preserve ipadd(UBound(ipadd) + 1)
-            ReDim Preserve mask2(UBound(mask2) + 1)
+            ReDim Preserve via_ip(UBound(via_ip) + 1)
             ReDim Preserve intnames(UBound(intnames) + 1)
             ReDim Preserve resolveflag(UBound(resolveflag) + 1)
         End While
@@ -164,13 +164,13 @@ Partial Module modcon
         r1 = cmd.ExecuteReader
         While r1.Read
             intname = r1.Item(0)
-            nxtipadd = r1.Item(1)
-            primaryntwrk = r1.Item(2)
-            nxthopint = r1.Item(3)
+            nxthopdev = r1.Item(1)
+            nxthopintname = r1.Item(2)
+            nxthopip = r1.Item(3)
             'check if interface status is up and running
-            If interfaceup_check(nxthopint) = True Then
+            If interfaceup_check(nxthopip) = True Then
                 cmd = New OleDbCommand("SELECT [" + bgpiptbl + "].[int_name],[" + bgpiptbl + "].[ip_add],[" + bgpiptbl + "].[mask_add]" + " FROM " + bgpdevtbl + " INNER JOIN " + bgpiptbl + " ON [" + bgpdevtbl + "].[dev_no]=[" + bgpiptbl + "].[ref] where [" + bgpdevtbl + "].[dev_name] = ? and [" + bgpiptbl + "].[nw_protocol] = 'b' and [" + bgpiptbl + "].[next_hop_devname] <> ? and [" + bgpiptbl + "].[int_status] = 1  ", con)
-                cmd.Parameters.AddWithValue("?", nxtipadd)
+                cmd.Parameters.AddWithValue("?", nxthopdev)
                 cmd.Parameters.AddWithValue("?", deviceused)
                 r2 = cmd.ExecuteReader
                 While r2.Read
@@ -181,11 +181,11 @@ Partial Module modcon
                         tempstr = tempstr + "." + CStr(CLng(t(j)) And CLng(t2(j)))
                     Next
                     ipadd(UBound(ipadd)) = tempstr
-                    mask2(UBound(mask2)) = nxthopint
+                    via_ip(UBound(via_ip)) = nxthopip
                     intnames(UBound(intnames)) = intname
                     resolveflag(UBound(resolveflag)) = "N"
                     ReDim Preserve ipadd(UBound(ipadd) + 1)
-                    ReDim Preserve mask2(UBound(mask2) + 1)
+                    ReDim Preserve via_ip(UBound(via_ip) + 1)
                     ReDim Preserve intnames(UBound(intnames) + 1)
                     ReDim Preserve resolveflag(UBound(resolveflag) + 1)
                 End While
@@ -199,13 +199,13 @@ Partial Module modcon
                 mymask = Split(ipadd(i), ".")
                 class3 = mymask(0)
                 If class3 > 0 And class3 < 128 Then
-                    mainstr = mainstr + vbCrLf + condfor_classAipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classAipadd(ipadd, resolveflag, intnames, via_ip, class3, strtmp)
                 ElseIf class3 > 127 And class3 < 192 Then
                     class3 = mymask(0) + "." + mymask(1)
-                    mainstr = mainstr + vbCrLf + condfor_classBipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classBipadd(ipadd, resolveflag, intnames, via_ip, class3, strtmp)
                 ElseIf class3 > 191 And class3 < 224 Then
                     class3 = mymask(0) + "." + mymask(1) + "." + mymask(2)
-                    mainstr = mainstr + vbCrLf + condfor_classCipadd(ipadd, resolveflag, intnames, mask2, class3, strtmp)
+                    mainstr = mainstr + vbCrLf + condfor_classCipadd(ipadd, resolveflag, intnames, via_ip, class3, strtmp)
                 End If
             End If
         Next
