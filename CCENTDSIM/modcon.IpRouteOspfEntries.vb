@@ -7,8 +7,8 @@ Partial Friend Module modcon
      ''' the networks of its OSPF neighbours, then formats them by address class.
      ''' </summary>
      Private Function findospfdet(ByVal strtmp As String) As String
-        Dim stradnwbrd, strnonadjospfnw, strospfintname, str22, strint, strif As String
-        Dim str33, sadd As String
+        Dim stradnwbrd, strnonadjospfnw, strospfintname, strnxthopintname, strnxthopdev, strif As String
+        Dim strnxthopip, sadd As String
         Dim tmparray1(), tmparray2() As String
         Dim i, clsid, flg As Integer
         Dim cmd As OleDbCommand
@@ -51,17 +51,17 @@ Partial Friend Module modcon
 
         While rd.Read()
             strospfintname = rd.Item(0)
-            strint = rd.Item(1)
-            str22 = rd.Item(2)
-            str33 = rd.Item(3)
-            If interfaceup_check(str33) = True Then
+            strnxthopdev = rd.Item(1)
+            strnxthopintname = rd.Item(2)
+            strnxthopip = rd.Item(3)
+            If interfaceup_check(strnxthopip) = True Then
                 ' This reads the neighbour device's OSPF interfaces, leaving out the ones whose
                 ' next hop is this device. Each one is stored with the neighbour's address in
                 ' adnwbrd.
                 cmd = New OleDbCommand("SELECT [" & osiptbl & "].[int_name],[" & osiptbl & "].[ip],[" & osiptbl & "].[mask] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name] = ? and [" & osiptbl & "].[nw_protocol] = 'o' and [" & osiptbl & "].[next_hop_devname] <> ? and [" & osiptbl & "].[int_status] =yes", con)
                 ' OleDb binds ? placeholders by position, not by name. These two values must stay
                 ' in the same order as the ? marks in the query.
-                cmd.Parameters.AddWithValue("dev_name", If(strint, ""))
+                cmd.Parameters.AddWithValue("dev_name", If(strnxthopdev, ""))
                 cmd.Parameters.AddWithValue("next_hop_devname", If(deviceused, ""))
                 rd1 = cmd.ExecuteReader
                 While rd1.Read()
@@ -73,7 +73,7 @@ Partial Friend Module modcon
                     Next
 
                     nwordadd(UBound(nwordadd)) = stradnwbrd
-                    adnwbrd(UBound(adnwbrd)) = str33
+                    adnwbrd(UBound(adnwbrd)) = strnxthopip
                     ospfint(UBound(ospfint)) = strospfintname
                     ntkosnexhpip(UBound(ntkosnexhpip)) = "N"
                     ReDim Preserve nwordadd(UBound(nwordadd) + 1)
@@ -92,7 +92,6 @@ Partial Friend Module modcon
         For i = 0 To UBound(nwordadd) - 1
             ' Every entry built above is set to "N".
             If ntkosnexhpip(i) = "N" Then
-                str33 = nwordadd(i)
                 tmparray1 = Split(nwordadd(i), ".")
                 sadd = tmparray1(0)
                 ' The first octet picks the class: 1-127 is A, 128-191 is B and 192-223 is C.
