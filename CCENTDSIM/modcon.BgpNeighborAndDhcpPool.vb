@@ -83,14 +83,14 @@ Partial Module modcon
     Private Function condtocheckremoteas(dev_num As Integer, as_num As Integer) As Boolean
         Dim com As OleDbCommand = New OleDbCommand("select as_number from " & bgpiptbl & " where nw_protocol='b' and ref=" & dev_num, con)
         Dim reader As OleDbDataReader = com.ExecuteReader
-        Dim a As Integer
+        Dim intdevasnum As Integer
         If reader.HasRows Then
             reader.Read()
-            a = reader(0)
+            intdevasnum = reader(0)
             reader.Close()
             ' An AS of 0 counts as not configured and never matches.
-            If a <> 0 Then
-                If (a = as_num) Then
+            If intdevasnum <> 0 Then
+                If (intdevasnum = as_num) Then
                     Return True
                 Else
                     Return False
