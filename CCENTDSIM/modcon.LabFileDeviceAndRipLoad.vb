@@ -142,7 +142,7 @@ Partial Module modcon
         Dim val As String
         Dim val1 As String
         Dim indexdev As Integer
-        Dim i, x, y, j As Integer
+        Dim intdevindex, x, y, j As Integer
         Dim textLine = ""
         dev_name = ""
         dev_type = ""
@@ -173,14 +173,14 @@ Partial Module modcon
                     Or dev_name = "806" Or dev_name = "1710" Or dev_name = "1720" Or dev_name = "3620" Or dev_name = "3640" Or dev_name = "2610XM" _
                     Or dev_name = "2620XM" Or dev_name = "1905" Or dev_name = "1921" Or dev_name = "1941" _
                     Or dev_name = "2611XM" Or dev_name = "2621XM" Then
-                        i = 1
+                        intdevindex = 1
                         dev_type = dev_name
                     ElseIf dev_name = "2950" Or dev_name = "1912" Or dev_name = "2960-8TC-L" Or dev_name = "2960-24TT-L" Or dev_name = "2970G-24T" _
                         Or dev_name = "2960S-24PS-L" Then
-                        i = 2
+                        intdevindex = 2
                         dev_type = dev_name
                     ElseIf dev_name = "PC" Or dev_name = "Work Station" Then
-                        i = 3
+                        intdevindex = 3
                         dev_type = dev_name
                     End If
 
@@ -190,7 +190,7 @@ Partial Module modcon
                     dev_name = Right(dev_name, Len(dev_name) - 1)
 
                     cmd = New OleDbCommand("INSERT INTO device (dev_index,Dev_cat,Device_Name) VALUES (?, ?, ?)", con)
-                    cmd.Parameters.AddWithValue("?", i)
+                    cmd.Parameters.AddWithValue("?", intdevindex)
                     cmd.Parameters.AddWithValue("?", dev_type)
                     cmd.Parameters.AddWithValue("?", dev_name)
                     cmd.ExecuteNonQuery()
