@@ -230,13 +230,13 @@ Partial Module modcon
         Dim r1, r2 As OleDbDataReader
         Dim redistripeigrp As Boolean
         Dim redistripospf As Boolean
-        Dim onexthopint, eiprouteadd, nextthopipadd As String
+        Dim onexthopdev, outintname, nextthopipadd As String
         Dim myrouter As Integer
         Dim subnwpr As String
         Dim temp() As String
         Dim firstoct, secondoct As String
         functo_retredistforrip = ""
-        eiprouteadd = ""
+        outintname = ""
         nextthopipadd = ""
 
 
@@ -275,30 +275,30 @@ Partial Module modcon
                     temp = Split(r1.Item(5), ".")
                     firstoct = temp(0)
                     secondoct = temp(1)
-                    onexthopint = r1.Item(3)
-                    ' The first interface of that router whose next hop differs from onexthopint
+                    onexthopdev = r1.Item(3)
+                    ' The first interface of that router whose next hop differs from onexthopdev
                     ' supplies the outgoing interface name and the via address.
                     cmd = New OleDbCommand("select int_name,ip from " + eiiptbl + " where ref=" + CStr(myrouter) + " and ip<>'UA' and next_hop_devname<>?", con)
-                    cmd.Parameters.AddWithValue("?", onexthopint)
+                    cmd.Parameters.AddWithValue("?", onexthopdev)
                     r2 = cmd.ExecuteReader
-                    eiprouteadd = ""
+                    outintname = ""
                     nextthopipadd = ""
                     If r2.HasRows = True Then
                         r2.Read()
-                        eiprouteadd = r2.Item(0)
+                        outintname = r2.Item(0)
                         nextthopipadd = r2.Item(1)
                     End If
                     r2.Close()
                     ' firstoct is a string here and is compared as a number, using the same class
                     ' ranges as findriproute.
                     If firstoct > 0 And firstoct < 128 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + ".0.0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + ".0.0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + outintname
                     ElseIf firstoct > 127 And firstoct < 192 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + "." + secondoct + ".0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + "." + secondoct + ".0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + outintname
                     ElseIf firstoct > 191 And firstoct < 224 Then
                         ' For class C the heading repeats the subnet itself instead of a shortened
                         ' network.
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + subnwpr + " is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + subnwpr + " is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + outintname
                     End If
                 End If
                 r1.Close()
@@ -312,24 +312,24 @@ Partial Module modcon
                     temp = Split(r1.Item(5), ".")
                     firstoct = temp(0)
                     secondoct = temp(1)
-                    onexthopint = r1.Item(3)
+                    onexthopdev = r1.Item(3)
                     cmd = New OleDbCommand("select int_name,ip from " + osiptbl + " where ref=" + CStr(myrouter) + " and ip<>'UA' and next_hop_devname<>?", con)
-                    cmd.Parameters.AddWithValue("?", onexthopint)
+                    cmd.Parameters.AddWithValue("?", onexthopdev)
                     r2 = cmd.ExecuteReader
-                    eiprouteadd = ""
+                    outintname = ""
                     nextthopipadd = ""
                     If r2.HasRows = True Then
                         r2.Read()
-                        eiprouteadd = r2.Item(0)
+                        outintname = r2.Item(0)
                         nextthopipadd = r2.Item(1)
                     End If
                     r2.Close()
                     If firstoct > 0 And firstoct < 128 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + ".0.0.0 is subnetted, 1 subnets " + vbCrLf + "R        " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + ".0.0.0 is subnetted, 1 subnets " + vbCrLf + "R        " + subnwpr + " [170/284160] via " + nextthopipadd + " " + outintname
                     ElseIf firstoct > 127 And firstoct < 192 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + "." + secondoct + ".0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + firstoct + "." + secondoct + ".0.0 is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + outintname
                     ElseIf firstoct > 191 And firstoct < 224 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) + subnwpr + " is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + eiprouteadd
+                        functo_retredistforrip = functo_retredistforrip + Space(6) + subnwpr + " is subnetted, 1 subnets " + vbCrLf + "R       " + subnwpr + " [170/284160] via " + nextthopipadd + " " + outintname
                     End If
                 End If
                 r1.Close()
