@@ -15,7 +15,7 @@ Partial Module modcon
         Dim disp_header As String
         Dim disp_ntpentry As String
         Dim idx As Integer
-        Dim forglobalsake As Integer
+        Dim intaddrwidth As Integer
 
         Dim strntp_devip As String
 
@@ -44,14 +44,14 @@ Partial Module modcon
             start_dev = deviceused 'initialise global variables
             src_dev = deviceused
 
-            forglobalsake = Len(str_n) + 2
+            intaddrwidth = Len(str_n) + 2
             ' Only servers that have an address, are not "UA", and answer a ping get a line.
             ' Unreachable servers leave only the header.
             If str_n <> "" And str_n <> "UA" Then
                 ping_success = route_ping(str_n)
                 If ping_success = True Then
 
-                    disp_ntpentry = disp_ntpentry & "*~" & str_n & Space(20 - forglobalsake) & _
+                    disp_ntpentry = disp_ntpentry & "*~" & str_n & Space(20 - intaddrwidth) & _
                         strntp_devip & Space(18 - (Len(strntp_devip))) & intntpstratum & Space(5 - Len(CStr(intntpstratum))) & _
                         "-     -     -      -      -       -" & vbCrLf
                 End If
