@@ -102,7 +102,7 @@ Partial Module modcon
     ''' </summary>
     Private Function condfor_maptagandword1(cmndvalue As String) As Boolean
         Dim ln As Integer
-        Dim a As Boolean
+        Dim blnletters As Boolean
         Dim asc1 As Integer, ch As String
         Dim i As Integer
         Dim tmpstr As String
@@ -112,15 +112,15 @@ Partial Module modcon
             ch = Left(tmpstr, 1)
             asc1 = Asc(ch)
             If (asc1 >= 65 And asc1 <= 90) Or (asc1 >= 97 And asc1 <= 122) Then
-                a = True
+                blnletters = True
             Else
-                a = False
+                blnletters = False
                 Exit For
             End If
             tmpstr = Right(tmpstr, Len(tmpstr) - 1)
         Next
         condfor_maptagandword1 = False
-        If ln <= 40 And a = True Then
+        If ln <= 40 And blnletters = True Then
             condfor_maptagandword1 = True
             If scmds(0) = "route-map" Then
                 routmapname = cmndvalue
@@ -133,7 +133,7 @@ Partial Module modcon
     Private Function condfor_domainnamecommand(cmndvalue As String) As Boolean
         ' Letters, digits and dots up to 40 characters pass; empty input fails.
         Dim ln As Integer
-        Dim a As Boolean
+        Dim blnallowedchars As Boolean
         Dim asc1 As Integer, ch As String
         Dim i As Integer
         Dim tmpstr As String
@@ -147,15 +147,15 @@ Partial Module modcon
             ch = Left(tmpstr, 1)
             asc1 = Asc(ch)
             If (asc1 >= 48 And asc1 <= 57) Or (asc1 >= 65 And asc1 <= 90) Or (asc1 >= 97 And asc1 <= 122) Or (asc1 = 46) Then
-                a = True
+                blnallowedchars = True
             Else
-                a = False
+                blnallowedchars = False
                 Exit For
             End If
             tmpstr = Right(tmpstr, Len(tmpstr) - 1)
         Next
         condfor_domainnamecommand = False
-        If ln <= 40 And a = True Then
+        If ln <= 40 And blnallowedchars = True Then
             condfor_domainnamecommand = True
         End If
     End Function
@@ -164,7 +164,7 @@ Partial Module modcon
         ' Letters and digits up to 40 characters; the value is stored in routvalues only when
         ' accepted, and empty input is rejected.
         Dim ln As Integer
-        Dim a As Boolean
+        Dim blnalphanumeric As Boolean
         Dim asc1 As Integer, ch As String
         Dim i As Integer
         Dim tmpstr As String
@@ -175,15 +175,15 @@ Partial Module modcon
             ch = Left(tmpstr, 1)
             asc1 = Asc(ch)
             If (asc1 >= 48 And asc1 <= 57) Or (asc1 >= 65 And asc1 <= 90) Or (asc1 >= 97 And asc1 <= 122) Then
-                a = True
+                blnalphanumeric = True
             Else
-                a = False
+                blnalphanumeric = False
                 Exit For
             End If
             tmpstr = Right(tmpstr, Len(tmpstr) - 1)
         Next
         condfor_poolnameand_peergroupcommand = False
-        If ln <= 40 And a = True Then
+        If ln <= 40 And blnalphanumeric = True Then
             condfor_poolnameand_peergroupcommand = True
         End If
         If condfor_poolnameand_peergroupcommand = True Then
@@ -199,7 +199,7 @@ Partial Module modcon
     ''' </summary>
     Private Function validate_alphanumericchar(v As String, cmdval As String) As Boolean
         Dim ln As Integer
-        Dim a As Boolean
+        Dim blnalphanumeric As Boolean
         Dim asc1 As Integer, ch As String
         Dim i As Integer
         Dim tmpstr As String
@@ -209,15 +209,15 @@ Partial Module modcon
             ch = Left(tmpstr, 1)
             asc1 = Asc(ch)
             If (asc1 >= 48 And asc1 <= 57) Or (asc1 >= 65 And asc1 <= 90) Or (asc1 >= 97 And asc1 <= 122) Then
-                a = True
+                blnalphanumeric = True
             Else
-                a = False
+                blnalphanumeric = False
                 Exit For
             End If
             tmpstr = Right(tmpstr, Len(tmpstr) - 1)
         Next
         validate_alphanumericchar = False
-        If ln <= 40 And a = True Then
+        If ln <= 40 And blnalphanumeric = True Then
             validate_alphanumericchar = True
             routvalues(rval) = cmdval
             rval = rval + 1
