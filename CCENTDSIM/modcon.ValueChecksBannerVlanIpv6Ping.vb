@@ -230,7 +230,7 @@ Partial Module modcon
     ''' </summary>
     Private Function validate_ipv6add_forpingcommand(cmndvalue As String) As Boolean
         Dim var() As String, v3() As String
-        Dim strbool As Boolean
+        Dim blnvalid As Boolean
 
 
         var = Split(cmndvalue, "/")
@@ -238,16 +238,16 @@ Partial Module modcon
             v3 = Split(var(1), " ")
             If UBound(v3) > 0 Then
 
-                strbool = False
+                blnvalid = False
             Else
-                strbool = validateipv6forpingcmd(var(0), var(1))
+                blnvalid = validateipv6forpingcmd(var(0), var(1))
             End If
 
 
         ElseIf UBound(var) = 0 Then
-            strbool = checkforloopbackaddr(cmndvalue)
+            blnvalid = checkforloopbackaddr(cmndvalue)
         End If
-        validate_ipv6add_forpingcommand = strbool
+        validate_ipv6add_forpingcommand = blnvalid
     End Function
 
     ''' <summary>
