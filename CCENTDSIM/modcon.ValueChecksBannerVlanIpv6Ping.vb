@@ -401,38 +401,38 @@ Partial Module modcon
     Private Function checkforipv6_hexenry(stripv) As Boolean
         Dim j As Integer, first_val As String, rest_val As String
         Dim len1 As Integer, p1() As String
-        Dim p As Boolean
+        Dim blnhex As Boolean
 
         p1 = Split(stripv, ":")
         If UBound(p1) > 0 Then
             first_val = Left(p1(0), 1)
-            p = first_val Like "[2-9 a-e A-E]"
-            If p = True Then
+            blnhex = first_val Like "[2-9 a-e A-E]"
+            If blnhex = True Then
                 For Each rest_val In p1
                     len1 = Len(rest_val)
                     If (len1 > 0 And len1 <= 4) Then
                         For j = 1 To len1
                             first_val = Left(rest_val, 1)
-                            p = (first_val Like "[0-9 a-f A-F]")
-                            If p = False Then
+                            blnhex = (first_val Like "[0-9 a-f A-F]")
+                            If blnhex = False Then
                                 Exit For
                             Else
                                 rest_val = Right(rest_val, Len(rest_val) - 1)
                             End If
                         Next
                     Else
-                        p = False
+                        blnhex = False
                         Exit For
                     End If
-                    If p = False Then
+                    If blnhex = False Then
                         Exit For
                     End If
                 Next
             Else
-                p = False
+                blnhex = False
             End If
         End If
-        If p = True Then
+        If blnhex = True Then
             checkforipv6_hexenry = True
         Else
             checkforipv6_hexenry = False
