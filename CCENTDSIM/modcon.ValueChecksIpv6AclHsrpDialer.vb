@@ -50,7 +50,7 @@ Partial Module modcon
         Dim removeporton, i, occ As Integer
         Dim arrstrvresult() As String
         Dim strvtmp, section As String
-        Dim strvresult As Boolean
+        Dim blnvalid As Boolean
 
         strvtmp = strv
         removeporton = 0
@@ -84,9 +84,9 @@ Partial Module modcon
             ' After collapsing there must be 2 to 7 groups, because "::" has to stand for at least
             ' one group.
             If UBound(arrstrv) > 0 And UBound(arrstrv) <= 6 Then
-                strvresult = checkforipv6_hexenry(section)
+                blnvalid = checkforipv6_hexenry(section)
             Else
-                strvresult = False
+                blnvalid = False
             End If
         Else
             'split the  string again into array and find the first field like 00FF as 4 paces   
@@ -100,9 +100,9 @@ Partial Module modcon
                 ' The first group must be exactly four characters and start with 2-9, a-e or A-E.
                 isnumger = Len(arrstrv(0))
                 chkstr = Left(arrstrv(0), 1)
-                strvresult = (chkstr Like "[2-9 a-e A-E]") And isnumger = 4
+                blnvalid = (chkstr Like "[2-9 a-e A-E]") And isnumger = 4
 
-                If strvresult = True And isnumger = 4 Then
+                If blnvalid = True And isnumger = 4 Then
                     For i = 0 To UBound(arrstrv)
                         section = arrstrv(i)
                         removeporton = Len(section)
@@ -110,20 +110,20 @@ Partial Module modcon
                             'reach each position in the section 
                             For isnumger = 1 To removeporton
                                 chkstr = Left(section, 1)
-                                strvresult = chkstr Like "[a-f 0-9 A-F]"
-                                If strvresult = False Then
+                                blnvalid = chkstr Like "[a-f 0-9 A-F]"
+                                If blnvalid = False Then
                                     'goto to next section 
                                     Exit For
                                 End If
                                 section = Right(section, Len(section) - 1)
                             Next isnumger
-                            If strvresult = False Then
+                            If blnvalid = False Then
                                 Exit For
                             End If
 
                         Else
                             'this section has more than four hex value 
-                            strvresult = False
+                            blnvalid = False
                             Exit For
                         End If
                     Next
@@ -132,7 +132,7 @@ Partial Module modcon
 
         End If
 
-        If (strvresult = True) Then
+        If (blnvalid = True) Then
             checkforipv6aclhostadd = True
         Else
             checkforipv6aclhostadd = False
