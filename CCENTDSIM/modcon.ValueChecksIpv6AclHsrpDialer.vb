@@ -417,10 +417,10 @@ Partial Module modcon
             'strtmpstrarr(1) will give the slot number or module number like fastethernet 0 /0 
             slot_port = Split(dot_port(0), "/")
 
-            Dim interface_type_password As String
+            Dim interface_type_slot As String
             ' Only the slot is part of the compared name, e.g. "fastethernet" and "0/3.7" give
             ' "fastethernet0".
-            interface_type_password = scmds(1) & slot_port(0)
+            interface_type_slot = scmds(1) & slot_port(0)
 
             If scmds(0) = "show" Then
                 int_port = scmds(2) & slot_port(1)
@@ -428,7 +428,7 @@ Partial Module modcon
                 int_port = scmds(1) & slot_port(1)
             End If
 
-            interface_type = interface_type_password
+            interface_type = interface_type_slot
             oledbcmd = New OleDb.OleDbCommand("SELECT [int_device].[dev_name], [int_det].[int_name] FROM int_device INNER JOIN int_det ON [int_device].[int_index]=[int_det].[ref] where [int_device].[dev_name] = ? ", con)
             oledbcmd.Parameters.AddWithValue("?", If(deviceused, ""))
             oledbcmdret = oledbcmd.ExecuteReader
