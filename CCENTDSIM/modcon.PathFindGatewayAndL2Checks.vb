@@ -261,11 +261,11 @@ Partial Module modcon
         Dim strSQL As String
         Dim des_inter As String = ""
         Dim net_ip As String = ""
-        Dim l As Boolean = False
-        Dim m As Boolean = False
+        Dim l2_frame As Boolean = False
+        Dim l2_isdn As Boolean = False
         l2_routechecking2 = True
-        l = False
-        m = False
+        l2_frame = False
+        l2_isdn = False
         strSQL = "SELECT [" & rdevtble & "].[dev_name],[" & riptbl & "].[int_name],[" & riptbl & "].[l2_isdn],[" & riptbl & "].[l2_frame] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? "
         cmd = New OleDbCommand(strSQL, con)
         cmd.Parameters.AddWithValue("@ip", If(nexthop_ip1, ""))
@@ -274,8 +274,8 @@ Partial Module modcon
             rs.Read()
             des_inter = rs(1)
             net_ip = rs(0)
-            m = rs(2)
-            l = rs(3)
+            l2_isdn = rs(2)
+            l2_frame = rs(3)
         End If
         rs.Close()
         If InStr(des_inter, "Serial", CompareMethod.Binary) Then
@@ -288,7 +288,7 @@ Partial Module modcon
                 rs.Read()
                 If rs(0) = "framerelay" Then
                     l2_routechecking2 = False
-                    If l = True Then
+                    If l2_frame = True Then
                         l2_routechecking2 = True
                     End If
                 End If
@@ -296,7 +296,7 @@ Partial Module modcon
             rs.Close()
         ElseIf InStr(des_inter, "IsdnBri", CompareMethod.Binary) Then
             l2_routechecking2 = False
-            If m = True Then
+            If l2_isdn = True Then
                 l2_routechecking2 = True
             End If
         End If
