@@ -100,7 +100,7 @@ Partial Module modcon
         Dim des_inter As String = ""
         Dim net_ip As String = ""
         Dim des_net As String
-        Dim l As Boolean
+        Dim l2_cond As Boolean
         Dim l2_isdn As Boolean = False
         Dim l2_frame As Boolean = False
         Dim dest_nat_same_subnet As Boolean
@@ -112,7 +112,7 @@ Partial Module modcon
         If ((des_net <> "") And des_net <> "UA") Then
             interfaceup_cond = interfaceup_check(des_net)
         End If
-        l = True
+        l2_cond = True
         strSQL = "SELECT [" & rdevtble & "].[dev_name],[" & riptbl & "].[int_name],[" & riptbl & "].[l2_isdn],[" & riptbl & "].[l2_frame] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? "
         cmd = New OleDbCommand(strSQL, con)
         cmd.Parameters.AddWithValue("@ip", If(nexthop_ip1, ""))
@@ -138,18 +138,18 @@ Partial Module modcon
                 ' A frame-relay serial link passes only with l2_frame set; other serial
                 ' encapsulations pass.
                 If rs(0) = "framerelay" Then
-                    l = False
+                    l2_cond = False
                     If l2_frame = True Then
-                        l = True
+                        l2_cond = True
                     End If
                 End If
             End If
             rs.Close()
 
         ElseIf InStr(des_inter, "IsdnBri", CompareMethod.Binary) Then
-            l = False
+            l2_cond = False
             If l2_isdn = True Then
-                l = True
+                l2_cond = True
             End If
         End If
 
@@ -167,7 +167,7 @@ Partial Module modcon
         ' calculatepath runs only on arrival: a direct match with no NAT, destination NAT within
         ' the same subnet, or a match while out_glob_des is set. The interface must also be up and
         ' the layer-2 check must hold.
-        If ((nexthop_ip1 = des_ip And dest_nat = False And src_nat = False) Or (dest_nat And dest_nat_same_subnet) Or (nexthop_ip1 = des_ip And out_glob_des = True)) And interfaceup_cond = True And l = True Then ' this check is performed here because it is not possible to check dest ip is vpn ip if evversa
+        If ((nexthop_ip1 = des_ip And dest_nat = False And src_nat = False) Or (dest_nat And dest_nat_same_subnet) Or (nexthop_ip1 = des_ip And out_glob_des = True)) And interfaceup_cond = True And l2_cond = True Then ' this check is performed here because it is not possible to check dest ip is vpn ip if evversa
             calculatepath()
             Exit Sub
         End If
