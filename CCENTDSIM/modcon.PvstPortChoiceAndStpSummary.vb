@@ -444,22 +444,22 @@ Partial Module modcon
     Private Sub display_stpsummary(ByVal swmode As String, ByVal strtemp As String, ByVal spvlannum As Integer)
         Dim returnedstring As String
         Dim returnedstring1() As String
-        Dim p As String
-        Dim q As String
-        Dim r As String
+        Dim struplinkfast As String
+        Dim strbackbonefast As String
+        Dim strportfast As String
         Dim newstr As String
         returnedstring = fetch_fromstptable()
         ' fetch_fromstptable must return at least three '#'-separated fields (UplinkFast,
         ' Backbonefast, Portfast in that order); fewer raise an IndexOutOfRangeException.
         returnedstring1 = Split(returnedstring, "#")
-        p = returnedstring1(0)
-        q = returnedstring1(1)
-        r = returnedstring1(2)
+        struplinkfast = returnedstring1(0)
+        strbackbonefast = returnedstring1(1)
+        strportfast = returnedstring1(2)
         ' "UA" means no mode is stored, so the mode line is left out.
         If swmode = "UA" Then
-            newstr = "Root switch for vlans: " & strtemp & vbCrLf & "Portfast is " & r & " for bridge." & vbCrLf & "UplinkFast is " & p & vbCrLf & "Backbonefast is " & q & vbCrLf & vbCrLf & "Summary of connected spanning tree ports by vlan" & vbCrLf & "Name      Blocking   Listening   Learning  Forwarding   STP Active"
+            newstr = "Root switch for vlans: " & strtemp & vbCrLf & "Portfast is " & strportfast & " for bridge." & vbCrLf & "UplinkFast is " & struplinkfast & vbCrLf & "Backbonefast is " & strbackbonefast & vbCrLf & vbCrLf & "Summary of connected spanning tree ports by vlan" & vbCrLf & "Name      Blocking   Listening   Learning  Forwarding   STP Active"
         Else
-            newstr = "Switch is in " & swmode & " mode" & vbCrLf & "Root switch for vlans: " & strtemp & vbCrLf & "Portfast is " & r & " for bridge." & vbCrLf & "UplinkFast is " & p & vbCrLf & "Backbonefast is " & q & vbCrLf & vbCrLf & "Summary of connected spanning tree ports by vlan" & vbCrLf & "Name      Blocking   Listening   Learning  Forwarding   STP Active"
+            newstr = "Switch is in " & swmode & " mode" & vbCrLf & "Root switch for vlans: " & strtemp & vbCrLf & "Portfast is " & strportfast & " for bridge." & vbCrLf & "UplinkFast is " & struplinkfast & vbCrLf & "Backbonefast is " & strbackbonefast & vbCrLf & vbCrLf & "Summary of connected spanning tree ports by vlan" & vbCrLf & "Name      Blocking   Listening   Learning  Forwarding   STP Active"
         End If
         buffer1 = newstr
         newstr = functoret_blkedandfwdport()
