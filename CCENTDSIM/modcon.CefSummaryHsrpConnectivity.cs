@@ -7,7 +7,7 @@ namespace CCENTDSIM
 {
 	internal sealed partial class modcon
 	{
-		private static string functo_convert_hexadecimalto_binary(string strtmpipadd)
+		private static string functo_convert_dotteddecimalto_binary(string strtmpipadd)
 		{
 			string[] stroctets = Strings.Split(strtmpipadd, ".", -1, CompareMethod.Binary);
 			string strbinary = "";
@@ -333,12 +333,12 @@ namespace CCENTDSIM
 												// The IPs are compared octet by octet, as
 												// numbers. If the addresses are equal, neither
 												// branch runs and result stays null.
-												if (string.CompareOrdinal(functo_convert_hexadecimalto_binary(strrefip), functo_convert_hexadecimalto_binary(strpeerrefip)) > 0)
+												if (string.CompareOrdinal(functo_convert_dotteddecimalto_binary(strrefip), functo_convert_dotteddecimalto_binary(strpeerrefip)) > 0)
 												{
 													strdevname = modcon.functoret_devnamefrom_routerdevtable(tmpdevno);
 													result = strdevname;
 												}
-												else if (string.CompareOrdinal(functo_convert_hexadecimalto_binary(strrefip), functo_convert_hexadecimalto_binary(strpeerrefip)) < 0)
+												else if (string.CompareOrdinal(functo_convert_dotteddecimalto_binary(strrefip), functo_convert_dotteddecimalto_binary(strpeerrefip)) < 0)
 												{
 													strdevname = modcon.functoret_devnamefrom_routerdevtable(peerdevno);
 													result = strdevname;

@@ -11,7 +11,7 @@ Imports System.Environment
 Partial Module modcon
 
 
-    Private Function functo_convert_hexadecimalto_binary(ByVal strtmpipadd As String) As String
+    Private Function functo_convert_dotteddecimalto_binary(ByVal strtmpipadd As String) As String
         Dim x As String = ""
         Dim strarr1 As String
         Dim negipdivarr() As String
@@ -24,7 +24,7 @@ Partial Module modcon
 
         Next
         strarr1 = RTrim(x)
-        functo_convert_hexadecimalto_binary = strarr1
+        functo_convert_dotteddecimalto_binary = strarr1
     End Function
 
 
@@ -593,9 +593,9 @@ Partial Module modcon
                     'then do the ip address checking code here so that device with higher ip address shoudl be active state and another should be in standby state
 
                     If strdevip <> "" And strdevip <> "UA" And strdevip1 <> "" And strdevip1 <> "UA" Then
-                        If String.CompareOrdinal(functo_convert_hexadecimalto_binary(strdevip), functo_convert_hexadecimalto_binary(strdevip1)) > 0 Then
+                        If String.CompareOrdinal(functo_convert_dotteddecimalto_binary(strdevip), functo_convert_dotteddecimalto_binary(strdevip1)) > 0 Then
                             strstate = "Active"
-                        ElseIf String.CompareOrdinal(functo_convert_hexadecimalto_binary(strdevip), functo_convert_hexadecimalto_binary(strdevip1)) < 0 Then
+                        ElseIf String.CompareOrdinal(functo_convert_dotteddecimalto_binary(strdevip), functo_convert_dotteddecimalto_binary(strdevip1)) < 0 Then
                             strstate = "Standby"
 
                         End If
