@@ -12,18 +12,18 @@ Partial Module modcon
 
 
     Private Function functo_convert_dotteddecimalto_binary(ByVal strtmpipadd As String) As String
-        Dim x As String = ""
+        Dim strbinary As String = ""
         Dim strarr1 As String
         Dim negipdivarr() As String
         negipdivarr = Split(strtmpipadd, ".")
 
 
         For Each tmph In negipdivarr
-            x = x + Convert.ToString(CInt(tmph), 2).PadLeft(8, "0") + " "
+            strbinary = strbinary + Convert.ToString(CInt(tmph), 2).PadLeft(8, "0") + " "
 
 
         Next
-        strarr1 = RTrim(x)
+        strarr1 = RTrim(strbinary)
         functo_convert_dotteddecimalto_binary = strarr1
     End Function
 
