@@ -13,7 +13,6 @@ Partial Module modcon
 
     Private Function functo_convert_dotteddecimalto_binary(ByVal strtmpipadd As String) As String
         Dim strbinary As String = ""
-        Dim strarr1 As String
         Dim negipdivarr() As String
         negipdivarr = Split(strtmpipadd, ".")
 
@@ -23,8 +22,7 @@ Partial Module modcon
 
 
         Next
-        strarr1 = RTrim(strbinary)
-        functo_convert_dotteddecimalto_binary = strarr1
+        functo_convert_dotteddecimalto_binary = RTrim(strbinary)
     End Function
 
 
