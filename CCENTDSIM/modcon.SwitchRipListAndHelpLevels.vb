@@ -248,14 +248,14 @@ Partial Module modcon
 
     ''' <summary>
     ''' Lists level-2 entries under tblind(0) whose name starts with cmds(1). Rows are ordered by
-    ''' command and tblind(1) and wfs1 keep the last row's values, so only the alphabetically last
+    ''' command and tblind(1) and blnmorewords keep the last row's values, so only the alphabetically last
     ''' match decides whether to descend.
     ''' </summary>
     Private Sub check_ambigouscommandin_seclevel()
         Dim ss As OleDbDataReader
         Dim qry, commandname1 As String
         Dim ignoreword As String
-        Dim wfs1 As Boolean
+        Dim blnmorewords As Boolean
         Dim cmd As OleDbCommand
         Dim check As String
         check = cmds(1)
@@ -273,7 +273,7 @@ Partial Module modcon
             qry = ss(1)
 
             ignoreword = IIf(IsDBNull(ss(9)), "", ss(9))
-            wfs1 = ss(7)
+            blnmorewords = ss(7)
             tblind(1) = ss(0)
             If qry = "end_cmd" Then
                 qry = "carriage return"
@@ -283,8 +283,8 @@ Partial Module modcon
             label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
-        ' With no matching rows wfs1 stays False and the help shows only the heading.
-        If wfs1 = True And cmdlevel >= 1 Then
+        ' With no matching rows blnmorewords stays False and the help shows only the heading.
+        If blnmorewords = True And cmdlevel >= 1 Then
             checkinlevel3()
         Else
             ' Only the level where the descent stops sets these three fields, so cmd_help reflects
@@ -300,7 +300,7 @@ Partial Module modcon
     ''' deeper checkinlevel adds one more nested IN to this chain.
     ''' </summary>
     Private Sub checkinlevel3()
-        Dim wfs11 As Boolean
+        Dim blnmorewords As Boolean
         Dim ss As OleDbDataReader
         Dim qry, commandname1 As String
         Dim ignoreword, check As String
@@ -318,7 +318,7 @@ Partial Module modcon
         While ss.Read()
             qry = ss(1)
             ignoreword = IIf(IsDBNull(ss(9)), "", ss(9))
-            wfs11 = ss(7)
+            blnmorewords = ss(7)
             tblind(2) = ss(0)
             If qry = "end_cmd" Then
                 qry = "carriage return"
@@ -327,7 +327,7 @@ Partial Module modcon
         End While
         ss.Close()
         ' cmdlevel >= 2 guarantees cmds(3) exists before checkinlevel4 reads it.
-        If wfs11 = True And cmdlevel >= 2 Then  'operating condition
+        If blnmorewords = True And cmdlevel >= 2 Then  'operating condition
             checkinlevel4()
         Else
             outputdisp = True
@@ -337,7 +337,7 @@ Partial Module modcon
     End Sub
 
     Private Sub checkinlevel4()
-        Dim wfs11 As Boolean
+        Dim blnmorewords As Boolean
 
         Dim ss As OleDbDataReader
         Dim qry, commandname1 As String
@@ -357,13 +357,13 @@ Partial Module modcon
         While ss.Read
             qry = ss(1)
             ignoreword = IIf(IsDBNull(ss(9)), "", ss(9))
-            wfs11 = ss(7)
+            blnmorewords = ss(7)
             tblind(3) = ss(0)
             If qry = "end_cmd" Then qry = "carriage return"
             label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
-        If wfs11 = True And cmdlevel >= 3 Then
+        If blnmorewords = True And cmdlevel >= 3 Then
             checkinlevel5()
         Else
             outputdisp = True
@@ -373,7 +373,7 @@ Partial Module modcon
     End Sub
 
     Private Sub checkinlevel5()
-        Dim wfs11 As Boolean
+        Dim blnmorewords As Boolean
         Dim ss As OleDbDataReader
         Dim qry, commandname1 As String
         Dim ignoreword, check As String
@@ -393,7 +393,7 @@ Partial Module modcon
         While ss.Read
             qry = ss(1)
             ignoreword = IIf(IsDBNull(ss(9)), "", ss(9))
-            wfs11 = ss(7)
+            blnmorewords = ss(7)
             tblind(4) = ss(0)
             If qry = "end_cmd" Then
                 qry = "carriage return"
@@ -402,7 +402,7 @@ Partial Module modcon
         End While
         ss.Close()
 
-        If wfs11 = True And cmdlevel >= 4 Then
+        If blnmorewords = True And cmdlevel >= 4 Then
             checkinlevel6()
         Else
             outputdisp = True
@@ -412,7 +412,7 @@ Partial Module modcon
     End Sub
 
     Private Sub checkinlevel6()
-        Dim wfs11 As Boolean
+        Dim blnmorewords As Boolean
         Dim ss As OleDbDataReader
         Dim qry, commandname1 As String
         Dim ignoreword, check As String
@@ -433,7 +433,7 @@ Partial Module modcon
         While ss.Read
             qry = ss(1)
             ignoreword = IIf(IsDBNull(ss(9)), "", ss(9))
-            wfs11 = ss(7)
+            blnmorewords = ss(7)
             tblind(5) = ss(0)
             If qry = "end_cmd" Then
                 qry = "carriage return"
@@ -441,7 +441,7 @@ Partial Module modcon
             label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
-        If wfs11 = True And cmdlevel >= 5 Then
+        If blnmorewords = True And cmdlevel >= 5 Then
             checkinlevel7()
         Else
             outputdisp = True
@@ -452,7 +452,7 @@ Partial Module modcon
 
 
     Private Sub checkinlevel7()
-        Dim wfs11 As Boolean
+        Dim blnmorewords As Boolean
         Dim ss As OleDbDataReader
         Dim qry, commandname1 As String
         Dim ignoreword, check As String
@@ -474,7 +474,7 @@ Partial Module modcon
         While ss.Read
             qry = ss(1)
             ignoreword = IIf(IsDBNull(ss(9)), "", ss(9))
-            wfs11 = ss(7)
+            blnmorewords = ss(7)
             tblind(6) = ss(0)
             If qry = "end_cmd" Then
                 qry = "carriage return"
@@ -482,7 +482,7 @@ Partial Module modcon
             label = label & vbNewLine & qry & Space(Math.Max(1, 40 - Len(qry))) & ignoreword
         End While
         ss.Close()
-        If wfs11 = True And cmdlevel >= 6 Then
+        If blnmorewords = True And cmdlevel >= 6 Then
             checkinlevel8()
         Else
             outputdisp = True
