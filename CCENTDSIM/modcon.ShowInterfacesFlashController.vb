@@ -149,14 +149,14 @@ id2:
         Dim itemno As Integer
         Dim sqladpt As OleDb.OleDbDataAdapter
         Dim ct As DataRow
-        Dim ct11 As Integer = 1
+        Dim intportnum As Integer = 1
         ' There are twelve slots, 0 to 11. Slot itemno holds port FastEthernet0/(itemno + 1),
-        ' because ct11 starts at 1 and both values go up together. A port with no matching row or
+        ' because intportnum starts at 1 and both values go up together. A port with no matching row or
         ' column leaves its slot as Nothing.
         Dim tmpvar(11) As String
         Dim table12 As New DataTable()
         Do
-            itemname = "FastEthernet0/" & ct11 & "_speed"
+            itemname = "FastEthernet0/" & intportnum & "_speed"
             sqladpt = New OleDb.OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = '" & itemname & "' ", con)
             sqladpt.Fill(table12)
 
@@ -171,7 +171,7 @@ id2:
             Next
 
 id1:
-            ct11 = ct11 + 1
+            intportnum = intportnum + 1
             ' Clearing is needed because Fill adds to the table. Without it, a later port would
             ' match the earlier port's row first.
             table12.Rows.Clear()
@@ -202,13 +202,13 @@ id1:
         Dim itemno As Integer
         Dim sqladpt As OleDb.OleDbDataAdapter
         Dim ct As DataRow
-        Dim ct11 As Integer
+        Dim intportnum As Integer
         Dim tmpvar(11) As String
         Dim table12 As New DataTable()
-        ct11 = 1
+        intportnum = 1
         Do
             ' This works like fnd_fasteth_speed, but reads the "_line" variable of each port.
-            itemname = "FastEthernet0/" & ct11 & "_line"
+            itemname = "FastEthernet0/" & intportnum & "_line"
             sqladpt = New OleDb.OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = '" & itemname & "' ", con)
             sqladpt.Fill(table12)
 
@@ -223,7 +223,7 @@ id1:
             Next
 
 id1:
-            ct11 = ct11 + 1
+            intportnum = intportnum + 1
             table12.Rows.Clear()
             itemno = itemno + 1
         Loop While itemno <= 11
@@ -234,13 +234,13 @@ id1:
         Dim itemno As Integer
         Dim sqladpt As OleDb.OleDbDataAdapter
         Dim ct As DataRow
-        Dim ct11 As Integer
+        Dim intportnum As Integer
         Dim tmpvar(11) As String
         Dim table12 As New DataTable()
-        ct11 = 1
+        intportnum = 1
         Do
             ' This works like fnd_fasteth_speed, but reads the "_prot" variable of each port.
-            itemname = "FastEthernet0/" & ct11 & "_prot"
+            itemname = "FastEthernet0/" & intportnum & "_prot"
             sqladpt = New OleDb.OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = '" & itemname & "' ", con)
             sqladpt.Fill(table12)
 
@@ -255,7 +255,7 @@ id1:
             Next
 
 id1:
-            ct11 = ct11 + 1
+            intportnum = intportnum + 1
             table12.Rows.Clear()
             itemno = itemno + 1
         Loop While itemno <= 11
@@ -266,12 +266,12 @@ id1:
         Dim itemno As Integer
         Dim sqladpt As OleDb.OleDbDataAdapter
         Dim ct As DataRow
-        Dim ct11 As Integer = 1
+        Dim intportnum As Integer = 1
         Dim tmpvar(11) As String
         Dim table12 As New DataTable()
         Do
             ' This works like fnd_fasteth_speed, but reads the "_dtype" variable of each port.
-            itemname = "FastEthernet0/" & ct11 & "_dtype"
+            itemname = "FastEthernet0/" & intportnum & "_dtype"
             sqladpt = New OleDb.OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable = '" & itemname & "' ", con)
             sqladpt.Fill(table12)
 
@@ -286,7 +286,7 @@ id1:
             Next
 
 id1:
-            ct11 = ct11 + 1
+            intportnum = intportnum + 1
             table12.Rows.Clear()
             itemno = itemno + 1
         Loop While itemno <= 11
