@@ -393,7 +393,7 @@ Partial Module modcon
         Dim m2, t12 As Integer
         Dim cmd6 As OleDbCommand
         Dim dbrder4, dbrder6, dbrder5 As OleDbDataReader
-        Dim str4, str2 As String, port1 As Long
+        Dim str4, str2 As String, lngportpriority As Long
         str2 = ""
 
         cmd6 = New OleDbCommand("select ports from temppvst where devname=? and desport=Yes" & " and vlannum=" & vlannum, con)
@@ -407,13 +407,13 @@ Partial Module modcon
             dbrder6 = cmd6.ExecuteReader
             If dbrder6.HasRows Then
                 dbrder6.Read()
-                port1 = dbrder6(0) 'port priority
+                lngportpriority = dbrder6(0) 'port priority
             Else
                 ' A port with no stp_portinfo row shows the default priority 128.
-                port1 = 128
+                lngportpriority = 128
             End If
             dbrder6.Close()
-            t12 = CInt(CStr(port1))
+            t12 = CInt(CStr(lngportpriority))
             m2 = Len(CStr(t12))
             cmd6 = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, con)
             cmd6.Parameters.AddWithValue("?", str4)
@@ -428,10 +428,10 @@ Partial Module modcon
                 ' forwarding. Otherwise the port is shown as alternate and blocking.
                 If dbrder5.HasRows Then
                     dbrder5.Read()
-                    sa = str4 & Space(2) & "Desg    FWD   19    " & port1 & Space(10 - m2) & "P2p"
+                    sa = str4 & Space(2) & "Desg    FWD   19    " & lngportpriority & Space(10 - m2) & "P2p"
                     str2 = If(str2 = "", sa, str2 & vbCrLf & sa)
                 Else
-                    strtmp3 = str4 & Space(2) & "Altn    BLK   19    " & port1 & Space(10 - m2) & "P2p"
+                    strtmp3 = str4 & Space(2) & "Altn    BLK   19    " & lngportpriority & Space(10 - m2) & "P2p"
                     str2 = If(str2 = "", strtmp3, str2 & vbCrLf & strtmp3)
                 End If
                 dbrder5.Close()
