@@ -351,7 +351,7 @@ Partial Module modcon
         ' The path search state is reset before every trace.
         k_ind = 0
         ReDim all_paths_ind(k_ind)
-        all_paths_ind(k_ind) = CStr(0)
+        all_paths_ind(k_ind) = "0"
 
         ReDim all_paths(0)
         path_find()

@@ -115,7 +115,7 @@ Partial Module modcon
 
             ' These protocols have no wildcard or area, so "0" and 0 are passed only to fill the
             ' arguments.
-            protocol_enable(network_num, CStr(0), 0)
+            protocol_enable(network_num, "0", 0)
 
             'This is for OSPF
 
