@@ -146,7 +146,7 @@ Public Class frmtestconnectivity
         Dim str1 As String
         ' An empty group, as produced by "::", has length 0 and rejects the address. Callers
         ' expand "::" first and enforce the group count, which this function does not check.
-        strarrayv6 = Split(CStr(stripv), CStr(":"))
+        strarrayv6 = Split(CStr(stripv), ":")
         ' A string with no colon leaves retval False.
         If UBound(strarrayv6) > 0 Then
             str1 = Strings.Left(strarrayv6(0), 1)
