@@ -119,7 +119,7 @@ Partial Public Class frmciscocp
 
             ' Save the normal state of the window.
             SaveSetting(appname:="CiscoConfProf", section:="frmciscocp", _
-            key:="Max", setting:=CStr(0))
+            key:="Max", setting:="0")
 
         End If
 
