@@ -145,7 +145,7 @@ Public Class frmnatinterfacesetting
         Dim OleDbCmd As OleDb.OleDbCommand
         Dim OleDbRdr As OleDb.OleDbDataReader
         Dim gintcnt1 As Integer = 0
-        Dim tmpinterface As String = Convert.ToString(0)
+        Dim tmpinterface As String = "0"
         Dim ghyper As Integer
         dgnatinterface.Rows.Clear()           'Clears all the rows from the data grid before filling interfaces into the data grid.
         ghyper = functoret_devindex()
