@@ -146,10 +146,10 @@ Public Class frmnatinterfacesetting
         Dim OleDbRdr As OleDb.OleDbDataReader
         Dim gintcnt1 As Integer = 0
         Dim tmpinterface As String = "0"
-        Dim ghyper As Integer
+        Dim intdevindex As Integer
         dgnatinterface.Rows.Clear()           'Clears all the rows from the data grid before filling interfaces into the data grid.
-        ghyper = functoret_devindex()
-        OleDbCmd = New OleDb.OleDbCommand("select * from " & riptbl & " where ref=" & ghyper, con)
+        intdevindex = functoret_devindex()
+        OleDbCmd = New OleDb.OleDbCommand("select * from " & riptbl & " where ref=" & intdevindex, con)
         OleDbRdr = OleDbCmd.ExecuteReader
         Do While OleDbRdr.Read = True
             dgnatinterface.Rows.Add()
