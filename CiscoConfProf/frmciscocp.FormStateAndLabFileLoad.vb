@@ -357,11 +357,11 @@ Partial Public Class frmciscocp
         cmd = New OleDbCommand("SELECT Config_Variable FROM config_template  ", con)
 
         Dim readervar As OleDbDataReader = cmd.ExecuteReader
-        Dim vaar As String
+        Dim strconfigvariable As String
         Do While readervar.Read
-            vaar = (readervar(0))
+            strconfigvariable = (readervar(0))
             cmd = New OleDbCommand("INSERT INTO " & rvblestble & " (Config_Variable) VALUES (?)", con)
-            cmd.Parameters.AddWithValue("@Config_Variable", vaar)
+            cmd.Parameters.AddWithValue("@Config_Variable", strconfigvariable)
             cmd.ExecuteNonQuery()
 
         Loop
