@@ -80,9 +80,9 @@ Public Class frmvpnwizard3
         Dim k As Integer
         Dim cmd As OleDbCommand
         Dim rd As OleDbDataReader
-        Dim Conf1 As String
-        Dim conf2 As String
-        Dim conf3 As String
+        Dim strencryption As String
+        Dim strauthentication As String
+        Dim strhash As String
         devindex = 0
 
 
@@ -108,18 +108,18 @@ Public Class frmvpnwizard3
             ikepolicy = rd.Item(1)
             ' Table columns map to grid columns out of order: 3 to Encryption, 4 to Hash, 5 to D-H
             ' Group, 2 to Authentication.
-            conf1 = rd.Item(3)
-            conf2 = rd.Item(2)
-            conf3 = rd.Item(4)
+            strencryption = rd.Item(3)
+            strauthentication = rd.Item(2)
+            strhash = rd.Item(4)
 
             itemvalue = rd.Item(5)
             ' Priority is stored as text, and butedit_Click converts it back with CInt, so this
             ' cell must hold a number.
             dgikepolicies.Rows(ik).Cells(0).Value = CStr(ikepolicy)
-            dgikepolicies.Rows(ik).Cells(1).Value = conf1
-            dgikepolicies.Rows(ik).Cells(2).Value = conf3
+            dgikepolicies.Rows(ik).Cells(1).Value = strencryption
+            dgikepolicies.Rows(ik).Cells(2).Value = strhash
             dgikepolicies.Rows(ik).Cells(3).Value = itemvalue
-            dgikepolicies.Rows(ik).Cells(4).Value = conf2
+            dgikepolicies.Rows(ik).Cells(4).Value = strauthentication
             ik = ik + 1
 
         Loop
