@@ -97,7 +97,7 @@ Public Class frmvpnwizard4
 
     Private Sub cbotransformsetname_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbotransformsetname.SelectedIndexChanged
         Dim introw As Integer = 0, dev_ref As Integer, cmd As OleDb.OleDbCommand, dtrd As OleDb.OleDbDataReader
-        Dim int1 As String, ints As String
+        Dim strencrymethod As String, strauthmethod As String
         ' Cleared first, so an empty name leaves the grid empty.
         dgtransformset.Rows.Clear()
         dev_ref = functoret_devindex()
@@ -108,10 +108,10 @@ Public Class frmvpnwizard4
             While dtrd.Read
                 dgtransformset.Rows.Add()
                 ' Columns 2 and 3 hold the encryption and authentication shown in the grid.
-                int1 = dtrd.Item(2)
-                ints = dtrd.Item(3)
-                dgtransformset.Rows(introw).Cells(0).Value = int1
-                dgtransformset.Rows(introw).Cells(1).Value = ints
+                strencrymethod = dtrd.Item(2)
+                strauthmethod = dtrd.Item(3)
+                dgtransformset.Rows(introw).Cells(0).Value = strencrymethod
+                dgtransformset.Rows(introw).Cells(1).Value = strauthmethod
                 introw = introw + 1
             End While
             dtrd.Close()
