@@ -232,15 +232,15 @@ Public Class Frmaddtransformset
     ''' Valid only when every character is an ASCII letter or digit and the length is at most 40.
     ''' "ts_1" fails at "_". An empty string fails because the loop never sets chkpsk.
     ''' </summary>
-    Private Function validate_transforsetname(ByVal strpresharekey As String) As Boolean
+    Private Function validate_transforsetname(ByVal strtransformsetname As String) As Boolean
         Dim chkpsk As Boolean
         Dim itest, i, intlen As Integer
         Dim charvalue As String
         Dim retval As Boolean = False
         Dim strtmp As String
-        intlen = Len(strpresharekey)
-        strtmp = strpresharekey
-        For i = 1 To Len(strpresharekey)
+        intlen = Len(strtransformsetname)
+        strtmp = strtransformsetname
+        For i = 1 To Len(strtransformsetname)
             charvalue = Microsoft.VisualBasic.Left(strtmp, 1)
             itest = Asc(charvalue)
             If (itest >= 48 And itest <= 57) Or (itest >= 65 And itest <= 90) Or (itest >= 97 And itest <= 122) Then
