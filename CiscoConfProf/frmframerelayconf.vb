@@ -18,7 +18,6 @@ Public Class frmframerelayconf
     Private Function condtocheck_numeric(ByVal cmdval As String) As Boolean
         Dim tmpnumchk As Boolean = False
         Dim txtval As Integer
-        Dim tmpbool As Boolean
         Dim tmpst As String
         Dim tmpvalno As String = cmdval
         ' An empty string skips the loop and returns False, so an empty DLCI counts as not
@@ -34,8 +33,7 @@ Public Class frmframerelayconf
             End If
             tmpvalno = Microsoft.VisualBasic.Right(tmpvalno, Len(tmpvalno) - 1)
         Next
-        tmpbool = tmpnumchk
-        Return tmpbool
+        Return tmpnumchk
     End Function
 
     Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click
