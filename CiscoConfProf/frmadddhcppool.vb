@@ -23,36 +23,36 @@ Public Class frmadddhcppool
     ''' </summary>
     Private Function IsAlphaNum(ByVal strInputText As String) As Boolean
         Dim AddressPattern As String
-        Dim ab As Boolean
-        ab = False
+        Dim blnmatch As Boolean
+        blnmatch = False
         AddressPattern = "^[a-zA-Z0-9]+$"
 
         If System.Text.RegularExpressions.Regex.IsMatch(strInputText, AddressPattern) = True Then
             'Address syntax is ok
-            ab = True
+            blnmatch = True
         Else
             'Address syntax is not ok
-            ab = False
+            blnmatch = False
         End If
-        Return ab
+        Return blnmatch
     End Function
     ''' <summary>
     ''' Returns True only for a non-empty string of ASCII letters.
     ''' </summary>
     Private Function IsAlphabet(ByVal strinputtext As String) As Boolean
         Dim AddressPattern As String
-        Dim ab As Boolean
-        ab = False
+        Dim blnmatch As Boolean
+        blnmatch = False
         AddressPattern = "^[a-zA-Z]+$"
 
         If System.Text.RegularExpressions.Regex.IsMatch(strinputtext, AddressPattern) = True Then
             'Address syntax is ok
-            ab = True
+            blnmatch = True
         Else
             'Address syntax is not ok
-            ab = False
+            blnmatch = False
         End If
-        Return ab
+        Return blnmatch
     End Function
     ''' <summary>
     ''' Returns True only for a non-empty string of ASCII digits. This name hides VB's own IsNumeric
@@ -60,18 +60,18 @@ Public Class frmadddhcppool
     ''' </summary>
     Private Function Isnumeric(ByVal strinputtext As String) As Boolean
         Dim AddressPattern As String
-        Dim ab As Boolean
-        ab = False
+        Dim blnmatch As Boolean
+        blnmatch = False
         AddressPattern = "^[0-9]+$"
 
         If System.Text.RegularExpressions.Regex.IsMatch(strinputtext, AddressPattern) = True Then
             'Address syntax is ok
-            ab = True
+            blnmatch = True
         Else
             'Address syntax is not ok
-            ab = False
+            blnmatch = False
         End If
-        Return ab
+        Return blnmatch
     End Function
     Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click
         Me.Close()
