@@ -68,13 +68,13 @@ Partial Public Class frmaddaclruleentry
     End Sub
 
     Private Sub fetchacltype()
-        Dim tmicnt1th As Integer
+        Dim inthashcount As Integer
         Dim arrstring() As String
         arrstring = Split(strtmpacltype, "#")
-        tmicnt1th = UBound(arrstring)
+        inthashcount = UBound(arrstring)
         ' At least one "#" is required. For example, "ext#101" gives type "ext" and number "101".
         ' Parts after a second "#" are ignored.
-        If tmicnt1th > 0 Then
+        If inthashcount > 0 Then
             stracltype = arrstring(0)
             straclnum = arrstring(1)
         End If
