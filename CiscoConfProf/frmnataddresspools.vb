@@ -6,7 +6,7 @@ Public Class frmnataddresspools
     Private Sub butdelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butdelete.Click
         Dim a, r As Integer
         Dim pn, ip, nm, aip, anm As String
-        Dim str5 As String
+        Dim straddressrange As String
         Dim ar() As String
         r = 0
         If dgnatpooldet.Rows.Count > 0 Then
@@ -21,10 +21,10 @@ Public Class frmnataddresspools
                     a = r
                     ln = r
                     pn = dgnatpooldet.Rows(a).Cells(0).Value
-                    str5 = dgnatpooldet.Rows(a).Cells(1).Value
+                    straddressrange = dgnatpooldet.Rows(a).Cells(1).Value
                     ' The Address cell holds "start - end" as built when loading, so splitting on
                     ' "-" and trimming gives back both ends.
-                    ar = Split(str5, "-")
+                    ar = Split(straddressrange, "-")
                     aip = ar(0)
                     aip = Trim(aip)
                     anm = ar(1)
