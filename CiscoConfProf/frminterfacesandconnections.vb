@@ -214,7 +214,7 @@ Public Class frminterfacesandconnections
         ' Always shows the first grid row, whatever is selected.
         Dim strdevintname As String = dginterfacecon.Rows(0).Cells(0).Value
         Dim strdevipadd As String = dginterfacecon.Rows(0).Cells(1).Value
-        Dim strr3 As String = fetchmaskaddfor_givenip(strdevipadd)
+        Dim strdevmaskadd As String = fetchmaskaddfor_givenip(strdevipadd)
         lblinterfacename.Text = strdevintname
     End Sub
     Private Sub butedit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butedit.Click
