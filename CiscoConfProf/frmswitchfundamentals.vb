@@ -725,7 +725,6 @@ Public Class frmswitchfundamentals
     Private Function condtocheck_numeric(ByVal cmdval As String) As Boolean
         condtocheck_numeric = False
         Dim asciicode As Integer
-        Dim strchkdigcond As Boolean
         Dim strtmpholder, tmpvarholder As String
         tmpvarholder = cmdval
         For i As Integer = 1 To Len(cmdval)
@@ -739,8 +738,6 @@ Public Class frmswitchfundamentals
             End If
             tmpvarholder = Strings.Right(tmpvarholder, Len(tmpvarholder) - 1)
         Next
-        strchkdigcond = condtocheck_numeric
-        Return strchkdigcond
     End Function
     ''' <summary>
     ''' Accepts up to 40 ASCII letters and digits. Hyphens, spaces and any other character fail. An
