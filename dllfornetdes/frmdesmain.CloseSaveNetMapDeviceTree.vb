@@ -352,13 +352,13 @@ Partial Public Class frmdesmain
     ''' </summary>
     Private Sub saveform_settings()
         If Me.WindowState = FormWindowState.Maximized Then
-            SaveSetting("CCNADSim", "frmdesmain", "Max", CStr(2))
+            SaveSetting("CCNADSim", "frmdesmain", "Max", "2")
         ElseIf Me.WindowState = FormWindowState.Normal Then
             SaveSetting("CCNADSim", "frmdesmain", "Left", CStr(Me.Left))
             SaveSetting("CCNADSim", "frmdesmain", "Top", CStr(Me.Top))
             SaveSetting("CCNADSim", "frmdesmain", "Width", CStr(Me.Width))
             SaveSetting("CCNADSim", "frmdesmain", "Height", CStr(Me.Height))
-            SaveSetting("CCNADSim", "frmdesmain", "Max", CStr(0))
+            SaveSetting("CCNADSim", "frmdesmain", "Max", "0")
         End If
 
     End Sub
