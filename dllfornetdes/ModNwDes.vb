@@ -48,31 +48,25 @@ Module ModNwDes
         ' Two letter-digit pairs, e.g. "c4a9".
         Dim mac As String = ""
         Dim i As Integer
-        Dim temp As String
         Randomize()
         For i = 0 To 1
             mac = mac & AtoF() & zerotoNine()
         Next i
-        temp = mac
-        Return temp
+        Return mac
     End Function
     ''' <summary>
     ''' function to return random characters
     ''' </summary>
     Public Function AtoF() As String
-        Dim temp As String
         ' Int(... Mod 6) is 0 to 5, so Chr gives "a" to "f".
-        temp = Chr(97 + Int(Rnd() * 862150000 Mod 6))
-        Return temp
+        Return Chr(97 + Int(Rnd() * 862150000 Mod 6))
     End Function
     ''' <summary>
     ''' function to return random numbers(0 - 9)
     ''' </summary>
     Public Function zerotoNine() As String
-        Dim temp As String
         ' Int(... Mod 10) is 0 to 9, giving "0" to "9".
-        temp = Chr(48 + Int(Rnd() * 862150000 Mod 10))
-        Return temp
+        Return Chr(48 + Int(Rnd() * 862150000 Mod 10))
     End Function
 
     ''' <summary>
