@@ -90,9 +90,9 @@ Partial Public Class frmdesmain
         If dv > 0 Then
             ans = MsgBox("Are you sure you want to remove the Device", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Confirm Remove Device")
 
-            ' 6 is Yes. The order matters because connections and sub-interfaces are found through
-            ' this device's ip rows, which procto_remove_allinterfaces deletes.
-            If ans = 6 Then  '6= Yes,7=No
+            ' The order matters because connections and sub-interfaces are found through this
+            ' device's ip rows, which procto_remove_allinterfaces deletes.
+            If ans = MsgBoxResult.Yes Then
                 procto_remcon()
                 procto_remsubinterface()
                 procto_remove_allinterfaces()
@@ -343,7 +343,7 @@ Partial Public Class frmdesmain
 
     Private Sub txtnetlabel_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtnetlabel.KeyPress
         ' Letters, digits, '.', backspace, Enter, Tab and space pass. Any other key is swallowed.
-        Dim pos = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789." & Chr(8) & "." & vbCr & vbTab & " "
+        Dim pos = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789." & vbBack & "." & vbCr & vbTab & " "
         If Not pos.Contains(e.KeyChar) Then
             e.Handled = True
         End If
@@ -518,8 +518,8 @@ Partial Public Class frmdesmain
                     'makes a mistake
                     Dim Ans As Integer
                     Ans = MsgBox("Please select the appropriate place to make the Connection." & vbCrLf & "Click on Cancel to cancel this connection", MsgBoxStyle.OkCancel, "Improper Selection")
-                    ' 2 is Cancel. Connect mode ends and the unfinished line is dropped.
-                    If Ans = 2 Then
+                    ' Cancel ends connect mode and drops the unfinished line.
+                    If Ans = MsgBoxResult.Cancel Then
                         conmove = False
                         Me.picnetwork.Controls.Remove(ShapeCon)
                         ShapeCon.Shapes.Remove(Line1(ln))
