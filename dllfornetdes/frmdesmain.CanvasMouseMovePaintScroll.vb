@@ -266,23 +266,23 @@ Partial Public Class frmdesmain
     ''' row, or both False, Nothing is returned, and callers then leave that line alone.
     ''' </summary>
     Private Function fetch_linestartx_endx(ByVal line_no As Integer) As String
-        Dim cmddel As OleDbCommand = New OleDbCommand("select *  from linestart_endx where hostname=? and lineno=?", con)
-        cmddel.Parameters.AddWithValue("@hostname", If(devicenet, ""))
-        cmddel.Parameters.AddWithValue("@lineno", line_no)
-        Dim rdrdel As OleDbDataReader = cmddel.ExecuteReader()
-        Dim linestart As Boolean
-        Dim lineend As Boolean
+        Dim cmdline As OleDbCommand = New OleDbCommand("select *  from linestart_endx where hostname=? and lineno=?", con)
+        cmdline.Parameters.AddWithValue("@hostname", If(devicenet, ""))
+        cmdline.Parameters.AddWithValue("@lineno", line_no)
+        Dim rdrline As OleDbDataReader = cmdline.ExecuteReader()
+        Dim blnendx As Boolean
+        Dim blnstx As Boolean
         Dim rval As String
-        If rdrdel.HasRows Then
-            rdrdel.Read()
-            lineend = rdrdel(1)
-            linestart = rdrdel(2)
+        If rdrline.HasRows Then
+            rdrline.Read()
+            blnstx = rdrline(1)
+            blnendx = rdrline(2)
         End If
-        rdrdel.Close()
+        rdrline.Close()
 
-        If lineend = True Then
+        If blnstx = True Then
             rval = "s"
-        ElseIf linestart = True Then
+        ElseIf blnendx = True Then
             rval = "e"
         End If
         Return rval
