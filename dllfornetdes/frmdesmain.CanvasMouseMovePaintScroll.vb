@@ -117,31 +117,31 @@ Partial Public Class frmdesmain
     Private Sub condto_movethe_line(ByVal rix As Integer, ByVal riy As Integer)
         Dim cmdread As OleDbCommand
         Dim readerobj As OleDbDataReader
-        Dim linestart As Integer
         Dim lineno As Integer
-        Dim endpos As Integer
+        Dim labx As Integer
+        Dim laby As Integer
         ' Each connected line of the moved device is moved; line number n is held in Line1(n - 1).
         cmdread = New OleDbCommand("select * from ip where hostname = ? and connected = true and lineno <> 0 order by lineno ", con)
         cmdread.Parameters.AddWithValue("@hostname", If(devicenet, ""))
         readerobj = cmdread.ExecuteReader()
         Do While readerobj.Read
-            linestart = readerobj(7)
-            lineno = readerobj(9)
-            endpos = readerobj(10)
+            lineno = readerobj(7)
+            labx = readerobj(9)
+            laby = readerobj(10)
 
-            Dim lne As String = fetch_linestartx_endx(linestart)
+            Dim lne As String = fetch_linestartx_endx(lineno)
             ' On "s" the line is pinned to the device's stored position plus (30,15); on "e" it
             ' follows the pointer plus (5,5). Lines that return neither stay where they are.
             If lne = "s" Then
                 Dim xpos As String = (useddev(0, rec))
                 Dim ypos As String = (useddev(1, rec))
-                Line1(linestart - 1).X1 = CDbl(xpos) + 30
-                Line1(linestart - 1).Y1 = CDbl(ypos) + 15
-                condto_movethelable(devicenet, linestart)
+                Line1(lineno - 1).X1 = CDbl(xpos) + 30
+                Line1(lineno - 1).Y1 = CDbl(ypos) + 15
+                condto_movethelable(devicenet, lineno)
             ElseIf lne = "e" Then
-                Line1(linestart - 1).X2 = line_startx + 5
-                Line1(linestart - 1).Y2 = line_starty + 5
-                condto_movethelable(devicenet, linestart)
+                Line1(lineno - 1).X2 = line_startx + 5
+                Line1(lineno - 1).Y2 = line_starty + 5
+                condto_movethelable(devicenet, lineno)
             End If
         Loop
         readerobj.Close()
@@ -150,21 +150,21 @@ Partial Public Class frmdesmain
         cmdread.Parameters.AddWithValue("@todevice", If(devicenet, ""))
         readerobj = cmdread.ExecuteReader()
         Do While readerobj.Read
-            linestart = readerobj(3)
-            lineno = readerobj(4)
-            endpos = readerobj(5)
+            lineno = readerobj(3)
+            labx = readerobj(4)
+            laby = readerobj(5)
 
-            Dim lne As String = fetch_linestartx_endx(linestart)
+            Dim lne As String = fetch_linestartx_endx(lineno)
             If lne = "s" Then
                 Dim xpos As String = (useddev(0, rec))
                 Dim ypos As String = (useddev(1, rec))
-                Line1(linestart - 1).X1 = CDbl(xpos) + 30
-                Line1(linestart - 1).Y1 = CDbl(ypos) + 15
-                condto_movethelable(devicenet, linestart)
+                Line1(lineno - 1).X1 = CDbl(xpos) + 30
+                Line1(lineno - 1).Y1 = CDbl(ypos) + 15
+                condto_movethelable(devicenet, lineno)
             ElseIf lne = "e" Then
-                Line1(linestart - 1).X2 = line_startx + 5
-                Line1(linestart - 1).Y2 = line_starty + 5
-                condto_movethelable(devicenet, linestart)
+                Line1(lineno - 1).X2 = line_startx + 5
+                Line1(lineno - 1).Y2 = line_starty + 5
+                condto_movethelable(devicenet, lineno)
             End If
         Loop
         readerobj.Close()
