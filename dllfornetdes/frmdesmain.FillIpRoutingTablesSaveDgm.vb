@@ -14,7 +14,7 @@ Partial Public Class frmdesmain
         Dim rsiprefsubintdet_today As OleDbDataReader
         Dim rsroutedev As OleDbCommand
         Dim rsroutedev_today As OleDbDataReader
-        Dim strques As String
+        Dim strnxthop As String
         Dim intrefnum As Integer
         Dim strinterface As String
         Dim nextinterface As String
@@ -39,31 +39,31 @@ Partial Public Class frmdesmain
             ' "Fa0/0.1". The far end is built the same way.
             strinterface = rsiprefsubintdet_today(1) & "." & rsiprefsubintdet_today(2)
             nextinterface = rsiprefsubintdet_today(4) & "." & rsiprefsubintdet_today(5)
-            strques = rsiprefsubintdet_today(3)
+            strnxthop = rsiprefsubintdet_today(3)
 
             ' intrefnum is an Integer, so joining it into the SQL text cannot change the
             ' statement.
             rsroutedev = New OleDbCommand("INSERT into route_ip (int_name,next_hop_devname,next_hop_intname,ref) values(?,?,?," & intrefnum & ")", con)
             rsroutedev.Parameters.AddWithValue("@int_name", strinterface)
-            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strques)
+            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strnxthop)
             rsroutedev.Parameters.AddWithValue("@next_hop_intname", nextinterface)
             rsroutedev.ExecuteNonQuery()
 
             rsroutedev = New OleDbCommand("INSERT into ospf_ip (int_name,next_hop_devname,next_hop_intname,ref) values(?,?,?," & intrefnum & ")", con)
             rsroutedev.Parameters.AddWithValue("@int_name", strinterface)
-            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strques)
+            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strnxthop)
             rsroutedev.Parameters.AddWithValue("@next_hop_intname", nextinterface)
             rsroutedev.ExecuteNonQuery()
 
             rsroutedev = New OleDbCommand("INSERT into eigrp_ip (int_name,next_hop_devname,next_hop_intname,ref) values(?,?,?," & intrefnum & ")", con)
             rsroutedev.Parameters.AddWithValue("@int_name", strinterface)
-            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strques)
+            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strnxthop)
             rsroutedev.Parameters.AddWithValue("@next_hop_intname", nextinterface)
             rsroutedev.ExecuteNonQuery()
 
             rsroutedev = New OleDbCommand("insert into bgp_ip(int_name,next_hop_devname,next_hop_intname,ref) values(?,?,?," & intrefnum & ")", con)
             rsroutedev.Parameters.AddWithValue("@int_name", strinterface)
-            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strques)
+            rsroutedev.Parameters.AddWithValue("@next_hop_devname", strnxthop)
             rsroutedev.Parameters.AddWithValue("@next_hop_intname", nextinterface)
             rsroutedev.ExecuteNonQuery()
 
