@@ -216,7 +216,7 @@ Partial Public Class frmdesmain
         Dim strdevicename As String
         Dim strip As String
         Dim strmask As String
-        Dim strhostname As String
+        Dim strint As String
         Dim stripadd As String
         Dim strmaskadd As String
         rsiprefsubintdet = New OleDbCommand("select * from ip where ipadd <> 'NA'", con)
@@ -226,11 +226,11 @@ Partial Public Class frmdesmain
 
         Do While rsiprefsubintdet_today.Read
 
-            strhostname = rsiprefsubintdet_today(0)
+            strint = rsiprefsubintdet_today(0)
             ' Config variable names come from column 0, so "Fa0/0" gives "Fa0/0_ip_address" and
             ' "Fa0/0_dec_mask".
-            stripadd = strhostname & "_ip_address"
-            strmaskadd = strhostname & "_dec_mask"
+            stripadd = strint & "_ip_address"
+            strmaskadd = strint & "_dec_mask"
             strip = rsiprefsubintdet_today(1)
             strmask = rsiprefsubintdet_today(2)
             strdevicename = rsiprefsubintdet_today(3)
