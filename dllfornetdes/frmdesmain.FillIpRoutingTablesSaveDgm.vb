@@ -279,33 +279,33 @@ Partial Public Class frmdesmain
     Private Function fetch_totalnumof_devices() As String()
 
 
-        Dim rsreadmonth As OleDbCommand
-        Dim rsreadmonth_today As OleDbDataReader
+        Dim rsdevicenames As OleDbCommand
+        Dim rsdevicenames_today As OleDbDataReader
         Dim intnm As Integer
         Dim ds() As String
-        rsreadmonth = New OleDbCommand("select hostname from devicenames ", con)
-        rsreadmonth_today = rsreadmonth.ExecuteReader
+        rsdevicenames = New OleDbCommand("select hostname from devicenames ", con)
+        rsdevicenames_today = rsdevicenames.ExecuteReader
 
         intnm = 0
-        Do While rsreadmonth_today.Read
+        Do While rsdevicenames_today.Read
             intnm = intnm + 1
 
 
         Loop
 
-        rsreadmonth_today.Close()
+        rsdevicenames_today.Close()
         ' With no rows this is ReDim ds(-1), which gives an empty array rather than failing.
         ReDim ds(intnm - 1)
         intnm = 0
-        rsreadmonth = New OleDbCommand("select hostname from devicenames ", con)
-        rsreadmonth_today = rsreadmonth.ExecuteReader
+        rsdevicenames = New OleDbCommand("select hostname from devicenames ", con)
+        rsdevicenames_today = rsdevicenames.ExecuteReader
 
-        Do While rsreadmonth_today.Read
+        Do While rsdevicenames_today.Read
 
-            ds(intnm) = rsreadmonth_today(0)
+            ds(intnm) = rsdevicenames_today(0)
             intnm = intnm + 1
         Loop
-        rsreadmonth_today.Close()
+        rsdevicenames_today.Close()
         Return ds
 
     End Function
