@@ -314,7 +314,7 @@ Partial Public Class frmdesmain
     ''' </summary>
     Public Sub delcol()
         Dim rsdelcol, rscnfsav As OleDbCommand
-        Dim devnm, confvar As String
+        Dim defval, confvar As String
         Dim rsdelcol_today As OleDbDataReader
 
         ' configdata must exist, or DROP TABLE throws and nothing after it runs.
@@ -330,10 +330,10 @@ Partial Public Class frmdesmain
 
             ' Column 0 of config_template is the variable name and column 1 is its default value.
             confvar = rsdelcol_today(0)
-            devnm = rsdelcol_today(1)
+            defval = rsdelcol_today(1)
             rscnfsav = New OleDbCommand("INSERT INTO configdata  (Config_Variable,default1) VALUES (?,?)", con)
             rscnfsav.Parameters.AddWithValue("@Config_Variable", confvar)
-            rscnfsav.Parameters.AddWithValue("@default1", devnm)
+            rscnfsav.Parameters.AddWithValue("@default1", defval)
             rscnfsav.ExecuteNonQuery()
 
         Loop
