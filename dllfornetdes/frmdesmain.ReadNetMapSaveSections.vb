@@ -178,7 +178,7 @@ Partial Public Class frmdesmain
         Dim connstatus As Boolean
         Dim str, ipadd As String
         Dim xcoord, ycord, sizex, sizey, ipindex As Integer
-        Dim maskadd, coninttype, categ, intcatgs As String
+        Dim maskadd, int_category, tointerface, todevice As String
         Dim lineno As Integer
         str = objread.ReadLine()
         str = Trim(str)
@@ -193,19 +193,19 @@ Partial Public Class frmdesmain
         connstatus = CBool(str)
         str = objread.ReadLine
         str = Trim(str)
-        intcatgs = str
-        If intcatgs = "" Then intcatgs = "UA"
+        todevice = str
+        If todevice = "" Then todevice = "UA"
         str = objread.ReadLine
         str = Trim(str)
-        categ = str
-        If categ = "" Then categ = "UA"
+        tointerface = str
+        If tointerface = "" Then tointerface = "UA"
         str = objread.ReadLine
         str = Trim(str)
         lineno = CInt(str)
         str = objread.ReadLine
         str = Trim(str)
-        coninttype = str
-        If coninttype = "" Then coninttype = "UA"
+        int_category = str
+        If int_category = "" Then int_category = "UA"
         str = objread.ReadLine
         str = Trim(str)
         xcoord = CInt(str)
@@ -222,10 +222,10 @@ Partial Public Class frmdesmain
         rinsertipdetails.Parameters.AddWithValue("@maskadd", maskadd)
         rinsertipdetails.Parameters.AddWithValue("@hostname", devname)
         rinsertipdetails.Parameters.AddWithValue("@connected", connstatus)
-        rinsertipdetails.Parameters.AddWithValue("@todevice", intcatgs)
-        rinsertipdetails.Parameters.AddWithValue("@tointerface", categ)
+        rinsertipdetails.Parameters.AddWithValue("@todevice", todevice)
+        rinsertipdetails.Parameters.AddWithValue("@tointerface", tointerface)
         rinsertipdetails.Parameters.AddWithValue("@lineno", lineno)
-        rinsertipdetails.Parameters.AddWithValue("@int_category", coninttype)
+        rinsertipdetails.Parameters.AddWithValue("@int_category", int_category)
         rinsertipdetails.Parameters.AddWithValue("@label_x", xcoord)
         rinsertipdetails.Parameters.AddWithValue("@label_y", ycord)
         rinsertipdetails.Parameters.AddWithValue("@ip_index", ipindex)
