@@ -140,16 +140,16 @@ Partial Public Class frmdesmain
                     'extract the device name and save it
                     strdevname = Microsoft.VisualBasic.Left(strend, Len(strend) - 1)
                     strdevname = Microsoft.VisualBasic.Right(strdevname, Len(strdevname) - 1)
-                    ' extract the link number and update it
+                    ' extract the position and save it
                     strend = sr.ReadLine
                     strend = Trim(strend)
-                    Dim linenum As Integer = CInt(strend)
+                    Dim xpos As Integer = CInt(strend)
 
 
                     strend = sr.ReadLine
                     strend = Trim(strend)
-                    Dim loopnum As Integer = CInt(strend)
-                    insert_devicenames(strdevname, linenum, loopnum, ptypedev)
+                    Dim ypos As Integer = CInt(strend)
+                    insert_devicenames(strdevname, xpos, ypos, ptypedev)
 
                 Else
 
