@@ -235,25 +235,25 @@ Partial Public Class frmdesmain
     Private Sub savethenetdgm(ByVal flname As String)
 
         Dim str As String
-        Dim str1, str3 As String
+        Dim strfilename, strbasename As String
 
         Dim pos2 As Integer
         Dim ar() As String
-        Dim str2 As String
+        Dim strfolder As String
         Dim li As Integer
-        Dim st As String
+        Dim strjpgpath As String
 
         str = ""
         pos2 = InStrRev(flname, "\")
-        str2 = Microsoft.VisualBasic.Left(flname, pos2)
-        str1 = Microsoft.VisualBasic.Right(flname, Len(flname) - pos2)
-        ar = Split(str1, ".")
-        str3 = ar(0)
+        strfolder = Microsoft.VisualBasic.Left(flname, pos2)
+        strfilename = Microsoft.VisualBasic.Right(flname, Len(flname) - pos2)
+        ar = Split(strfilename, ".")
+        strbasename = ar(0)
         For li = 1 To UBound(ar) - 1
-            str3 = str3 & "." & ar(li)
+            strbasename = strbasename & "." & ar(li)
         Next
-        str3 = str3 & "."
-        st = str2 & str3 & "jpg"
+        strbasename = strbasename & "."
+        strjpgpath = strfolder & strbasename & "jpg"
 
 
         If Me.WindowState = FormWindowState.Normal Then
@@ -271,7 +271,7 @@ Partial Public Class frmdesmain
         Dim oldimg As System.Drawing.Image = picnetwork.Image
         picnetwork.Image = bit
         If oldimg IsNot Nothing Then oldimg.Dispose()
-        picnetwork.Image.Save(st, System.Drawing.Imaging.ImageFormat.Jpeg)
+        picnetwork.Image.Save(strjpgpath, System.Drawing.Imaging.ImageFormat.Jpeg)
         picnetwork.Refresh()
 
         If str = "n" Then
