@@ -8,25 +8,25 @@ Public Class frmdevicestats
         ' name.
         Dim lststrint As String = lstInterfaces.Text
         rem_int_sel = lststrint
-        Dim hmany As Boolean = False
-        Dim cmd34 As OleDbCommand = New OleDbCommand("SELECT [sub_int_det].[sun_int_num],[sub_int_det].[todevice],[sub_int_det].[tointerface],[sub_int_det].[to_sub_int_num] FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [ip].hostname = ? and [ip].interfacetype = ? order by [sub_int_det].[sun_int_num] ", con)
-        cmd34.Parameters.AddWithValue("@hostname", devicenet)
-        cmd34.Parameters.AddWithValue("@interfacetype", lststrint)
-        Dim r112 As OleDbDataReader = cmd34.ExecuteReader()
+        Dim blnhassubint As Boolean = False
+        Dim cmdsubint As OleDbCommand = New OleDbCommand("SELECT [sub_int_det].[sun_int_num],[sub_int_det].[todevice],[sub_int_det].[tointerface],[sub_int_det].[to_sub_int_num] FROM ip INNER JOIN sub_int_det ON [ip].[ip_index]=[sub_int_det].[ref] where [ip].hostname = ? and [ip].interfacetype = ? order by [sub_int_det].[sun_int_num] ", con)
+        cmdsubint.Parameters.AddWithValue("@hostname", devicenet)
+        cmdsubint.Parameters.AddWithValue("@interfacetype", lststrint)
+        Dim rdrsubint As OleDbDataReader = cmdsubint.ExecuteReader()
         Dim frmsubint As frmSubintProp = New frmSubintProp()
         ' Each row adds one item to each dialog list, keeping the lists aligned by index.
-        While r112.Read()
-            hmany = True
+        While rdrsubint.Read()
+            blnhassubint = True
             ' Interface "eth0" with sub-interface 2 shows as "eth0.2".
-            frmsubint.lstintname.Items.Add(lststrint & "." & r112(0))
-            frmsubint.lstcondevname.Items.Add(r112(1))
-            frmsubint.lstintsubif.Items.Add(r112(2) & "." & r112(3))
+            frmsubint.lstintname.Items.Add(lststrint & "." & rdrsubint(0))
+            frmsubint.lstcondevname.Items.Add(rdrsubint(1))
+            frmsubint.lstintsubif.Items.Add(rdrsubint(2) & "." & rdrsubint(3))
         End While
 
-        r112.Close()
+        rdrsubint.Close()
 
         ' The dialog opens only when at least one sub-interface row exists.
-        If (hmany = True) Then
+        If (blnhassubint = True) Then
             frmsubint.lbltext.Text = "Sub Interface Configuration Details"
             frmsubint.ShowDialog()
             frmsubint.Dispose()
@@ -40,29 +40,29 @@ Public Class frmdevicestats
         ' Columns are read by position, so this depends on the ip table's column order.
         Dim cmdload As OleDbCommand = New OleDbCommand("select * from ip where hostname = ?", con)
         cmdload.Parameters.AddWithValue("@hostname", devicenet)
-        Dim r112 As OleDbDataReader = cmdload.ExecuteReader()
+        Dim rdrload As OleDbDataReader = cmdload.ExecuteReader()
         ' Each row adds one item to all four lists, so one index always means one interface.
-        While r112.Read()
-            Me.lstInterfaces.Items.Add(r112(0))
-            If (r112(1) = "" Or r112(1) = "UA") Then
+        While rdrload.Read()
+            Me.lstInterfaces.Items.Add(rdrload(0))
+            If (rdrload(1) = "" Or rdrload(1) = "UA") Then
                 Me.lstIpAddress.Items.Add("unassigned")
             Else
-                Me.lstIpAddress.Items.Add(r112(1))
+                Me.lstIpAddress.Items.Add(rdrload(1))
             End If
 
-            If (r112(2) = "" Or r112(2) = "UA") Then
+            If (rdrload(2) = "" Or rdrload(2) = "UA") Then
                 Me.lstMaskAddress.Items.Add("unassigned")
             Else
-                Me.lstMaskAddress.Items.Add(r112(2))
+                Me.lstMaskAddress.Items.Add(rdrload(2))
             End If
             ' A connected interface with an empty sixth column shows a prompt for the
             ' sub-interface view instead of a device.
-            If (r112(4) = True) Then
-                If (r112(5) = "") Then
+            If (rdrload(4) = True) Then
+                If (rdrload(5) = "") Then
                     connec = "Please Click on the interface to view Subinterface details"
                 Else
-                    connec = r112(5)
-                    constat = r112(6)
+                    connec = rdrload(5)
+                    constat = rdrload(6)
                 End If
                 Dim concat As String = connec & "," & constat
                 Me.lstConnections.Items.Add(concat)
@@ -74,6 +74,6 @@ Public Class frmdevicestats
 
         End While
 
-        r112.Close()
+        rdrload.Close()
     End Sub
 End Class
