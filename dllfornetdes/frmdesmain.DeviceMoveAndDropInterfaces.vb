@@ -243,7 +243,7 @@ Partial Public Class frmdesmain
     ''' </summary>
     Private Sub condfor_selected_device_routerswitchpc()
 
-        Dim itspv2 As frmIPassign = New frmIPassign
+        Dim ipassignfrm As frmIPassign = New frmIPassign
 
         Dim cmd As OleDbCommand
         Dim rix As Integer
@@ -268,8 +268,8 @@ Partial Public Class frmdesmain
                 picnetwork.Refresh()
             End If
             ' The dialog is modal, so the position is read and saved only after it closes.
-            itspv2.ShowDialog()
-            itspv2.Dispose()
+            ipassignfrm.ShowDialog()
+            ipassignfrm.Dispose()
             booldoinvoke = False
             picnetwork.Invalidate()
 
