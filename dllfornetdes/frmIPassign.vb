@@ -102,8 +102,8 @@ Public Class frmIPassign
         Dim strintname As String
         Dim strmaskadd As String
         Dim stripadd As String
-        Dim valid1 As Boolean
-        Dim valid2 As Boolean
+        Dim blnvalidip As Boolean
+        Dim blnvalidmask As Boolean
         strintname = ""
         ' With nothing selected, index 0 is used, which matches the first interface preset on
         ' load.
@@ -153,22 +153,22 @@ Public Class frmIPassign
 
         stripadd = txtipaddress.Text
         strmaskadd = txtmaskaddress.Text
-        valid1 = CheckValidate_ipaddress(stripadd)
-        valid2 = CheckValidate_ipaddress(strmaskadd)
+        blnvalidip = CheckValidate_ipaddress(stripadd)
+        blnvalidmask = CheckValidate_ipaddress(strmaskadd)
         ' The mask goes through the same dotted-quad check as the address, so it is not checked
         ' for contiguous bits.
-        If valid1 = False And valid2 = False Then
+        If blnvalidip = False And blnvalidmask = False Then
             MsgBox("Invalid IP address and Mask address")
             txtipaddress.Text = ""
             txtmaskaddress.Text = ""
             txtipaddress.Focus()
             Return
-        ElseIf valid1 = False And valid2 <> False Then
+        ElseIf blnvalidip = False And blnvalidmask <> False Then
             MsgBox("Invalid IP address")
             txtipaddress.Text = ""
             txtipaddress.Focus()
             Return
-        ElseIf valid1 <> False And valid2 = False Then
+        ElseIf blnvalidip <> False And blnvalidmask = False Then
             MsgBox("Invalid Mask address")
             txtmaskaddress.Text = ""
             txtmaskaddress.Focus()
