@@ -447,7 +447,7 @@ Partial Module modcon
         Dim m, m_len, tmp_devptr As Integer
         Dim cmd6 As OleDbCommand
         Dim dbrder6, dbrder7, dbrder8 As OleDbDataReader
-        Dim port1 As Long, str As String, chosport(0) As String
+        Dim lngportpriority As Long, str As String, chosport(0) As String
         str = ""
 
         cmd6 = New OleDbCommand("select int_name from temptbl where ref=" & tmpdevind & " order by int_name", con)
@@ -467,12 +467,12 @@ Partial Module modcon
             dbrder6 = cmd6.ExecuteReader()
             If dbrder6.HasRows Then
                 dbrder6.Read()
-                port1 = dbrder6(0)
+                lngportpriority = dbrder6(0)
             Else
-                port1 = 128
+                lngportpriority = 128
             End If
             dbrder6.Close()
-            m = CInt(CStr(port1))
+            m = CInt(CStr(lngportpriority))
             m_len = Len(CStr(m))
             cmd6 = New OleDbCommand("select ports from temppvst where devname=? and ports=? and vlannum=" & vlannum, con)
             cmd6.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -492,11 +492,11 @@ Partial Module modcon
                     dbrder8 = cmd6.ExecuteReader
                     If dbrder8.HasRows Then
                         dbrder8.Read()
-                        strtmp2 = chosport(tmp_devptr) & Space(2) & "NDP     BLK   19    " & port1 & Space(10 - m_len) & "P2p"
+                        strtmp2 = chosport(tmp_devptr) & Space(2) & "NDP     BLK   19    " & lngportpriority & Space(10 - m_len) & "P2p"
                         str = strtmp2
                         buffer1 = buffer1 & vbCrLf & str
                     Else
-                        str3 = chosport(tmp_devptr) & Space(2) & "Altn    BLK   19    " & port1 & Space(10 - m_len) & "P2p"
+                        str3 = chosport(tmp_devptr) & Space(2) & "Altn    BLK   19    " & lngportpriority & Space(10 - m_len) & "P2p"
                         str = str3
                         buffer1 = buffer1 & vbCrLf & str
                     End If
@@ -514,7 +514,7 @@ Partial Module modcon
         Dim m, m_len As Integer
         Dim cmd6 As OleDbCommand
         Dim dbrder6, dbrder7, dbrder8 As OleDbDataReader
-        Dim port1 As Long, str As String
+        Dim lngportpriority As Long, str As String
         str = ""
         cmd6 = New OleDbCommand("select ports from temppvst where devname=? and rootport=Yes" & " and vlannum=" & vlannum, con)
         cmd6.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -527,12 +527,12 @@ Partial Module modcon
             dbrder7 = cmd6.ExecuteReader()
             If dbrder7.HasRows Then
                 dbrder7.Read()
-                port1 = dbrder7(0)
+                lngportpriority = dbrder7(0)
             Else
-                port1 = 128
+                lngportpriority = 128
             End If
             dbrder7.Close()
-            m = CInt(CStr(port1))
+            m = CInt(CStr(lngportpriority))
             m_len = Len(CStr(m))
 
             cmd6 = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, con)
@@ -548,10 +548,10 @@ Partial Module modcon
                 ' the port is shown as alternate and blocking.
                 If dbrder8.HasRows Then
                     dbrder8.Read()
-                    strtmp1 = str1 & Space(2) & "RP      FWD   19    " & port1 & Space(10 - m_len) & "P2p"
+                    strtmp1 = str1 & Space(2) & "RP      FWD   19    " & lngportpriority & Space(10 - m_len) & "P2p"
                     str = strtmp1
                 Else
-                    strtmp1 = str1 & Space(2) & "Altn    BLK   19    " & port1 & Space(10 - m_len) & "P2p"
+                    strtmp1 = str1 & Space(2) & "Altn    BLK   19    " & lngportpriority & Space(10 - m_len) & "P2p"
                     str = strtmp1
                     'then this port will not be present here
                 End If
