@@ -456,7 +456,7 @@ Partial Module modcon
                 bc_my_cmd.ExecuteNonQuery()
                 ' This echoes the command to the console text in the form device + prompt +
                 ' interface + "#ip nat outside".
-                strconsoleres1 = strconsoleres1 + Chr(13) + Chr(10) + deviceused + prompt + interface_type + "#ip nat outside"
+                strconsoleres1 = strconsoleres1 + vbCrLf + deviceused + prompt + interface_type + "#ip nat outside"
             ElseIf cmd_type = "inside" Then
                 bc_my_cmd = New OleDbCommand("UPDATE " & riptbl & " SET  nat_inside_int  = 1,nat_outside_int  = 0 where ref = " & dev_ref & " and int_name = ? ", con)
                 bc_my_cmd.Parameters.AddWithValue("@int_name", If(int_type, ""))
@@ -467,7 +467,7 @@ Partial Module modcon
                 bc_my_cmd = New OleDbCommand("UPDATE " & eiiptbl & " SET  nat_inside_int  = 1,nat_outside_int  = 0 where ref = " & dev_ref & " and int_name = ? ", con)
                 bc_my_cmd.Parameters.AddWithValue("@int_name", If(int_type, ""))
                 bc_my_cmd.ExecuteNonQuery()
-                strconsoleres1 = strconsoleres1 + Chr(13) + Chr(10) + deviceused + prompt + interface_type + "#ip nat inside"
+                strconsoleres1 = strconsoleres1 + vbCrLf + deviceused + prompt + interface_type + "#ip nat inside"
             End If
 
         End If

@@ -371,7 +371,7 @@ Partial Module modcon
             End If
             ' The user name is padded to 10 characters; a longer name makes Space fail.
             buffer = buffer & vbCrLf & "*2 vty 0" & Space(5) & prevdevused & Space(10 - Len(prevdevused)) & "idle       00:00:00    " & ipaddress
-            buffer1 = buffer & Chr(13) + Chr(10)
+            buffer1 = buffer & vbCrLf
         End If
     End Sub
 
@@ -395,7 +395,7 @@ Partial Module modcon
 
         End While
         tempread.Close()
-        buffer1 = buffer & Chr(13) + Chr(10)
+        buffer1 = buffer & vbCrLf
     End Sub
 
 #End Region

@@ -26,12 +26,12 @@ Partial Module modcon
         If (retrec.HasRows) Then
             retrec.Read()
             eigrp_asno = retrec(0)
-            bufferholder &= "Routing Protocol is eigrp" & Chr(13) & Chr(10)
-            bufferholder &= "Sending updates every 30 seconds, next due in 2 seconds" & Chr(13) & Chr(10)
-            bufferholder &= "Invalid after 180 seconds, hold down 180, flushed after 240" & Chr(13) & Chr(10)
-            bufferholder &= "Outgoing update filter list for all interfaces is not set " & Chr(13) & Chr(10)
-            bufferholder &= "Incoming update filter list for all interfaces is not set" & Chr(13) & Chr(10)
-            bufferholder &= "Redistributing:eigrp" & Chr(13) & Chr(10) & "Default version control: send version 2, receive version 2 " & Chr(13) & Chr(10) & "Interface           Send  Recv  Key-chain  " & Chr(13) & Chr(10)
+            bufferholder &= "Routing Protocol is eigrp" & vbCrLf
+            bufferholder &= "Sending updates every 30 seconds, next due in 2 seconds" & vbCrLf
+            bufferholder &= "Invalid after 180 seconds, hold down 180, flushed after 240" & vbCrLf
+            bufferholder &= "Outgoing update filter list for all interfaces is not set " & vbCrLf
+            bufferholder &= "Incoming update filter list for all interfaces is not set" & vbCrLf
+            bufferholder &= "Redistributing:eigrp" & vbCrLf & "Default version control: send version 2, receive version 2 " & vbCrLf & "Interface           Send  Recv  Key-chain  " & vbCrLf
 
             ' Interface names are padded to a 20-character column. A name of exactly 20 characters
             ' gets no gap, and Space raises an error for a name longer than that.
@@ -41,10 +41,10 @@ Partial Module modcon
             While intrec.Read
                 int_name = intrec(0)
                 int_name = modsave.functocheck_waninterfaces(int_name)
-                wan_ints &= int_name & Space(20 - Len(int_name)) & " 2     2    trees " & Chr(13) & Chr(10)
+                wan_ints &= int_name & Space(20 - Len(int_name)) & " 2     2    trees " & vbCrLf
             End While
             intrec.Close()
-            bufferholder &= Chr(13) & Chr(10) & wan_ints & Chr(13) & Chr(10) & "Routing for Networks:" & Chr(13) & Chr(10)
+            bufferholder &= vbCrLf & wan_ints & vbCrLf & "Routing for Networks:" & vbCrLf
 
             cmd = New OleDbCommand("SELECT [" & eiiptbl & "].[ip],[" & eiiptbl & "].[mask] from " & eidevtble & " INNER JOIN " & eiiptbl & " ON [" & eidevtble & "].[dev_no]=[" & eiiptbl & "].[ref] where [" & eidevtble & "].[dev_name] = ? and [" & eiiptbl & "].[nw_protocol] = 'e' ", con)
             cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
@@ -63,7 +63,7 @@ Partial Module modcon
                     Next
 
                     rt_netwk = bitwiseand_arr(0) & "." & bitwiseand_arr(1) & "." & bitwiseand_arr(2) & "." & bitwiseand_arr(3)
-                    bufferholder &= rt_netwk & Chr(13) & Chr(10)
+                    bufferholder &= rt_netwk & vbCrLf
                 End If
 
             End While
@@ -114,8 +114,8 @@ Partial Module modcon
         ' If no row holds this address, routerspecifyingas stays 0 and only a bare CR LF is
         ' output.
         If (routerspecifyingas <> 0) Then
-            bufferholder = "BGP currently operating :" & Chr(13) & Chr(10) & "AS: " & routerspecifyingas & Chr(13) & Chr(10) & "Router ID: " & bgp_routerid
-            bufferholder &= Chr(13) & Chr(10) & "Neighbor           V  AS      MsgRcvd  MsgSent  Up/Down  State/PfxRcd"
+            bufferholder = "BGP currently operating :" & vbCrLf & "AS: " & routerspecifyingas & vbCrLf & "Router ID: " & bgp_routerid
+            bufferholder &= vbCrLf & "Neighbor           V  AS      MsgRcvd  MsgSent  Up/Down  State/PfxRcd"
             ' yes is the Access boolean literal, so only rows whose int_status is true are read.
             cmd = New OleDbCommand("select ip_add from " & bgpdevtbl & " inner join " & bgpiptbl & " on " & bgpdevtbl & ".dev_no=" & bgpiptbl & ".ref where " & bgpdevtbl & ".dev_name=? and " & bgpiptbl & ".nw_protocol='b' and " & bgpiptbl & ".int_status=yes", con)
             cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
@@ -146,7 +146,7 @@ Partial Module modcon
                     bgpret1.Close()
                     ' A neighbour row is printed only when neg_conn is true and shutdown is false.
                     If (negex And (Not negcon)) Then
-                        bufferholder &= Chr(13) & Chr(10) & next_hopip & Space(19 - Len(next_hopip)) & "4  " & neg_asnum & Space(8 - Len(CStr(neg_asnum))) & "-        -        never    estab"
+                        bufferholder &= vbCrLf & next_hopip & Space(19 - Len(next_hopip)) & "4  " & neg_asnum & Space(8 - Len(CStr(neg_asnum))) & "-        -        never    estab"
 
                     End If
 
@@ -158,7 +158,7 @@ Partial Module modcon
             End While
             retrec.Close()
         End If
-        buffer1 = bufferholder & Chr(13) & Chr(10)
+        buffer1 = bufferholder & vbCrLf
     End Sub
 
     ''' <summary>
@@ -194,12 +194,12 @@ Partial Module modcon
             End If
             bgpret1.Close()
             If (negex And (Not negcon)) Then
-                bufferholder &= If(bufferholder <> "", Chr(13) & Chr(10), "") & "BGP neighbor " & next_hopip & " using remote AS " & neg_asnum & Chr(13) & Chr(10) & "router ID: " & next_hopip & " version: 4" & Chr(13) & Chr(10) & "state: Active time: 23:37:29" & Chr(13) & Chr(10) & "Update src: loopback 0" & Chr(13) & Chr(10) & "hold time: 0 sec keepalive time: 0 sec" & Chr(13) & Chr(10) & "configured hold time/keepalive time: 180/60 sec" & Chr(13) & Chr(10) & "advertisement interval: 5 sec" & Chr(13) & Chr(10)
-                bufferholder &= Chr(13) & Chr(10) & "[output omitted for brevity]"
+                bufferholder &= If(bufferholder <> "", vbCrLf, "") & "BGP neighbor " & next_hopip & " using remote AS " & neg_asnum & vbCrLf & "router ID: " & next_hopip & " version: 4" & vbCrLf & "state: Active time: 23:37:29" & vbCrLf & "Update src: loopback 0" & vbCrLf & "hold time: 0 sec keepalive time: 0 sec" & vbCrLf & "configured hold time/keepalive time: 180/60 sec" & vbCrLf & "advertisement interval: 5 sec" & vbCrLf
+                bufferholder &= vbCrLf & "[output omitted for brevity]"
             End If
         End While
         retrec1.Close()
-        buffer1 = bufferholder & Chr(13) & Chr(10)
+        buffer1 = bufferholder & vbCrLf
     End Sub
 
     ''' <summary>
@@ -232,8 +232,8 @@ Partial Module modcon
         End If
         retrec.Close()
 
-        bufferholder = "BGP table version is 5, local router ID is " & bgp_routerid & Chr(13) & Chr(10) & "Status codes: s suppressed, d damped, h history, * valid, > best, i - internal" & Chr(13) & Chr(10) & "Origin codes: i - IGP, e - EGP, ? - incomplete"
-        bufferholder &= Chr(13) & Chr(10) & "Network           Next Hop          Metric  LocPrf      Weight  Path"
+        bufferholder = "BGP table version is 5, local router ID is " & bgp_routerid & vbCrLf & "Status codes: s suppressed, d damped, h history, * valid, > best, i - internal" & vbCrLf & "Origin codes: i - IGP, e - EGP, ? - incomplete"
+        bufferholder &= vbCrLf & "Network           Next Hop          Metric  LocPrf      Weight  Path"
 
         cmd = New OleDbCommand("select ip_add,mask_add,local_pref from " & bgpdevtbl & " inner join " & bgpiptbl & " on " & bgpdevtbl & ".dev_no=" & bgpiptbl & ".ref where " & bgpdevtbl & ".dev_name=? and " & bgpiptbl & ".nw_protocol='b' and " & bgpiptbl & ".int_status=yes", con)
         cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
@@ -265,14 +265,14 @@ Partial Module modcon
                         ' The columns are 18, 18, 12 and 8 characters wide. Metric is always
                         ' printed as 0, the weight goes under Weight and the neighbour AS goes
                         ' under Path.
-                        bufferholder &= Chr(13) & Chr(10) & ipnet & Space(18 - Len(ipnet)) & nexthop & Space(18 - Len(nexthop)) & "0       " & locpref & Space(12 - Len(CStr(locpref))) & metric & Space(8 - Len(CStr(metric))) & recupno
+                        bufferholder &= vbCrLf & ipnet & Space(18 - Len(ipnet)) & nexthop & Space(18 - Len(nexthop)) & "0       " & locpref & Space(12 - Len(CStr(locpref))) & metric & Space(8 - Len(CStr(metric))) & recupno
                     End If
                 End If
             End If
             bgpipret.Close()
         End While
         retrec.Close()
-        buffer1 = bufferholder & Chr(13) & Chr(10)
+        buffer1 = bufferholder & vbCrLf
     End Sub
 
     ''' <summary>
@@ -293,7 +293,7 @@ Partial Module modcon
         End If
         retrec.Close()
         functoret_bgpattribute = bufferholder
-        buffer1 = bufferholder & Chr(13) & Chr(10)
+        buffer1 = bufferholder & vbCrLf
     End Function
     Public Function subnetanding(ByVal ip As String, ByVal maskip As String) As String
         Dim strsubnetip, extret As String
@@ -358,11 +358,11 @@ Partial Module modcon
                     temp_subnet = "Not Set"
                 End If
             End If
-            mainbuffer = mainbuffer & Chr(13) & Chr(10) & buffer20 & " is " & retrec(6) & " , line protocol is " & retrec(7) & Chr(13) & Chr(10) & "Internet address is " & temp_primip & " , mask address is " & temp_subnet & Chr(13) & Chr(10) & "Broadcast address is 255.255.255.255" & Chr(13) & Chr(10) & "Address determined by setup command "
-            mainbuffer = mainbuffer & Chr(13) & Chr(10) & "MTU is 1500 bytes" & Chr(13) & Chr(10) & "Helper address is not set " & Chr(13) & Chr(10) & "Directed broadcast forwarding is enabled " & Chr(13) & Chr(10) & "Multicast groups joined: 224.0.0.1 224.0.0.2" & Chr(13) & Chr(10) & "Outgoing access list is " & secondacc & Chr(13) & Chr(10) & "Inbound access list is " & primacc & Chr(13) & Chr(10) & "Proxy(ARP Is enabled)" & Chr(13) & Chr(10) & "Security level is default" & Chr(13) & Chr(10) & "Split(horizon Is enabled)" & Chr(13) & Chr(10) & "ICMP redirects are always sent " & "ICMP unreachables are always sent " & Chr(13) & Chr(10) & "ICMP mask replies are never sent " & Chr(13) & Chr(10) & "IP fast switching is enabled " & Chr(13) & Chr(10) & "IP fast switching on the same interface is disabled " & Chr(13) & Chr(10) & "IP SSE switching is disabled " & Chr(13) & Chr(10) & "Router(Discovery Is disabled)" & Chr(13) & Chr(10) & "IP(accounting Is disabled)" & Chr(13) & Chr(10) & "TCP/IP header compression is disabled " & Chr(13) & Chr(10) & "Probe proxy name replies are disabled" & Chr(13) & Chr(10) & "Gateway(Discovery Is disabled)" & Chr(13) & Chr(10)
+            mainbuffer = mainbuffer & vbCrLf & buffer20 & " is " & retrec(6) & " , line protocol is " & retrec(7) & vbCrLf & "Internet address is " & temp_primip & " , mask address is " & temp_subnet & vbCrLf & "Broadcast address is 255.255.255.255" & vbCrLf & "Address determined by setup command "
+            mainbuffer = mainbuffer & vbCrLf & "MTU is 1500 bytes" & vbCrLf & "Helper address is not set " & vbCrLf & "Directed broadcast forwarding is enabled " & vbCrLf & "Multicast groups joined: 224.0.0.1 224.0.0.2" & vbCrLf & "Outgoing access list is " & secondacc & vbCrLf & "Inbound access list is " & primacc & vbCrLf & "Proxy(ARP Is enabled)" & vbCrLf & "Security level is default" & vbCrLf & "Split(horizon Is enabled)" & vbCrLf & "ICMP redirects are always sent " & "ICMP unreachables are always sent " & vbCrLf & "ICMP mask replies are never sent " & vbCrLf & "IP fast switching is enabled " & vbCrLf & "IP fast switching on the same interface is disabled " & vbCrLf & "IP SSE switching is disabled " & vbCrLf & "Router(Discovery Is disabled)" & vbCrLf & "IP(accounting Is disabled)" & vbCrLf & "TCP/IP header compression is disabled " & vbCrLf & "Probe proxy name replies are disabled" & vbCrLf & "Gateway(Discovery Is disabled)" & vbCrLf
         End While
         retrec.Close()
-        buffer1 = mainbuffer & Chr(13) & Chr(10)
+        buffer1 = mainbuffer & vbCrLf
     End Sub
 
     ''' <summary>
