@@ -418,9 +418,9 @@ Partial Module modcon
             slot_port = Split(dot_port(0), "/")
 
             Dim interface_type_slot As String
-            ' Only the slot is part of the compared name, e.g. "fastethernet" and "0/3.7" give
-            ' "fastethernet0".
-            interface_type_slot = scmds(1) & slot_port(0)
+            ' The token (the third word of a show command) and the slot, e.g. "fastethernet" and
+            ' "0/3.7" give "fastethernet0"; the port is added below.
+            interface_type_slot = If(scmds(0) = "show", scmds(2), scmds(1)) & slot_port(0)
 
             If scmds(0) = "show" Then
                 int_port = scmds(2) & slot_port(1)
@@ -428,7 +428,7 @@ Partial Module modcon
                 int_port = scmds(1) & slot_port(1)
             End If
 
-            interface_type = interface_type_slot
+            interface_type = interface_type_slot & "/" & slot_port(1)
             oledbcmd = New OleDb.OleDbCommand("SELECT [int_device].[dev_name], [int_det].[int_name] FROM int_device INNER JOIN int_det ON [int_device].[int_index]=[int_det].[ref] where [int_device].[dev_name] = ? ", con)
             oledbcmd.Parameters.AddWithValue("?", If(deviceused, ""))
             oledbcmdret = oledbcmd.ExecuteReader
@@ -439,12 +439,6 @@ Partial Module modcon
                 'interface should be present and slot n port have to checked and set for 
                 'only fast and gig interface 
                 varslot = oledbcmdret.Item(1)
-                ' This row is compared as "FastEthernet0" because the name built above holds only
-                ' the slot. Input "0/0.10" with token "fastethernet" matches it, and the port goes
-                ' into int_num.
-                If varslot = "FastEthernet0/0" Then
-                    varslot = "FastEthernet0"
-                End If
                 ' The text after the first dot must pass condtocheck_numeric before CDbl runs on
                 ' it. The accepted range is 1 to 429497293 inclusive.
                 If StrComp(varslot, interface_type, vbTextCompare) = 0 AndAlso condtocheck_numeric(dot_port(1)) AndAlso CDbl(dot_port(1)) >= 1 AndAlso CDbl(dot_port(1)) <= 429497293 Then
@@ -454,8 +448,8 @@ Partial Module modcon
                     found_interfaces = True
                     int_num = slot_port(1)
                     subint_num = dot_port(1)
-                    ' interface_type is replaced by the row's full name, so callers get
-                    ' "FastEthernet0/0" rather than the shortened form.
+                    ' interface_type is replaced by the row's name, so callers get
+                    ' "FastEthernet0/0" rather than the typed "fastethernet0/0".
                     interface_type = oledbcmdret.Item(1)
 
                     Exit Do

@@ -174,6 +174,12 @@ Public Class CommandSyntaxTests
         Lines("exit")
         Typed("interface fastethernet 0/0.x")
         Assert.Equal("(config)#", prompt)
+        ' A subinterface of the second LAN port is taken, one of a port R1 lacks is refused.
+        Lines("interface fastethernet 0/1.20")
+        Assert.Equal("FastEthernet0/1", interface_type)
+        Lines("exit")
+        Typed("interface fastethernet 0/7.20")
+        Assert.Equal("(config)#", prompt)
     End Sub
 
     ' 6 Switch ports: mode, access VLAN, port security, duplex and speed, ranges, static MAC entries.
