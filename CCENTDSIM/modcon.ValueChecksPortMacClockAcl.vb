@@ -471,7 +471,7 @@ uptohere:
         For Each dc As DataColumn In dtbl.Columns
             colname = dc.ColumnName
             If StrComp(colname, deviceused, vbTextCompare) = 0 Then
-                If cmndvalue <> dc.ColumnName Then
+                If cmndvalue <> dtbl.Rows(0)(dc) Then
                     Exit For
                 Else
                     result = True
