@@ -137,9 +137,9 @@ Partial Module modcon
                 Call frame_map_insert(query_rec)
             ElseIf (scmds(0) = "frame-relay" And scmds(1) = "map" And int_type <> "serial") Then
                 cmdfnd = False
-            ElseIf (scmds(0) = "no" And scmds(1) = "frame" And scmds(2) = "map" And int_type = "serial") Then
+            ElseIf (scmds(0) = "no" And scmds(1) = "frame-relay" And scmds(2) = "map" And int_type = "serial") Then
                 Call frame_map_remove(query_rec)
-            ElseIf (scmds(0) = "no" And scmds(1) = "frame" And scmds(2) = "map" And int_type <> "serial") Then
+            ElseIf (scmds(0) = "no" And scmds(1) = "frame-relay" And scmds(2) = "map" And int_type <> "serial") Then
                  cmdfnd = False
             ElseIf (scmds(0) = "no" And scmds(1) = "ip" And scmds(2) = "address" And prompt = "(config-subif)#") Then
                 Call frame_subint_remove()
