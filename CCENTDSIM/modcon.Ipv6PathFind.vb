@@ -174,6 +174,9 @@ Partial Module modcon
                 If ping_success = True Then
                     Exit Sub
                 End If
+                ' The static next hop did not reach des_ip and no candidate was collected, so
+                ' k = -1 skips the candidate loop.
+                k = -1
             Else
                 ' With no static route there is nothing to try. k = -1 skips the candidate loop,
                 ' and path restarts as one empty slot.
