@@ -269,16 +269,18 @@ Partial Module modcon
             End While
             If k >= 0 Then
                 ' This explores the chosen candidate. Since uip_index is ByVal, increments made by
-                ' the callee are not seen here.
+                ' the callee are not seen here. The hop it adds to used_ip and the candidates it
+                ' adds to ipaddress are, and the walk goes on from the top of ipaddress, where
+                ' the addresses already explored are skipped as used.
                 condforpathfind_for_nexthopip(sec_othntr_ip, routemode, src_ipaddress, strSrcIFaceProt, uip_index, uip_index1, used_ip, k, ipaddress)
-                ReDim ipaddress(0)
+                k = UBound(ipaddress)
                 uip_index = uip_index + 1
             Else
                 Exit While
             End If
         End While
     End Sub
-    Private Sub condforpathfind_for_nexthopip(ByVal src1_ip As String, ByVal routemode As String, ByVal src_ipaddress() As String, ByVal strSrcIFaceProt As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByVal ipaddress() As String)
+    Private Sub condforpathfind_for_nexthopip(ByVal src1_ip As String, ByVal routemode As String, ByVal src_ipaddress() As String, ByVal strSrcIFaceProt As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByRef used_ip() As String, ByVal k As Integer, ByRef ipaddress() As String)
         Dim cmd As OleDbCommand
         Dim dr2 As OleDbDataReader
         Dim nxthop_dev As String = ""
@@ -362,7 +364,7 @@ Partial Module modcon
             ReDim Preserve path(ub)
         End If
     End Sub
-    Private Sub fetch_otheripsfor_nexthopdev1(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal ipaddress() As String, ByVal routemode As String)
+    Private Sub fetch_otheripsfor_nexthopdev1(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByRef ipaddress() As String, ByVal routemode As String)
         Dim cmd1 As OleDbCommand
         Dim dr1 As OleDbDataReader
         Dim tmp_addr, str1, int_name1 As String
