@@ -8,7 +8,7 @@ Partial Module modcon
     ''' that address to path and used_ip when the hop is usable, and returns the updated candidate
     ''' index k.
     ''' </summary>
-    Private Function condforpathfind_for_nexthopip_formpls(ByVal src1_ip As String, ByVal src_ipaddress() As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByRef IpAddress() As String) As Integer
+    Private Function condforpathfind_for_nexthopip_formpls(ByVal src1_ip As String, ByVal src_ipaddress() As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByRef used_ip() As String, ByVal k As Integer, ByRef IpAddress() As String) As Integer
         Dim nexthop_dev1 As String = ""
         Dim nexthop_ip1 As String = ""
         Dim nexthop_intname_1 As String
@@ -67,6 +67,8 @@ Partial Module modcon
         Next
 
         If nexthop_ip1 <> "UA" And nexthop_ip1 <> "" And nexthop_ip1 <> "NA" And sourip_checkflag = False And mplsenbl = True Then
+            ' uip_index stays ByVal: the caller raises its own by one after this call, which
+            ' keeps it in step with the used_ip grown here.
             uip_index = uip_index + 1
             ' An empty last slot is overwritten instead of appended, so the first hop fills the
             ' initial empty element.
