@@ -205,9 +205,12 @@ Partial Module modcon
                     GoTo endt
                 Else
                     If condforgateway = True Then
-                        ' current_dev holds the device whose default gateway was just examined.
+                        ' current_dev holds the device whose default gateway was just examined,
+                        ' defgateip_add that gateway and def_dev the device that owns it, where
+                        ' the walk goes on.
                         temp_current_dev = current_dev
-                        ip_add1 = default_gateway_dev
+                        ip_add1 = defgateip_add
+                        def_dev1 = def_dev
                     Else
                         ' When called from "all_int_down", the last collected address is popped.
                         ' The caller's path (passed ByRef) is cut to end before that
@@ -236,7 +239,8 @@ endt:
     End Function
     ''' <summary>
     ''' Reads each device's default gateway from the columns of the "default_gateway" rows and
-    ''' decides whether the walk may continue through it.
+    ''' decides whether the walk may continue through it. When it may, defgateip_add and def_dev
+    ''' are set to the gateway and the device that owns it.
     ''' </summary>
     Private Function condfor_defgatewayaddress1(def_dev1 As String, used_ip() As String, current_dev_int1() As String, ip_add1 As String, def_dev_prev As String) As Boolean
         Dim dt1 As New DataTable()
@@ -310,6 +314,8 @@ endt:
                     ' nor ip_prev. Its subnet check passed.
                     If StrComp(current_def_ip, "Unassigned", CompareMethod.Text) <> 0 And current_def_ip <> "<>" And visit_dev = False And def_dev1 <> def_dev_prev And match = False And match1 = False And match4 = True And current_def_ip <> ip_current And current_def_ip <> ip_prev And match2 = True Then
                         condforgateway = True
+                        defgateip_add = current_def_ip
+                        def_dev = def_dev1
                         Exit For
                     End If
                     Exit For
