@@ -18,6 +18,7 @@ Public Class frmSubintProp
             Else
                 remcon.lstRemInt.SetSelected(remcon.lstRemInt.SelectedIndex, False)
             End If
+            objRdr.Close()
             from_rem_con = False
         End If
         Me.Close()
@@ -85,6 +86,7 @@ Public Class frmSubintProp
                 obj.Read()
                 intifindex = obj(0)
             End If
+            obj.Close()
 
             ' This deletes the mirror record at the far end, keyed by the far sub-interface number
             ' and the far interface's ip_index.
@@ -156,6 +158,7 @@ Public Class frmSubintProp
         cm.Parameters.AddWithValue("?", If(rem_int_sel, ""))
         obj = cm.ExecuteReader
         If obj.HasRows = False Then
+            obj.Close()
             cm = New OleDb.OleDbCommand("UPDATE ip SET connected = false  where hostname = ? and interfacetype = ? ", con)
             cm.Parameters.AddWithValue("?", If(devicenet, ""))
             cm.Parameters.AddWithValue("?", If(rem_int_sel, ""))
@@ -168,6 +171,7 @@ Public Class frmSubintProp
         cm.Parameters.AddWithValue("?", If(to_int, ""))
         obj = cm.ExecuteReader
         If obj.HasRows = False Then
+            obj.Close()
             cm = New OleDb.OleDbCommand("UPDATE ip SET connected = false  where hostname = ? and interfacetype = ? ", con)
             cm.Parameters.AddWithValue("?", If(to_device, ""))
             cm.Parameters.AddWithValue("?", If(to_int, ""))
