@@ -191,7 +191,7 @@ Partial Public Class frmdesmain
                 If nv <= 2 Then
                     move_drawint(ln1, devicenet)
 
-                    For i = 0 To UBound(Line1) - 1
+                    For i = ln1 - 1 To UBound(Line1) - 1
                         If Line1(i + 1) IsNot Nothing Then
                             Line1(i).X1 = Line1(i + 1).X1
                             Line1(i).X2 = Line1(i + 1).X2
