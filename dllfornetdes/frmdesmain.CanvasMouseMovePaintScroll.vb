@@ -345,6 +345,7 @@ Partial Public Class frmdesmain
         For p = 0 To dv
             If (useddev(0, p) <> "" And useddev(1, p) <> "") Then
                 Dim image1 As New Bitmap(useddev(4, p))
+                image1.Dispose()
                 xpos = useddev(0, p)
                 ypos = useddev(1, p)
                 If xpos > picnetwork.Width - 50 Then
