@@ -277,9 +277,10 @@ Partial Public Class frmdesmain
                 xcord1 = CInt(useddev(0, i) + 30)
                 ycord1 = CInt(useddev(1, i) + 15)
                 intidvalue = i
+                Dim frmfree As New frminterfaces
                 intcount = add_interfacesto_listbox(i)
                 If seldev = "Frame Relay" Then
-                    int_has_subint = add_subinterfaceto_listbox(i)
+                    int_has_subint = add_subinterfaceto_listbox(i, frmfree)
                 End If
                 r = check_alreadyconnected(useddev(3, i))
                 ' The free-interface check comes before the already-connected check. A device with
@@ -300,9 +301,10 @@ Partial Public Class frmdesmain
                     endcon = True
                     conmove = False
                     chkconnected = True
-                    With (New frminterfaces)
+                    With frmfree
                         ' This uses the same filter as add_interfacesto_listbox, so the dialog
-                        ' lists exactly the interfaces that were counted.
+                        ' lists exactly the interfaces that were counted, after any Frame Relay
+                        ' parents that add_subinterfaceto_listbox put in it.
                         com = New OleDbCommand("select * from ip where hostname = ? and connected = false and int_category = ? and todevice <> 'NA' ", con)
                         add_param(com, useddev(3, i))
                         add_param(com, int_cat)
@@ -368,13 +370,13 @@ Partial Public Class frmdesmain
         check_alreadyconnected = r
     End Function
 
-    Private Function add_subinterfaceto_listbox(ByVal tmpi As Integer) As Boolean
+    Private Function add_subinterfaceto_listbox(ByVal tmpi As Integer, ByVal frmfree As frminterfaces) As Boolean
         Dim com As OleDbCommand
         Dim ref_rec As Integer
         Dim temp_ref_rec As Integer
         Dim rec_cnt As OleDbDataReader
         Dim rec_cnt_new As OleDbDataReader
-        With New frminterfaces
+        With frmfree
             ref_rec = 0
             Dim result As Boolean
             ' Rows are ordered by ref, and a parent is added only when ref changes. Refs 5, 5, 7

@@ -381,6 +381,37 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub FrameRelayLinkToAnInterfaceWithSubInterfacesThenRemoveTheLastLinkedDevice()
+        Place("2501", "R1", "10.0.0.1", 60, 60)
+        Place("2501", "R2", "10.0.0.2", 300, 150)
+        Place("2501", "R3", "10.0.0.3", 60, 250)
+        Place("2501", "R4", "10.0.0.4", 220, 250)
+        Link("Serial", "Serial1", 310, 160, "Serial0", 230, 260)
+        Link("Frame Relay", "Serial0", 70, 70, "Serial0", 310, 160)
+        ' R2 has no free serial port left: the dialog of the far end offers Serial0, which has a
+        ' sub-interface.
+        Dim listed As New List(Of String)
+        Choose("Serial0", "OK")
+        Answer(Sub(dlg)
+                   Dim lst = Find(Of ListBox)(dlg, Function(l) True)
+                   listed.AddRange(lst.Items.Cast(Of String))
+                   lst.SelectedItem = "Serial0"
+                   If lst.SelectedIndex < 0 Then dlg.Close() Else Find(Of Button)(dlg, Function(b) b.Text = "OK").PerformClick()
+               End Sub)
+        Drop("Frame Relay", 70, 260)
+        Click(310, 160)
+        Assert.Equal({"Serial0"}, listed)
+        Assert.Equal({"R3|Serial0|3|2"}, Rows("select todevice,tointerface,lineno,sun_int_num from sub_int_det where todevice = 'R3'"))
+
+        ' Removing R3 takes its line 3 away; lines 1 and 2 stay where they were drawn.
+        Press("Yes")
+        Press("OK")
+        Popup(70, 260, f.mnuremdev)
+        Assert.Equal(2, des.ModNwDes.ln)
+        Assert.Equal({"310,160-230,260", "70,70-310,160"}, f.Line1.Take(2).Select(Function(l) l.X1 & "," & l.Y1 & "-" & l.X2 & "," & l.Y2))
+    End Sub
+
+    <Fact>
     Public Sub DeviceModelInformationAndItsEnlargedImage()
         Reply("R1")
         Address("10.0.0.1", "255.0.0.0")
