@@ -281,7 +281,7 @@ ifsuccnum:
                         Dim userans As String = "delete#" & vlan_num
                         checkfor_userans(userans)
                         delete_vlandetails(vlan_num)
-                        dgvlandet.Rows.Remove(dgvlandet.CurrentRow)
+                        dgvlandet.Rows.Remove(dgvlandet.Rows(indx_ind))
                         Exit For
                     End If
                 Next

@@ -364,6 +364,18 @@ Public Class GuiTests
         sw.butok.PerformClick()
         Dim ports = {"3", "4", "5", "6"}.Select(Function(n) CStr(Sql("select SW1 from routervariables where Config_Variable=?", "FastEthernet0/" & n & "_vlan")))
         Assert.Equal({"10", "1", "20", "20"}, ports)
+        Raise(main, "OnActivated", EventArgs.Empty)
+
+        ' Delete takes the selected VLAN 10 off the grid too, though the current row is VLAN 20.
+        main.butconfigure.PerformClick()
+        ClickNode(main, "VLAN Database")
+        vlans = Open(Of frmvlanconfiguration)()
+        vlans.dgvlandet.CurrentCell = vlans.dgvlandet.Rows(1).Cells(0)
+        vlans.dgvlandet.ClearSelection()
+        vlans.dgvlandet.Rows(0).Selected = True
+        vlans.butdelete.PerformClick()
+        Assert.Equal({"20"}, vlans.dgvlandet.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+        Assert.Equal(20, Sql("select vlan_num from vlan_info where ref_dev=4"))
         Assert.Empty(errors)
     End Sub
 
