@@ -5,6 +5,7 @@ Public Class frmnatinterfacesetting
         Dim tmpinside As Boolean
         Dim tmpoutside As Boolean
         Dim gintcnt1 As Integer = 0
+        gblnlabsuccess = False
         ' Rows are processed in grid order, and a row with both boxes ticked sends both the inside
         ' and the outside commands.
         For gintcnt1 = 0 To dgnatinterface.Rows.Count - 1
@@ -43,8 +44,8 @@ Public Class frmnatinterfacesetting
         Me.Close()
     End Sub
     Private Sub checkfor_userans(ByVal tmpuservalue As String)
-        ' Stays False unless this call marks the lab complete for the first time.
-        gblnlabsuccess = False
+        ' gblnlabsuccess is reset once per OK click, so it is True afterwards if any call in that
+        ' click completed the lab.
         Dim OleAdp As OleDb.OleDbDataAdapter
         Dim OleDbCmd As OleDb.OleDbCommand
         Dim OleDbRdr As OleDb.OleDbDataReader

@@ -93,6 +93,30 @@ Public Class LabTests
     End Sub
 
     <Fact>
+    Public Sub NatInterfaceThatCompletesTheDeviceRaisesTheLabFlagThoughALaterBoxFollows()
+        TestDb.Fresh()
+        Sql("delete from LabGUI_CorAnswers where devname='R1'")
+        Sql("insert into LabGUI_CorAnswers (labind, devname, question, corans, userans, answer_type) values (1, 'R1', 'ip nat', 'FastEthernet0/0#ip nat inside', 0, 'command')")
+        procto_loadlab("BranchLAN")
+        Dim main = Start()
+        main.butconfigure.PerformClick()
+        GuiTests.ClickNode(main, "Basic NAT")
+        Dim nat = GuiTests.Open(Of frmNATConfiguration)()
+        nat.butdesnatinterface.PerformClick()
+        Dim setting = GuiTests.Open(Of frmnatinterfacesetting)()
+        Dim row = Function(name As String) setting.dgnatinterface.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = name)
+        row("FastEthernet0/0").Cells(1).Value = True
+        row("Serial0/0").Cells(2).Value = True
+        setting.butok.PerformClick()
+        ' The flag the main window moves the device's bar by stays raised after the later box.
+        Assert.True(gblnlabsuccess)
+        nat.Close()
+        GuiTests.Raise(main, "OnActivated", EventArgs.Empty)
+        Assert.Equal("R1: 1/1 8, R2: 0/2 5", Progress(main))
+        Assert.Empty(errors)
+    End Sub
+
+    <Fact>
     Public Sub WithoutALabTheProgressRowStaysHiddenAndTheManualIsRefused()
         TestDb.Fresh()
         Assert.Equal({"This version doesn't support this lab"}, GuiTests.Answering(Sub() procto_loadlab("nosuchlab")))
