@@ -10,6 +10,12 @@ Public Class frmdeliverconftorouter
         txtcmddel.SelectionStart = 0
         ' From here on strcmddeldet holds the delivery status lines, not the commands.
         strcmddeldet = "Preparing commands for delivery " & vbCrLf & "Submitting commands" & vbCrLf & "Configuration delivered to router"
+        ' A ticked box sends the copy command on Deliver; Cancel leaves the startup config as it is.
+        If chksaveruntostart.Checked = True Then
+            query_rec = "copy running-config startup-config"
+            prompt = "#"
+            multicmdlevelcheck2()
+        End If
         Dim frmcomdel As New frmcomdel
         frmcomdel.Show()
     End Sub
@@ -21,12 +27,6 @@ Public Class frmdeliverconftorouter
 
     '=================================================================================================================
     Private Sub chksaveruntostart_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chksaveruntostart.CheckedChanged
-        ' Only checking the box sends the copy command; unchecking it sends nothing.
-        If chksaveruntostart.Checked = True Then
-            query_rec = "copy running-config startup-config"
-            prompt = "#"
-            multicmdlevelcheck2()
-        End If
     End Sub
 
     '==================================================================================================================

@@ -1,7 +1,8 @@
 Imports System.Windows.Forms
 
 ' The VTY window of 003, driven from the main window on the default network. The six windows that
-' stay unopened are listed, with the reasons, in the README (Not joined).
+' stay unopened are listed, with the reasons, in the README (Not joined); Deliver Configuration to
+' Router, one of them, is made here directly.
 Public Class FormsTests
     Implements IDisposable
 
@@ -39,5 +40,25 @@ Public Class FormsTests
         GuiTests.Raise(main, "OnActivated", EventArgs.Empty)
 
         Assert.Equal({"VTY", "vty 0 4", "cisco7"}, VtyGrid(main))
+    End Sub
+
+    <Fact>
+    Public Sub DeliverWindowSavesTheStartupConfigOnDeliverNotOnTheTick()
+        Dim main = GuiTests.OpenMain()
+        main.cbocomumember.SelectedIndex = 0
+        Dim startup = Function() Sql("select R1 from routervariables where Config_Variable='startup-config'").ToString()
+        Dim before = startup()
+        Dim deliver As New frmdeliverconftorouter
+        deliver.Show()
+        deliver.chksaveruntostart.Checked = True
+        Assert.Equal(before, startup())
+        deliver.butcancel.PerformClick()
+        Assert.Equal(before, startup())
+
+        deliver = New frmdeliverconftorouter
+        deliver.Show()
+        deliver.chksaveruntostart.Checked = True
+        deliver.butdeliver.PerformClick()
+        Assert.StartsWith("Building configuration", startup())
     End Sub
 End Class
