@@ -59,8 +59,8 @@ Partial Module modcon
     ''' <summary>
     ''' Same layout as the class C version, keyed on the first two octets, with a ".0.0" summary.
     ''' </summary>
-    Private Function condfor_classBipadd(ByVal subnet() As String, ByVal used_subnet() As String, ByVal out_interface() As String, ByVal via_ip() As String, ByVal first_octate As Integer, ByVal strtmp As String) As String
-        Dim fullsubnet, subnettobechkd As Integer, tt, ff As Integer, subnetsplit() As String, chk_val As Boolean
+    Private Function condfor_classBipadd(ByVal subnet() As String, ByVal used_subnet() As String, ByVal out_interface() As String, ByVal via_ip() As String, ByVal first_octate As String, ByVal strtmp As String) As String
+        Dim fullsubnet, subnettobechkd As String, tt, ff As Integer, subnetsplit() As String, chk_val As Boolean
         Dim lessoctet As Integer = 0
         Dim buff As String = "", itfgname As String = ""
         lessoctet = 0

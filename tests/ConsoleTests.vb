@@ -157,6 +157,17 @@ Public Class ConsoleTests
         main.Close()
     End Sub
 
+    <Fact>
+    Public Sub ClassBRoutesAreGroupedByTheirFirstTwoOctets()
+        Dim main = GuiTests.OpenMain()
+        Dim r1 = RunOn(main, 0, "enable", "configure terminal", "interface fastethernet 0/0", "ip address 172.16.1.1 255.255.255.0",
+                       "no shutdown", "exit", "interface serial 0/0", "ip address 172.20.1.1 255.255.255.0", "no shutdown", "exit",
+                       "router rip", "network 172.16.1.0", "network 172.20.1.0", "end", "show ip route")
+        Assert.Contains("172.16.0.0 is subnetted, 1 subnets", r1)
+        Assert.Contains("172.20.0.0 is subnetted, 1 subnets", r1)
+        main.Close()
+    End Sub
+
     ' The console of a member of the main window: the lines typed into it, then what it shows.
     Private Shared Function RunOn(main As frmciscocp, member As Integer, ParamArray lines() As String) As String
         main.cbocomumember.SelectedIndex = member
