@@ -416,9 +416,9 @@ Partial Module modcon
 
 
             int_ipdet = int_ipdet & vbCrLf & str_intname & " is " & loc_int_stat & vbCrLf & "line protocol is " & loc_int_stat & vbCrLf & "Hardware is PowerQUICC Serial" & vbCrLf & "Description " & int_desc & vbCrLf & "Internet address is " & rout_lipadd & ", subnet mask is " & rout_mask & vbCrLf & "MTU 1500 bytes, BW " & int_bandwidth & " Kbit, DLY 20001 usec,rely 255/255," & vbCrLf & "txload 1/255, rxload 1/255" & vbCrLf & "Encapsulation " & rout_encap & " , loopback not set" & vbCrLf & "Keepalive " & keepalive & vbCrLf & "Last input never, output never, output hang never" & vbCrLf & "Last clearing of show interface counters 00:16:26" & vbCrLf & "Queueing(strategy) : fifo()" & vbCrLf & "Output queue 0/40, 0 drops; input queue 0/75, 0 drops" & vbCrLf & "5 minute input rate 0 bits/sec, 0 packets/sec" & vbCrLf & "5 minute output rate 0 bits/sec, 0 packets/sec" & vbCrLf & "0 packets input, 0 bytes, 0 no buffer" & vbCrLf & "Received 0 broadcasts, 0 runts, 0 giants, 0 throttles" & vbCrLf & "0 input errors, 0 CRC, 0 frame, 0 overrun, 0 ignored, 0 abort" & vbCrLf & "0 packets output, 0 bytes, 0 underruns" & vbCrLf & "0 output errors, 0 collisions, 13 interface resets" & vbCrLf & "0 output buffer failures, 0 output buffers swapped out" & vbCrLf & "0 carrier(transitions)" & vbCrLf & "DCD=up  DSR=up  DTR=down  RTS=down  CTS=up"
-            reader.Close()
 
         End If
+        reader.Close()
 
         buffer1 = int_ipdet & vbCrLf
 
