@@ -72,10 +72,10 @@ Partial Module modcon
                                 ' new devices.
                                 If Not rs1.HasRows Then
                                     rs1.Read()
-                                    inser = True
                                     ' Next hops named "UA" are never inserted, here or in
                                     ' insert_swriplisttable.
                                     If subdevname <> "UA" Then
+                                        inser = True
                                         cmd = New OleDbCommand(
                                             "INSERT INTO sw_riplist (sub_dev,mast_ip,mast_int,mast_dev) VALUES (?,?,?,?)", con)
                                         cmd.Parameters.AddWithValue("?", subdevname)
