@@ -61,6 +61,7 @@ Partial Module modcon
                         While rs3.Read
                             subdevname = rs3(3) 'device name of next hop
                             indx = fetch_deviceid(subdevname)
+                            If indx = 0 Then indx = 1
                             If indx <> 1 Then
                                 cmd = New OleDbCommand("select * from sw_riplist where mast_dev = ? And mast_int = ? and sub_dev = ? ", con)
                                 cmd.Parameters.AddWithValue("?", mas_dev)
