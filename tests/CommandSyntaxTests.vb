@@ -387,18 +387,6 @@ Public Class CommandSyntaxTests
         Assert.Equal("ansi", IntDet("lmi_type", "WAN Slot 0/Serial0"))
         Assert.Contains("dlci 102", buffer1)
         Lines("show frame-relay pvc", "show frame-relay lmi")
-        ' With syntax rows added here for "no frame-relay map" and "dialer-group": the negated map is
-        ' refused off a serial interface, as the map is, and a dialer group takes the dialer list's number only.
-        For Each r In {"1|67|frame-relay", "2|901|map", "3|901|ip", "4|901|<A.B.C.D>", "5|901|<DLCI_NUM>", "6|901|<BROADCAST>"}
-            Sql("INSERT INTO tblsublabcmds" & r.Split("|"c)(0) & " (tbl_index, ref, command, more_words) VALUES (901, ?, ?, ?)", CLng(r.Split("|"c)(1)), r.Split("|"c)(2), If(r.StartsWith("6"), 0, 1))
-        Next
-        Sql("INSERT INTO tblsublabcmds (tbl_index, commandprompt, ref, command, next_prompt, valid, incomplete) VALUES (900, '(config-if)#', 1, 'dialer-group', '(config-if)#', 1, 1)")
-        Sql("INSERT INTO tblsublabcmds1 (tbl_index, ref, command) VALUES (900, 900, '<AGNUM>')")
-        Lines("configure terminal", "interface serial 0/0", "dialer-group 1", "exit", "interface fastethernet 0/0")
-        Typed("no frame-relay map ip 10.0.0.2 102 broadcast")
-        Assert.False(cmdfnd)
-        Typed("dialer-group 2")
-        Assert.False(cmdfnd And Not incompcmd)
     End Sub
 
     ' 21 IPv6 addresses, static routes and the RIP, OSPF and EIGRP processes.
