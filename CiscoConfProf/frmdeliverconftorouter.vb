@@ -25,10 +25,6 @@ Public Class frmdeliverconftorouter
         Me.Close()
     End Sub
 
-    '=================================================================================================================
-    Private Sub chksaveruntostart_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chksaveruntostart.CheckedChanged
-    End Sub
-
     '==================================================================================================================
     Private Sub frmdeliverconftorouter_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim cancel As Boolean = e.Cancel
