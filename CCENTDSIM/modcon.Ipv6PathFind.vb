@@ -36,6 +36,7 @@ Partial Module modcon
                 rip = False
                 eigrp = False
                 ospf = False
+                checkforipv6 = False
                 If strSrcIFaceProt = "r" Then
                     rip = rip_cond_check(srcint_ip, nexthop_ip, srcint_name, int_name1)
                 ElseIf strSrcIFaceProt = "e" Then
@@ -43,8 +44,7 @@ Partial Module modcon
                 ElseIf strSrcIFaceProt = "o" Then
                     ospf = ospf_cond_check(srcint_ip, nexthop_ip, srcint_name, int_name1)
                 End If
-                ' checkforipv6 is never cleared inside the loop. Once one interface passes a
-                ' protocol check or the static-route test, every later row counts as passing.
+                ' checkforipv6 is cleared for each row, so it holds only this interface's checks.
                 If rip Or eigrp Or ospf Then
                     checkforipv6 = True
                 Else
@@ -147,6 +147,7 @@ Partial Module modcon
                     rip = False
                     eigrp = False
                     ospf = False
+                    checkforipv6 = False
                     If strSrcIFaceProt = "r" Then
                         rip = rip_cond_check(srcint_ip, nexthop_ip, srcint_name, int_name)
                     ElseIf strSrcIFaceProt = "e" Then

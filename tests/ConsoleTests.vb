@@ -101,24 +101,34 @@ Public Class ConsoleTests
 
     <Fact>
     Public Sub Ipv6PingGoesFromR1AcrossR2ByAStaticRouteAndByOspf()
-        Dim main = GuiTests.OpenMain()
-        RunOn(main, 2, "enable", "configure terminal", "ipv6 unicast-routing", "interface serial 0/0", "no shutdown", "ipv6 address 2001:db8:2::2/64",
-              "exit", "interface fastethernet 0/0", "no shutdown", "ipv6 address 2001:db8:3::1/64", "end")
-        RunOn(main, 1, "enable", "configure terminal", "ipv6 unicast-routing", "interface fastethernet 0/0", "no shutdown", "ipv6 address 2001:db8:4::1/64",
-              "exit", "interface serial 0/0", "no shutdown", "ipv6 address 2001:db8:1::2/64", "exit", "interface serial 0/1", "no shutdown",
-              "ipv6 address 2001:db8:2::1/64", "exit", "ipv6 route 2001:db8:3::/64 2001:db8:2::2")
-        Dim r1 = RunOn(main, 0, "enable", "configure terminal", "ipv6 unicast-routing", "interface serial 0/0", "no shutdown", "ipv6 address 2001:db8:1::1/64",
-                       "exit", "ipv6 route ::/0 2001:db8:1::2", "end", "ping ipv6 2001:db8:3:0:0:0:0:5")
-        ' R2's static route leads to R3, which does not hold the address.
-        Assert.EndsWith("Trying 2001:0db8:0003:0000:0000:0000:0000:0005" & vbCrLf & "% Destination unreachable; gateway or host down" & vbCrLf, r1)
-        ' With OSPFv3 on the three routers, R1 reaches R3's LAN through R2's two other interfaces.
-        For Each member In {2, 1, 0}
-            Dim ifaces = If(member = 1, {"fastethernet 0/0", "serial 0/0", "serial 0/1"}, If(member = 2, {"serial 0/0", "fastethernet 0/0"}, {"serial 0/0"}))
-            RunOn(main, member, {"enable", "configure terminal", "ipv6 router ospf 1", "router-id " & (member + 1) & ".0.0.1", "exit"}.Concat(
-                  ifaces.SelectMany(Function(i) {"interface " & i, "ipv6 ospf 1 area 0", "exit"})).ToArray())
+        ' With OSPFv3 on the three routers, R1 reaches R3's LAN through R2's two other interfaces. With
+        ' R2's serial 0/1 and R3's serial 0/0 in area 1, R2's LAN (area 0, listed first) lets neither
+        ' serial 0/1 nor R3's LAN behind it through.
+        For Each area In {0, 1}
+            Dim main = GuiTests.OpenMain()
+            RunOn(main, 2, "enable", "configure terminal", "ipv6 unicast-routing", "interface serial 0/0", "no shutdown", "ipv6 address 2001:db8:2::2/64",
+                  "exit", "interface fastethernet 0/0", "no shutdown", "ipv6 address 2001:db8:3::1/64", "end")
+            RunOn(main, 1, "enable", "configure terminal", "ipv6 unicast-routing", "interface fastethernet 0/0", "no shutdown", "ipv6 address 2001:db8:4::1/64",
+                  "exit", "interface serial 0/0", "no shutdown", "ipv6 address 2001:db8:1::2/64", "exit", "interface serial 0/1", "no shutdown",
+                  "ipv6 address 2001:db8:2::1/64", "exit", "ipv6 route 2001:db8:3::/64 2001:db8:2::2")
+            Dim r1 = RunOn(main, 0, "enable", "configure terminal", "ipv6 unicast-routing", "interface serial 0/0", "no shutdown", "ipv6 address 2001:db8:1::1/64",
+                           "exit", "ipv6 route ::/0 2001:db8:1::2", "end", "ping ipv6 2001:db8:3:0:0:0:0:5")
+            ' R2's static route leads to R3, which does not hold the address.
+            Assert.EndsWith("Trying 2001:0db8:0003:0000:0000:0000:0000:0005" & vbCrLf & "% Destination unreachable; gateway or host down" & vbCrLf, r1)
+            For Each member In {2, 1, 0}
+                Dim ifaces = If(member = 1, {"fastethernet 0/0", "serial 0/0", "serial 0/1"}, If(member = 2, {"serial 0/0", "fastethernet 0/0"}, {"serial 0/0"}))
+                RunOn(main, member, {"enable", "configure terminal", "ipv6 router ospf 1", "router-id " & (member + 1) & ".0.0.1", "exit"}.Concat(
+                      ifaces.SelectMany(Function(i) {"interface " & i, "ipv6 ospf 1 area " & If((member = 1 And i = "serial 0/1") Or (member = 2 And i = "serial 0/0"), area, 0), "exit"})).ToArray())
+            Next
+            If area = 0 Then
+                Assert.EndsWith("Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf, RunOn(main, 0, "enable", "ping ipv6 2001:db8:3:0:0:0:0:1"))
+            Else
+                For Each address In {"2001:db8:2:0:0:0:0:1", "2001:db8:3:0:0:0:0:1"}
+                    Assert.EndsWith("% Destination unreachable; gateway or host down" & vbCrLf, RunOn(main, 0, "enable", "ping ipv6 " & address))
+                Next
+            End If
+            main.Close()
         Next
-        Assert.EndsWith("Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf, RunOn(main, 0, "enable", "ping ipv6 2001:db8:3:0:0:0:0:1"))
-        main.Close()
     End Sub
 
     <Fact>
