@@ -361,8 +361,14 @@ Partial Module modcon
             End If
         ElseIf tmp_addr <> "UA" And tmp_addr <> "" And tmp_addr <> "NA" Then
             k = k - 1
+            ' The rejected candidate is dropped from path. If it was the only entry, path keeps one
+            ' empty slot.
             ub = UBound(path) - 1
-            ReDim Preserve path(ub)
+            If ub >= 0 Then
+                ReDim Preserve path(ub)
+            Else
+                ReDim path(0)
+            End If
         End If
     End Sub
     Private Sub fetch_otheripsfor_nexthopdev1(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByRef ipaddress() As String, ByVal routemode As String)
