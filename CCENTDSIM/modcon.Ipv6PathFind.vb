@@ -475,9 +475,8 @@ Partial Module modcon
             If nexthop_ip1 = des_ip And routemode = "enable" Then
                 calculatepath()
             Else
-                ' cnt3 is only set in the other branch, so here it is still 0. At this dead end,
-                ' path is cut back to just before ipaddress(0).
-                str1 = ipaddress(cnt3)
+                ' At this dead end, path is cut back to just before the current hop.
+                str1 = nexthop_ip1
                 cnt3 = cnt3 - 1
                 For n As Integer = 0 To UBound(path)
                     If path(n) = str1 Then
