@@ -229,9 +229,8 @@ cond:
 
     End Function
     ''' <summary>
-    ''' The length must equal the stored limit exactly. With a limit of 8, "cisco" (5) is rejected
-    ''' as too short, a 10-character text as too long, and only 8 characters pass. No limit row
-    ''' means the password is accepted.
+    ''' The stored limit is a minimum length. With a limit of 8, "cisco" (5) is rejected as too
+    ''' short, and 8 or more characters pass. No limit row means the password is accepted.
     ''' </summary>
     Private Function condtocheck_password(strtmptext As String) As Boolean
         Dim cmdconf As OleDbCommand
@@ -254,11 +253,6 @@ cond:
                 If strlen < k Then
                     condtocheck_password = False
                     response = "% Password too short – must be at least " & k & " characters. Password configuration failed"
-                    daconf.Close()
-                    Exit Function
-                ElseIf strlen > k Then
-                    condtocheck_password = False
-                    response = "% Password too long – must be at least " & k & " characters. Password configuration failed"
                     daconf.Close()
                     Exit Function
                 End If

@@ -458,6 +458,8 @@ Public Class CommandSyntaxTests
         Assert.Equal("10.0.0.2", Sql("SELECT IPAddress FROM host_table WHERE host_name = 'R2'"))
         Lines("service password-encryption", "security passwords min-length 8", "enable secret short")
         Assert.Contains("Password too short", response)
+        Lines("enable secret longenough")
+        Assert.DoesNotContain("failed", response)
         Lines("no security passwords min-length", "logging 192.168.1.50", "logging trap warning", "ntp server 192.168.1.60", "end",
               "clear arp-cache", "debug ip rip", "show logging", "show ntp associations", "show hosts")
         Assert.Equal(True, Sql("SELECT secpass_encryption FROM tbl_passwd_limit"))
