@@ -838,6 +838,9 @@ Public Class frmadditionaltask
                 butedit.Enabled = True
                 butdelete.Enabled = False
 
+            ElseIf StrComp(strtemptext, "ua") = 0 Then
+                butadd.Enabled = True
+                butedit.Enabled = True
             End If
         End If
 

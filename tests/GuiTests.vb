@@ -133,6 +133,9 @@ Public Class GuiTests
         Assert.True(user.IsDisposed)
         Assert.Equal({"admin", "cisco1"}, {Sql("select R1 from routervariables where Config_Variable='user_name'"), Sql("select R1 from routervariables where Config_Variable='user_pass'")})
         Assert.False(blnbutendis)
+        ' Back on top, the list frees Add and Edit again.
+        Raise(task, "OnActivated", EventArgs.Empty)
+        Assert.True(task.butadd.Enabled And task.butedit.Enabled)
         task.butclose.PerformClick()
         Assert.True(task.IsDisposed)
         Assert.Empty(errors)
