@@ -6,7 +6,7 @@ Partial Public Class frmaddaclruleentry
     ''' <summary>
     ''' Builds one extended access-list command from which address and mask groups are visible and
     ''' which port boxes are filled, then hands it on and records it. Branches are tried in order
-    ''' and the first match wins. If none matches, an empty command is still handed on and recorded.
+    ''' and the first match wins. If none matches, a message says so and nothing is handed on.
     ''' </summary>
     Private Sub save_extacldata(ByVal strprottype As String)
         Dim strsipadd, strswmask, strdipadd, strdwmask, strsourceprottype, strdestprottype, strcmdtoexe, straclmain As String
@@ -93,13 +93,16 @@ Partial Public Class frmaddaclruleentry
             strswmask = txtswmask1.Text + "." + txtswmask2.Text + "." + txtswmask3.Text + "." + txtswmask4.Text
             strcmdtoexe = straclmain + strsipadd + " " + strswmask + " " + "any"
         End If
+        If strcmdtoexe = "" Then
+            MsgBox("This combination of source, destination and ports is not supported", MsgBoxStyle.OkOnly, "CYDEVEX")
+            Exit Sub
+        End If
 
         ' The finished command is placed in query_rec before multicmdlevelcheck2 is called to hand
         ' it on.
         query_rec = strcmdtoexe
         multicmdlevelcheck2()
-        ' Each command is appended on a new line, so the record keeps every command in order,
-        ' including an empty line when nothing matched.
+        ' Each command is appended on a new line, so the record keeps every command in order.
         strcmddeldet = strcmddeldet + vbCrLf + strcmdtoexe
 
     End Sub

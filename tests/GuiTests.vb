@@ -185,6 +185,18 @@ Public Class GuiTests
         entry.cbodestporttype.SelectedItem = "telnet"
         Answering(Sub() entry.butok.PerformClick())
         Assert.Equal(23, Sql("select dportno from Ext_Aclist where acl_num=110"))
+        ' Any source to one host without ports has no command of its own: a message, and nothing is sent.
+        Raise(rule, "OnActivated", EventArgs.Empty)
+        rule.butadd.PerformClick()
+        entry = Open(Of frmaddaclruleentry)()
+        entry.cboaction.SelectedItem = "permit"
+        entry.rdotcp.Checked = True
+        entry.cbosourcetype.SelectedItem = "Any IP Address"
+        entry.cbodesttype.SelectedItem = "IP Address"
+        octets("txtdipadd", "192.168.2.5")
+        query_rec = ""
+        Assert.Equal({"This combination of source, destination and ports is not supported"}, Answering(Sub() entry.butok.PerformClick()))
+        Assert.Equal("", query_rec)
         ' A standard deny rule with a wildcard, edited, leaves only the edited rule.
         Raise(rule, "OnActivated", EventArgs.Empty)
         rule.cboacltype.SelectedItem = "Standard Rule"
