@@ -217,6 +217,9 @@ processline:
                     j = 0
                     Exit Do
                 End If
+                If recline = "BGPneg-Information" Then
+                    Exit Do
+                End If
 
                 devloc = InStr(recline, "<R") Or InStr(recline, "<PC") Or InStr(recline, "<SW") Or InStr(recline, "<WS") Or InStr(recline, "<2950")
 
