@@ -484,7 +484,7 @@ Public Class frmpcipproperties
     End Sub
     ''' <summary>
     ''' With manual addressing, a failed validation returns before anything is saved and the dialog
-    ''' stays open. With automatic addressing no IP row is written at all.
+    ''' stays open. With automatic addressing only the stored row's ipautomatic flag is set.
     ''' </summary>
     Private Sub butok_Click(sender As System.Object, e As System.EventArgs) Handles butok.Click
         If optusefolloipadd.Checked = True Then
@@ -493,6 +493,11 @@ Public Class frmpcipproperties
             Else
                 saveipaddmaskanddefgateway()
             End If
+        ElseIf optipaddautomatically.Checked = True Then
+            Dim autocmd As New OleDbCommand("update pcipv4prop set ipautomatic=? where hostname=?", con)
+            autocmd.Parameters.AddWithValue("@ipautomatic", True)
+            autocmd.Parameters.AddWithValue("@hostname", modciscocp.deviceused)
+            autocmd.ExecuteNonQuery()
         End If
         ' Automatic DNS saves nothing, so stored DNS values stay as they were.
         If optdnsserveraddauto.Checked = True Then

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 ' The VTY window of 003, driven from the main window on the default network. The six windows that
 ' stay unopened are listed, with the reasons, in the README (Not joined); Deliver Configuration to
-' Router, one of them, is made here directly.
+' Router and IPV4 Properties, two of them, are made here directly.
 Public Class FormsTests
     Implements IDisposable
 
@@ -60,5 +60,26 @@ Public Class FormsTests
         deliver.chksaveruntostart.Checked = True
         deliver.butdeliver.PerformClick()
         Assert.StartsWith("Building configuration", startup())
+    End Sub
+
+    <Fact>
+    Public Sub PcAddressWindowKeepsTheManualAddressThenTheAutomaticChoice()
+        Dim main = GuiTests.OpenMain()
+        main.cbocomumember.SelectedItem = "PC1"
+        Dim ipv4 As New frmpcipproperties
+        ipv4.Show()
+        ipv4.optusefolloipadd.PerformClick()
+        For Each box In {"txtstartipadd|192.168.1.10", "txtsubnetmask|255.255.255.0", "txtdefgate|192.168.1.1"}
+            For i = 1 To 4
+                ipv4.Controls.Find(box.Split("|"c)(0) & i, True)(0).Text = box.Split("|"c)(1).Split("."c)(i - 1)
+            Next
+        Next
+        For Each automatic In {False, True}
+            Assert.Empty(GuiTests.Answering(Sub() ipv4.butok.PerformClick()))
+            ipv4 = New frmpcipproperties
+            ipv4.Show()
+            Assert.Equal({Not automatic, automatic}, {ipv4.optusefolloipadd.Checked, ipv4.optipaddautomatically.Checked})
+            ipv4.optipaddautomatically.PerformClick()
+        Next
     End Sub
 End Class
