@@ -377,10 +377,12 @@ Partial Public Class frmdesmain
         Dim option_user As Integer
         If picedit = True And mnusave_file = False Then 'the condition for the msgbox to display
             ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the Yes/No/Cancel button set, so vbYes
-            ' can come back; only Yes saves, while No and Cancel both go on to clear the lab.
+            ' can come back; Yes saves, No goes on to clear the lab, and Cancel keeps it.
             option_user = MsgBox("Do you want to save the network", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "Save the Network?")
             If option_user = vbYes Then 'the condition if the user wants t save his file.
                 proctoquitwith_saving()
+            ElseIf option_user = vbCancel Then
+                Exit Sub
             End If
         End If
         picnetwork.Image = Nothing

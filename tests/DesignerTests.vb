@@ -490,6 +490,11 @@ Public Class DesignerTests
         Dim interfaces = Rows("select hostname,interfacetype,connected,todevice,tointerface,lineno,label_x,label_y,ip_index from ip")
         Dim addresses = Rows("select hostname,ipadd,maskadd from ip where ipadd <> ''")
         Dim ends = Rows("select * from linestart_endx")
+        ' New asks first, and Cancel keeps the unsaved design.
+        Press("Cancel")
+        f.mnunew.PerformClick()
+        Pump()
+        Assert.Equal(devices, Rows("select * from devicenames"))
         FileName("lab1.dgm")
         Press("OK")
         f.cmdsaveconf.PerformClick()
