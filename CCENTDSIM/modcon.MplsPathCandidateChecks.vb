@@ -64,7 +64,7 @@ Partial Module modcon
         itemindex1 = k & "#" & ipaddress(k)
         Return itemindex1
     End Function
-    Private Sub procto_elsecheckfor_l_formpls(ByVal ipaddress As String(), ByVal k As Integer, ByVal used_ip() As String, ByVal nexthop_dev1 As String, ByVal uip_index As Integer)
+    Private Sub procto_elsecheckfor_l_formpls(ByVal ipaddress As String(), ByRef k As Integer, ByVal used_ip() As String, ByVal nexthop_dev1 As String, ByVal uip_index As Integer)
         Dim cmd As OleDbCommand
         Dim dr As OleDbDataReader
         Dim tmpnextdevn, tmplastdevy As String

@@ -242,7 +242,7 @@ Partial Module modcon
     ''' Steps back one hop. It removes the hop from path and, when the device changed, tries the
     ''' default gateway.
     ''' </summary>
-    Private Sub procto_elsecheckfor_l(ByVal ipaddress() As String, ByVal k As Integer, ByVal used_ip() As String, ByVal nexthop_dev1 As String, ByVal uip_index As Integer)
+    Private Sub procto_elsecheckfor_l(ByVal ipaddress() As String, ByRef k As Integer, ByVal used_ip() As String, ByVal nexthop_dev1 As String, ByVal uip_index As Integer)
         Dim tempstr As String
         Dim cmd As OleDbCommand
         Dim dr As OleDbDataReader
