@@ -228,6 +228,7 @@ Partial Module modcon
                     cmd.Parameters.AddWithValue("?", ripname)
                     cmd.ExecuteNonQuery()
                 End If
+                reader.Close()
 
             ElseIf rip_rec(1) = "router" And rip_rec(2) = "rip" Then
 
@@ -288,7 +289,7 @@ Partial Module modcon
             reader.Read()
 
             response = "Address is already assigned to this interface through DHCP server,first remove that address using no ip address dhcp command"
-
+            reader.Close()
             Exit Sub
         End If
         reader.Close()
@@ -327,8 +328,10 @@ Partial Module modcon
             reader = cmd.ExecuteReader
             If reader.HasRows = True Then
                 response = "This address is already assigned.Please choose another address"
+                reader.Close()
                 Exit Sub
             End If
+            reader.Close()
         End If
 
 
@@ -475,6 +478,7 @@ Partial Module modcon
                                 cmd.Parameters.AddWithValue("?", mast_dev)
                                 cmd.ExecuteNonQuery()
                             End If
+                            reader1.Close()
                         End If
                         ' The loop ends at the first row whose neighbour device ID is 3, whether
                         ' or not a row was added.
